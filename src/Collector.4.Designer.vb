@@ -1,0 +1,52 @@
+Partial Class Collector
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Liste_Timbres2 As System.Windows.Forms.ListBox
+    Friend WithEvents TabControl_Fiche As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage_Fiche As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage_Gérer As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage_Album As System.Windows.Forms.TabPage
+    Friend WithEvents Bouton_Appliquer As System.Windows.Forms.Button
+    Friend WithEvents ComboBox_Album As System.Windows.Forms.ComboBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label73 As System.Windows.Forms.Label
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents TextBox_Numero2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents ComboBox_Numero3 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents ComboBox_Thème As System.Windows.Forms.ComboBox
+    Friend WithEvents PictureBox_Possession As System.Windows.Forms.PictureBox
+    Friend WithEvents GroupBox_Info As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Label_Photo As System.Windows.Forms.Label
+    Friend WithEvents CheckBox_Loupe As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel_Zoom As Panel
+    Friend WithEvents PictureBox_Zoom As PictureBox
+    Friend WithEvents PictureBox_Pochette As PictureBox
+    Friend WithEvents Panel_Images As Panel
+    Friend WithEvents Bouton_Loupe As Button
+    Friend WithEvents Bouton_Image2 As Button
+    Friend WithEvents Bouton_Image1 As Button
+    Friend WithEvents Bouton_Editer As Button
+    Friend WithEvents Label_Patienter As Label
+    Friend WithEvents Bouton_Chemin_Image As Button
+    Friend WithEvents Bouton_ContextMenuStrip As ContextMenuStrip
+    Friend WithEvents AnnulerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ConfirmerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ListBox_Clés_Collection As ListBox
+    Friend WithEvents ListBox_Clés_Timbres As ListBox
+    Friend WithEvents Label_Collec_Manco_Dispo As Label
+    Friend WithEvents ListBox_Clés_Dispoliste As ListBox
+    Friend WithEvents ListBox_Clés_Mancoliste As ListBox
+    Friend WithEvents ListBox_Dispoliste As ListBox
+    Friend WithEvents ListBox_Mancoliste As ListBox
+    Friend WithEvents SupprimerDeLaCollectionToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As ToolStripMenuItem
+    Friend WithEvents AnnulerToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ConfirmerToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents AnnulerToolStripMenuItem3 As ToolStripMenuItem
+    Friend WithEvents ConfirmerToolStripMenuItem3 As ToolStripMenuItem
+    Friend WithEvents AnnulerToolStripMenuItem2 As ToolStripMenuItem
+    Friend WithEvents ConfirmerToolStripMenuItem2 As ToolStripMenuItem
+End Class

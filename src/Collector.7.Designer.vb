@@ -1,0 +1,57 @@
+Partial Class Collector
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label_Thématiques As Label
+    Friend WithEvents Label_Années As Label
+    Friend WithEvents Label_Pays As Label
+    Friend WithEvents Label_Timbres As Label
+    Public WithEvents Label_ExportMC As Label
+    Friend WithEvents ToolStripMenuItem32 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem33 As ToolStripMenuItem
+    Friend WithEvents DataGridViewImageColumn1 As DataGridViewImageColumn
+    Friend WithEvents DataGridViewImageColumn2 As DataGridViewImageColumn
+    Friend WithEvents DataGridViewImageColumn3 As DataGridViewImageColumn
+    Friend WithEvents DataGridViewImageColumn4 As DataGridViewImageColumn
+    Friend WithEvents DataGridViewImageColumn5 As DataGridViewImageColumn
+    Friend WithEvents DataGridViewImageColumn6 As DataGridViewImageColumn
+    Friend WithEvents TextBox_InfoPartage As Label
+    Friend WithEvents Panel_CMD As Panel
+    Friend WithEvents Bouton_M As Button
+    Friend WithEvents Bouton_D As Button
+    Friend WithEvents Bouton_C As Button
+    Friend WithEvents Bouton_Précédent As Button
+    Friend WithEvents Bouton_Suivant As Button
+    Friend WithEvents DataGridViewImageColumn7 As DataGridViewImageColumn
+    Friend WithEvents Bouton_Suivant1 As Button
+    Friend WithEvents Bouton_Précédent1 As Button
+    Friend WithEvents Bouton_Suivant2 As Button
+    Friend WithEvents Bouton_Précédent2 As Button
+    Friend WithEvents TextBox1 As TextBox
+    Friend WithEvents TextBox2 As TextBox
+    Friend WithEvents Label_Car_Obs As Label
+    Friend WithEvents Label_Car_Desc As Label
+    Friend WithEvents EnleverUnTimbreNeufNToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SoustraireUnTimbreOblitéréOblToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenu_Rien As ToolStripMenuItem
+    Friend WithEvents ToolStripMenu_Inverser As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents ToolStripGrille_NeufTous As ToolStripMenuItem
+    Friend WithEvents ToolStripGrille_OblitTous As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents ToolStripGrille_SoustraireNeufTous As ToolStripMenuItem
+    Friend WithEvents ToolStripGrille_SoustraireOblitTous As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator4 As ToolStripSeparator
+    Friend WithEvents CheckBox_Rech_Photos As CheckBox
+    Friend WithEvents ToolStripSeparator7 As ToolStripSeparator
+    Friend WithEvents ToolStripComboBox1 As ToolStripComboBox
+    Friend WithEvents AffecterLesPrixÀLaCollectionToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As ToolStripSeparator
+    Friend WithEvents ToolStripComboBox2 As ToolStripComboBox
+    Friend WithEvents ToolStripMenuItem36 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+    Friend WithEvents Label_Gérer_Timbre As Label
+    Friend WithEvents AnnulerToolStripMenuItem9 As ToolStripMenuItem
+    Friend WithEvents ConfirmerToolStripMenuItem9 As ToolStripMenuItem
+    Friend WithEvents AnnulerToolStripMenuItem10 As ToolStripMenuItem
+End Class
