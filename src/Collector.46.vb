@@ -1,11 +1,6 @@
 Partial Public Class Collector
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Feuilleté is True while the slideshow runs. It is typed Object, so its comparisons with True
-    ''' and False are late-bound.
-    ''' </summary>
-    Private Feuilleté As Object
     Private sBdd As Object
     Private sUtilisateur As Object
 

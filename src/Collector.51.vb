@@ -145,7 +145,7 @@ Partial Public Class Collector
                     ' Keys are read while the selection is still intact, through
                     ' Clés_Liste_Timbres2, which is indexed like Liste_Timbres2.
                     For II% = NbClé To 0 Step -1
-                        ClésConcernés(II%) = Clés_Liste_Timbres2.Item(Liste_Timbres2.SelectedIndices.Item(II%))
+                        ClésConcernés(II%) = Clés_Liste_Timbres2(Liste_Timbres2.SelectedIndices.Item(II%))
                     Next II%
                     ' Items are removed from the highest selected index down, so each removal
                     ' leaves the lower indices still to remove unchanged. ListBox_Clés_Collection
@@ -191,7 +191,7 @@ Partial Public Class Collector
                     SelMultiple = True ' pour déterminer si sélection multiple
                     ListBox_Mancoliste.SelectedIndices.CopyTo(IndicesEnCollection, 0)
                     For II% = NbClé To 0 Step -1
-                        ClésConcernés(II%) = Clés_Liste_Mancoliste.Item(ListBox_Mancoliste.SelectedIndices.Item(II%))
+                        ClésConcernés(II%) = Clés_Liste_Mancoliste(ListBox_Mancoliste.SelectedIndices.Item(II%))
                     Next II%
                     For III% = NbClé To 0 Step -1
                         ListBox_Mancoliste.Items.RemoveAt(IndicesEnCollection(III%))
@@ -235,7 +235,7 @@ Partial Public Class Collector
                     SelMultiple = True
                     ListBox_Dispoliste.SelectedIndices.CopyTo(IndicesEnCollection, 0)
                     For II% = NbClé To 0 Step -1
-                        ClésConcernés(II%) = Clés_Liste_Dispoliste.Item(ListBox_Dispoliste.SelectedIndices.Item(II%))
+                        ClésConcernés(II%) = Clés_Liste_Dispoliste(ListBox_Dispoliste.SelectedIndices.Item(II%))
                     Next II%
                     For III% = NbClé To 0 Step -1
                         ListBox_Dispoliste.Items.RemoveAt(IndicesEnCollection(III%))

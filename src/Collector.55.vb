@@ -1,5 +1,5 @@
 Imports System.Data.OleDb
-Imports Interop.DAO
+Imports DAO
 Imports System.IO
 Imports System.IO.File
 

@@ -8,14 +8,6 @@ Partial Public Class Collector
 
     'Espace réservé à la base de données Timbres :
 
-    ''' <summary>
-    ''' Each key array is indexed by item position in its list box, so it must stay in step with
-    ''' that list's items.
-    ''' </summary>
-    Private Clés_Liste_Timbres2 As Object() 'Partie Collection
-    Private Clés_Liste_Mancoliste As Object() 'Partie Mancolistes
-    Private Clés_Liste_Dispoliste As Object() 'Partie Dispolistes
-
     Private Sub Appliquer_Qualité(ByVal ClésConcernés() As Object, ByVal Qualité As Integer)
         'Cette procédure permet d'appliquer à plusieurs timbres leur qualité sur base de leur clef.
         Dim DernièreClé As Object = ClésConcernés.Length - 1 'Indice de la dernière clef concernée.

@@ -6,7 +6,7 @@ Imports System.Text
 Imports System.Math
 Imports System.Drawing.Imaging
 Imports System.Drawing.Drawing2D
-Imports Interop.DAO
+Imports DAO
 Imports ICSharpCode.SharpZipLib.Zip
 Imports System.Net
 Imports ICSharpCode.SharpZipLib.Core

@@ -1,4 +1,4 @@
-Imports Interop.DAO
+Imports DAO
 Imports ICSharpCode.SharpZipLib
 Imports System.Security.Cryptography
 Imports System.Console

@@ -40,5 +40,6 @@ Partial Class Collector
     Friend WithEvents Label37 As System.Windows.Forms.Label
     Friend WithEvents Label36 As System.Windows.Forms.Label
     Friend WithEvents TextBox_Tirage As System.Windows.Forms.TextBox
+    Friend WithEvents Bouton_JalmeVio As System.Windows.Forms.Button
 
 End Class

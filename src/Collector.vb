@@ -448,7 +448,6 @@ Partial Public Class Collector
     Private sLongPays
     Private Ancien_Bdd As Integer
     Private CoulTexte As String
-    Private ReadOnly Sauvegarde
     Public Copie_Temp As String
     Public Texte_Temp2 As String
     Public Texte_Temp3 As String
@@ -471,7 +470,6 @@ Partial Public Class Collector
     Private CoeffX As Double
     Private CoeffY As Double
     Private CoeffXY As Double
-    Private MargeY
     ''' <summary>
     ''' A RectangleF starts as RectangleF.Empty, with position and size all zero and IsEmpty True,
     ''' until it is assigned.
