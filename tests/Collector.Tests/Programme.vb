@@ -13,6 +13,8 @@ Public Module Programme
     Private ReadOnly Réponses As New Queue(Of Object)
     ''' <summary>Textes des boîtes de message et de saisie vues, dans l'ordre.</summary>
     Public ReadOnly Vues As New List(Of String)
+    ''' <summary>Adresse de HOSTFTP.txt que lit le programme : cette machine.</summary>
+    Public AdresseServeur As String = "http://127.0.0.1:1/HOSTFTP.txt"
 
     Private Sub Démarrer()
         If Pilote IsNot Nothing Then Return
@@ -106,6 +108,8 @@ Public Module Programme
         Next
         If File.Exists(Path.Combine(Dossier, "Aide", "Notes.rtf")) Then File.Delete(Path.Combine(Dossier, "Aide", "Notes.rtf"))
         Vues.Clear()
+        ' Le serveur de l'éditeur est remplacé par cette machine (aucun serveur sur le port 1).
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\PHILA-Collector", "AdresseHOSTFTP", AdresseServeur)
         Return SurUI(Function()
                          Dim Fiche = Global.Collector.My.MyProject.Forms.Collector
                          Fiche.Show()
