@@ -73,7 +73,7 @@ Partial Public Class Collector
             End If
 
             If PingPhila = True Then
-                My.Computer.Network.DownloadFile(My.Computer.Registry.GetValue(sRegPHILA, "AdresseHOSTFTP", "https://updates.example/dispolistes/HOSTFTP.txt"), Dossier_Appli & "\Archives\HOSTFTP.txt", "", True)
+                My.Computer.Network.DownloadFile(CStr(My.Computer.Registry.GetValue(sRegPHILA, "AdresseHOSTFTP", "https://updates.example/dispolistes/HOSTFTP.txt")), Dossier_Appli & "\Archives\HOSTFTP.txt", "", True)
             Else
                 If Start = 1 Then IsInternetActif()
             End If
