@@ -1,7 +1,5 @@
 Imports System.Threading
 
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Aide des tests : un fil d'interface (STA) qui fait tourner les formulaires du programme, une
 ''' installation neuve dans le dossier du test (celui de l'exe, comme Application.StartupPath), et
