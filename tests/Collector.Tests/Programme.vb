@@ -64,7 +64,9 @@ Public Module Programme
     Private Sub Répondre(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If Not f.Modal OrElse f.GetType.Assembly Is GetType(Global.Collector.Collector).Assembly Then Continue For
-            Dim Textes = Tous(f).Where(Function(c) TypeOf c Is Label OrElse TypeOf c Is TextBox).Select(Function(c) c.Text)
+            ' Le message d'une boîte de Mono est dans son champ msgbox_text ; celui d'une saisie, dans un Label.
+            Dim Message = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(f)
+            Dim Textes = Tous(f).Where(Function(c) TypeOf c Is Label OrElse TypeOf c Is TextBox).Select(Function(c) c.Text).Concat({Message})
             Vues.Add(f.Text & " : " & String.Join(" ", Textes))
             Dim Réponse As Object = MsgBoxResult.Ok
             SyncLock Réponses
@@ -84,6 +86,11 @@ Public Module Programme
     Public Function Champ(Objet As Object, Nom As String) As Object
         Return Objet.GetType.GetField(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(Objet)
     End Function
+
+    ''' <summary>Clic sur un contrôle qui n'a pas de PerformClick : son événement Click, joint par le programme.</summary>
+    Public Sub Cliquer(Contrôle As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Contrôle, {EventArgs.Empty})
+    End Sub
 
     Private Function Tous(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Tous(x)))
