@@ -16,4 +16,23 @@ Public Class LicenceTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Une_évaluation_expirée_n_ouvre_pas_la_base_et_ramène_à_l_accueil()
+        Const Clé = "HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Explorer"
+        Dim DateInstall = Microsoft.Win32.Registry.GetValue(Clé, "DateInstall", Nothing)
+        Microsoft.Win32.Registry.SetValue(Clé, "DateInstall", Now.AddDays(-20).ToString)
+        Try
+            Dim Fiche = Démarrer_Programme()
+            SurUI(Sub()
+                      Assert.Equal("Licence expirée", Fiche.TextBox_Evaluation.Text)
+                      Assert.Equal(0, Champ(Fiche, "Start"))
+                      Fiche.Onglets.SelectedIndex = 1
+                      Assert.Equal(0, Fiche.Onglets.SelectedIndex)
+                  End Sub)
+        Finally
+            If DateInstall Is Nothing Then DateInstall = Now.ToString
+            Microsoft.Win32.Registry.SetValue(Clé, "DateInstall", DateInstall)
+        End Try
+    End Sub
+
 End Class
