@@ -70,6 +70,23 @@ Partial Public Class Collector
         Poids_Image()
     End Sub
 
+    Private Sub PbImage_MouseMove(sender As Object, e As MouseEventArgs) Handles pbImage.MouseMove
+        ' Pendant le glissé commencé par MouseDown, la zone entre le point de départ et le pointeur
+        ' est recadrée de l'image d'origine dans pbNewImage ; l'image est affichée en Zoom, centrée.
+        If Not bMouseMove Or IsNothing(pbImage.Image) Then Exit Sub
+        m_X2 = e.X : m_Y2 = e.Y
+        Dim Zoom = Math.Min(pbImage.Width / pbImage.Image.Width, pbImage.Height / pbImage.Image.Height)
+        Dim DécalageX = (pbImage.Width - pbImage.Image.Width * Zoom) / 2
+        Dim DécalageY = (pbImage.Height - pbImage.Image.Height * Zoom) / 2
+        Dim X = CInt(Math.Max(0, (Math.Min(m_X1, m_X2) - DécalageX) / Zoom))
+        Dim Y = CInt(Math.Max(0, (Math.Min(m_Y1, m_Y2) - DécalageY) / Zoom))
+        Dim Largeur = CInt(Math.Min(Math.Abs(m_X2 - m_X1) / Zoom, pbImage.Image.Width - X))
+        Dim Hauteur = CInt(Math.Min(Math.Abs(m_Y2 - m_Y1) / Zoom, pbImage.Image.Height - Y))
+        If Largeur < 1 Or Hauteur < 1 Then Exit Sub
+        pbNewImage.Image = RognerImage(pbImage.Image, X, Y, Largeur, Hauteur)
+        m_OldImage = pbNewImage.Image.Clone
+    End Sub
+
     Private Sub PbNewImage_MouseDown(sender As Object, e As MouseEventArgs) Handles pbNewImage.MouseDown
         If IsNothing(pbNewImage.Image) Then Exit Sub
         Try
@@ -196,8 +213,8 @@ Partial Public Class Collector
             m_ImageFileName = OpenFileDialog1.FileName
             lbFileName.Text = m_ImageFileName
             If lbFileName.Text.Length > 3 Then
-                ' Keeps the folder part of the path, up to but not including the last backslash.
-                Dossier_Import_Retoucher = Mid(lbFileName.Text, 1, InStrRev(lbFileName.Text, "\") - 1)
+                ' Keeps the folder part of the path, up to but not including the last separator.
+                Dossier_Import_Retoucher = Path.GetDirectoryName(lbFileName.Text)
             End If
             ' chargement de l'image à retoucher
             Dim myStream As FileStream = New FileStream(m_ImageFileName, FileMode.Open)

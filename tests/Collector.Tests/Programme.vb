@@ -73,9 +73,10 @@ Public Module Programme
                 If Réponses.Count > 0 Then Réponse = Réponses.Dequeue()
             End SyncLock
             If TypeOf Réponse Is String Then
-                Dim Saisie = Tous(f).OfType(Of TextBox).First
+                ' Boîte de saisie : sa zone de texte ; boîte de fichier : sa liste des noms.
+                Dim Saisie = If(Tous(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown), Tous(f).OfType(Of TextBox).First)
                 Saisie.Text = Réponse
-                f.DialogResult = DialogResult.OK
+                If f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.DialogResult = DialogResult.OK
             Else
                 f.DialogResult = CType(CInt(Réponse), DialogResult)
             End If
@@ -91,6 +92,16 @@ Public Module Programme
     Public Sub Cliquer(Contrôle As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Contrôle, {EventArgs.Empty})
     End Sub
+
+    ''' <summary>Sur le fil d'interface : laisse passer les messages jusqu'à ce que Condition soit vraie (5 s au plus).</summary>
+    Public Function Attendre(Condition As Func(Of Boolean)) As Boolean
+        Dim Fin = Now.AddSeconds(5)
+        While Not Condition() AndAlso Now < Fin
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+        Return Condition()
+    End Function
 
     Private Function Tous(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Tous(x)))
