@@ -1499,6 +1499,7 @@ Partial Class Collector
         Me.Liste_Pays.Size = New System.Drawing.Size(155, 212)
         Me.Liste_Pays.TabIndex = 2
         Me.Liste_Pays.IntegralHeight = False
+        Me.ToolTip_Aide.SetToolTip(Me.Liste_Pays, "Pays du catalogue : choisissez un pays pour afficher ses années." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Thématiques
         '
@@ -1523,6 +1524,7 @@ Partial Class Collector
         Me.Liste_Lots_Thèmes.Size = New System.Drawing.Size(155, 150)
         Me.Liste_Lots_Thèmes.TabIndex = 5
         Me.Liste_Lots_Thèmes.IntegralHeight = False
+        Me.ToolTip_Aide.SetToolTip(Me.Liste_Lots_Thèmes, "Thématiques, MANCOLISTE et DISPOLISTE : choisissez une thématique pour afficher ses années." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Années
         '
@@ -1549,6 +1551,7 @@ Partial Class Collector
         Me.Liste_Années.ContextMenuStrip = Me.Menu_Catalogue_Année
         Me.Liste_Années.IntegralHeight = False
         Me.Liste_Années.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.ToolTip_Aide.SetToolTip(Me.Liste_Années, "Années du pays ou de la thématique. Clic droit : actions sur les années sélectionnées." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Timbres
         '
@@ -1575,10 +1578,11 @@ Partial Class Collector
         Me.Liste_Timbres.ContextMenuStrip = Me.Menu_Catalogue_Timbre
         Me.Liste_Timbres.IntegralHeight = False
         Me.Liste_Timbres.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.ToolTip_Aide.SetToolTip(Me.Liste_Timbres, "Timbres du catalogue de l'année. Clic droit : collection, mancoliste, dispoliste." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Catal_Collec
         '
-        Me.Label_Catal_Collec.Location = New System.Drawing.Point(167, 656)
+        Me.Label_Catal_Collec.Location = New System.Drawing.Point(167, 692)
         Me.Label_Catal_Collec.Name = "Label_Catal_Collec"
         Me.Label_Catal_Collec.Size = New System.Drawing.Size(120, 18)
         Me.Label_Catal_Collec.TabIndex = 12
@@ -1602,6 +1606,7 @@ Partial Class Collector
         Me.Bouton_C.TabIndex = 0
         Me.Bouton_C.Text = "C"
         Me.Bouton_C.UseVisualStyleBackColor = False
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_C, "Afficher la liste de la Collection." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_M
         '
@@ -1611,6 +1616,7 @@ Partial Class Collector
         Me.Bouton_M.TabIndex = 1
         Me.Bouton_M.Text = "M"
         Me.Bouton_M.UseVisualStyleBackColor = False
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_M, "Afficher la MANCOLISTE." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_D
         '
@@ -1620,6 +1626,7 @@ Partial Class Collector
         Me.Bouton_D.TabIndex = 2
         Me.Bouton_D.Text = "D"
         Me.Bouton_D.UseVisualStyleBackColor = False
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_D, "Afficher la DISPOLISTE." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Collec_Manco_Dispo
         '
@@ -1637,6 +1644,7 @@ Partial Class Collector
         Me.Liste_Timbres2.ContextMenuStrip = Me.Menu_Collection_Timbre
         Me.Liste_Timbres2.IntegralHeight = False
         Me.Liste_Timbres2.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.ToolTip_Aide.SetToolTip(Me.Liste_Timbres2, "Timbres de la Collection. Clic droit : quantités, qualité, valeur." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ListBox_Mancoliste
         '
@@ -1647,6 +1655,7 @@ Partial Class Collector
         Me.ListBox_Mancoliste.ContextMenuStrip = Me.Menu_Collection_Timbre
         Me.ListBox_Mancoliste.IntegralHeight = False
         Me.ListBox_Mancoliste.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.ToolTip_Aide.SetToolTip(Me.ListBox_Mancoliste, "Timbres de la MANCOLISTE (timbres recherchés). Clic droit : quantités, qualité, valeur." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ListBox_Dispoliste
         '
@@ -1657,15 +1666,17 @@ Partial Class Collector
         Me.ListBox_Dispoliste.ContextMenuStrip = Me.Menu_Collection_Timbre
         Me.ListBox_Dispoliste.IntegralHeight = False
         Me.ListBox_Dispoliste.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
+        Me.ToolTip_Aide.SetToolTip(Me.ListBox_Dispoliste, "Timbres de la DISPOLISTE (timbres à céder). Clic droit : quantités, qualité, valeur." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Ajouter
         '
-        Me.Bouton_Ajouter.Location = New System.Drawing.Point(167, 676)
+        Me.Bouton_Ajouter.Location = New System.Drawing.Point(167, 656)
         Me.Bouton_Ajouter.Name = "Bouton_Ajouter"
         Me.Bouton_Ajouter.Size = New System.Drawing.Size(120, 28)
         Me.Bouton_Ajouter.TabIndex = 18
         Me.Bouton_Ajouter.Text = "Ajouter"
         Me.Bouton_Ajouter.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Ajouter, "Ajouter le timbre saisi dans la fiche au catalogue." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Modifier
         '
@@ -1894,6 +1905,7 @@ Partial Class Collector
         Me.PictureBox_Timbre.ContextMenuStrip = Me.Picture_ContextMenuStrip
         Me.PictureBox_Timbre.Cursor = System.Windows.Forms.Cursors.Hand
         Me.PictureBox_Timbre.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.ToolTip_Aide.SetToolTip(Me.PictureBox_Timbre, "Photo du timbre : clic pour agrandir ou réduire. Clic droit : affecter, coller, copier ou supprimer l'image." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Panel_Images
         '
@@ -1915,6 +1927,7 @@ Partial Class Collector
         Me.Bouton_Image1.TabIndex = 0
         Me.Bouton_Image1.Text = "Recto"
         Me.Bouton_Image1.UseVisualStyleBackColor = False
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Image1, "Afficher la photo du recto." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Image2
         '
@@ -1924,6 +1937,7 @@ Partial Class Collector
         Me.Bouton_Image2.TabIndex = 1
         Me.Bouton_Image2.Text = "Verso"
         Me.Bouton_Image2.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Image2, "Afficher la photo du verso." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Loupe
         '
@@ -1933,6 +1947,7 @@ Partial Class Collector
         Me.Bouton_Loupe.TabIndex = 2
         Me.Bouton_Loupe.Text = "Loupe"
         Me.Bouton_Loupe.UseVisualStyleBackColor = False
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Loupe, "Activer ou désactiver la loupe sur la photo." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Editer
         '
@@ -1942,6 +1957,7 @@ Partial Class Collector
         Me.Bouton_Editer.TabIndex = 3
         Me.Bouton_Editer.Text = "Retoucher"
         Me.Bouton_Editer.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Editer, "Retoucher la photo du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Chemin_Image
         '
@@ -1951,6 +1967,7 @@ Partial Class Collector
         Me.Bouton_Chemin_Image.TabIndex = 4
         Me.Bouton_Chemin_Image.Text = "Affecter ..."
         Me.Bouton_Chemin_Image.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Chemin_Image, "Affecter une image au timbre sélectionné." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Panel_Zoom2
         '
@@ -1972,225 +1989,239 @@ Partial Class Collector
         '
         Me.Label18.Location = New System.Drawing.Point(15, 269)
         Me.Label18.Name = "Label18"
-        Me.Label18.Size = New System.Drawing.Size(88, 16)
+        Me.Label18.Size = New System.Drawing.Size(96, 16)
         Me.Label18.TabIndex = 4
         Me.Label18.Text = "Pays"
         '
         'ComboBox_Pays
         '
-        Me.ComboBox_Pays.Location = New System.Drawing.Point(105, 266)
+        Me.ComboBox_Pays.Location = New System.Drawing.Point(113, 266)
         Me.ComboBox_Pays.Name = "ComboBox_Pays"
-        Me.ComboBox_Pays.Size = New System.Drawing.Size(150, 21)
+        Me.ComboBox_Pays.Size = New System.Drawing.Size(142, 21)
         Me.ComboBox_Pays.TabIndex = 5
         Me.ComboBox_Pays.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Pays, "Pays du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label17
         '
         Me.Label17.Location = New System.Drawing.Point(15, 294)
         Me.Label17.Name = "Label17"
-        Me.Label17.Size = New System.Drawing.Size(88, 16)
+        Me.Label17.Size = New System.Drawing.Size(96, 16)
         Me.Label17.TabIndex = 6
         Me.Label17.Text = "Thématique"
         '
         'ComboBox_Lots
         '
-        Me.ComboBox_Lots.Location = New System.Drawing.Point(105, 291)
+        Me.ComboBox_Lots.Location = New System.Drawing.Point(113, 291)
         Me.ComboBox_Lots.Name = "ComboBox_Lots"
-        Me.ComboBox_Lots.Size = New System.Drawing.Size(150, 21)
+        Me.ComboBox_Lots.Size = New System.Drawing.Size(142, 21)
         Me.ComboBox_Lots.TabIndex = 7
         Me.ComboBox_Lots.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Lots, "Thématique du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label16
         '
         Me.Label16.Location = New System.Drawing.Point(15, 319)
         Me.Label16.Name = "Label16"
-        Me.Label16.Size = New System.Drawing.Size(88, 16)
+        Me.Label16.Size = New System.Drawing.Size(96, 16)
         Me.Label16.TabIndex = 8
         Me.Label16.Text = "Année"
         '
         'TextBox_Année
         '
-        Me.TextBox_Année.Location = New System.Drawing.Point(105, 316)
+        Me.TextBox_Année.Location = New System.Drawing.Point(113, 316)
         Me.TextBox_Année.Name = "TextBox_Année"
-        Me.TextBox_Année.Size = New System.Drawing.Size(150, 21)
+        Me.TextBox_Année.Size = New System.Drawing.Size(142, 21)
         Me.TextBox_Année.TabIndex = 9
         Me.TextBox_Année.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_Année, "Année d'émission du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label24
         '
         Me.Label24.Location = New System.Drawing.Point(15, 344)
         Me.Label24.Name = "Label24"
-        Me.Label24.Size = New System.Drawing.Size(88, 16)
+        Me.Label24.Size = New System.Drawing.Size(96, 16)
         Me.Label24.TabIndex = 10
         Me.Label24.Text = "Numéro"
         '
         'TextBox_Numero_Timbre
         '
-        Me.TextBox_Numero_Timbre.Location = New System.Drawing.Point(105, 341)
+        Me.TextBox_Numero_Timbre.Location = New System.Drawing.Point(113, 341)
         Me.TextBox_Numero_Timbre.Name = "TextBox_Numero_Timbre"
-        Me.TextBox_Numero_Timbre.Size = New System.Drawing.Size(150, 21)
+        Me.TextBox_Numero_Timbre.Size = New System.Drawing.Size(142, 21)
         Me.TextBox_Numero_Timbre.TabIndex = 11
         Me.TextBox_Numero_Timbre.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_Numero_Timbre, "Numéro du timbre dans le catalogue." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label27
         '
         Me.Label27.Location = New System.Drawing.Point(15, 369)
         Me.Label27.Name = "Label27"
-        Me.Label27.Size = New System.Drawing.Size(88, 16)
+        Me.Label27.Size = New System.Drawing.Size(96, 16)
         Me.Label27.TabIndex = 12
         Me.Label27.Text = "Valeur / couleur"
         '
         'TextBox_ValeurCouleur
         '
-        Me.TextBox_ValeurCouleur.Location = New System.Drawing.Point(105, 366)
+        Me.TextBox_ValeurCouleur.Location = New System.Drawing.Point(113, 366)
         Me.TextBox_ValeurCouleur.Name = "TextBox_ValeurCouleur"
-        Me.TextBox_ValeurCouleur.Size = New System.Drawing.Size(150, 21)
+        Me.TextBox_ValeurCouleur.Size = New System.Drawing.Size(142, 21)
         Me.TextBox_ValeurCouleur.TabIndex = 13
         Me.TextBox_ValeurCouleur.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_ValeurCouleur, "Valeur faciale et couleur du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label38
         '
         Me.Label38.Location = New System.Drawing.Point(15, 394)
         Me.Label38.Name = "Label38"
-        Me.Label38.Size = New System.Drawing.Size(88, 16)
+        Me.Label38.Size = New System.Drawing.Size(96, 16)
         Me.Label38.TabIndex = 14
         Me.Label38.Text = "Cote neuf"
         '
         'TextBox_CoteNeuf
         '
-        Me.TextBox_CoteNeuf.Location = New System.Drawing.Point(105, 391)
+        Me.TextBox_CoteNeuf.Location = New System.Drawing.Point(113, 391)
         Me.TextBox_CoteNeuf.Name = "TextBox_CoteNeuf"
-        Me.TextBox_CoteNeuf.Size = New System.Drawing.Size(150, 21)
+        Me.TextBox_CoteNeuf.Size = New System.Drawing.Size(142, 21)
         Me.TextBox_CoteNeuf.TabIndex = 15
         Me.TextBox_CoteNeuf.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_CoteNeuf, "Cote du timbre neuf." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label37
         '
         Me.Label37.Location = New System.Drawing.Point(15, 419)
         Me.Label37.Name = "Label37"
-        Me.Label37.Size = New System.Drawing.Size(88, 16)
+        Me.Label37.Size = New System.Drawing.Size(96, 16)
         Me.Label37.TabIndex = 16
         Me.Label37.Text = "Cote oblitéré"
         '
         'TextBox_CoteOblitere
         '
-        Me.TextBox_CoteOblitere.Location = New System.Drawing.Point(105, 416)
+        Me.TextBox_CoteOblitere.Location = New System.Drawing.Point(113, 416)
         Me.TextBox_CoteOblitere.Name = "TextBox_CoteOblitere"
-        Me.TextBox_CoteOblitere.Size = New System.Drawing.Size(150, 21)
+        Me.TextBox_CoteOblitere.Size = New System.Drawing.Size(142, 21)
         Me.TextBox_CoteOblitere.TabIndex = 17
         Me.TextBox_CoteOblitere.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_CoteOblitere, "Cote du timbre oblitéré." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label36
         '
         Me.Label36.Location = New System.Drawing.Point(265, 269)
         Me.Label36.Name = "Label36"
-        Me.Label36.Size = New System.Drawing.Size(88, 16)
+        Me.Label36.Size = New System.Drawing.Size(96, 16)
         Me.Label36.TabIndex = 18
         Me.Label36.Text = "Tirage"
         '
         'TextBox_Tirage
         '
-        Me.TextBox_Tirage.Location = New System.Drawing.Point(355, 266)
+        Me.TextBox_Tirage.Location = New System.Drawing.Point(363, 266)
         Me.TextBox_Tirage.Name = "TextBox_Tirage"
-        Me.TextBox_Tirage.Size = New System.Drawing.Size(150, 21)
+        Me.TextBox_Tirage.Size = New System.Drawing.Size(142, 21)
         Me.TextBox_Tirage.TabIndex = 19
         Me.TextBox_Tirage.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_Tirage, "Tirage du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label41
         '
         Me.Label41.Location = New System.Drawing.Point(265, 294)
         Me.Label41.Name = "Label41"
-        Me.Label41.Size = New System.Drawing.Size(88, 16)
+        Me.Label41.Size = New System.Drawing.Size(96, 16)
         Me.Label41.TabIndex = 20
         Me.Label41.Text = "Date d'émission"
         '
         'TextBox_DateEmission
         '
-        Me.TextBox_DateEmission.Location = New System.Drawing.Point(355, 291)
+        Me.TextBox_DateEmission.Location = New System.Drawing.Point(363, 291)
         Me.TextBox_DateEmission.Name = "TextBox_DateEmission"
-        Me.TextBox_DateEmission.Size = New System.Drawing.Size(150, 21)
+        Me.TextBox_DateEmission.Size = New System.Drawing.Size(142, 21)
         Me.TextBox_DateEmission.TabIndex = 21
         Me.TextBox_DateEmission.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_DateEmission, "Date d'émission (jj/mm/aaaa)." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label40
         '
         Me.Label40.Location = New System.Drawing.Point(265, 319)
         Me.Label40.Name = "Label40"
-        Me.Label40.Size = New System.Drawing.Size(88, 16)
+        Me.Label40.Size = New System.Drawing.Size(96, 16)
         Me.Label40.TabIndex = 22
         Me.Label40.Text = "Date de retrait"
         '
         'TextBox_DateRetrait
         '
-        Me.TextBox_DateRetrait.Location = New System.Drawing.Point(355, 316)
+        Me.TextBox_DateRetrait.Location = New System.Drawing.Point(363, 316)
         Me.TextBox_DateRetrait.Name = "TextBox_DateRetrait"
-        Me.TextBox_DateRetrait.Size = New System.Drawing.Size(150, 21)
+        Me.TextBox_DateRetrait.Size = New System.Drawing.Size(142, 21)
         Me.TextBox_DateRetrait.TabIndex = 23
         Me.TextBox_DateRetrait.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_DateRetrait, "Date de retrait (jj/mm/aaaa)." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label42
         '
         Me.Label42.Location = New System.Drawing.Point(265, 344)
         Me.Label42.Name = "Label42"
-        Me.Label42.Size = New System.Drawing.Size(88, 16)
+        Me.Label42.Size = New System.Drawing.Size(96, 16)
         Me.Label42.TabIndex = 24
         Me.Label42.Text = "Dentelure"
         '
         'ComboBox_Dentelure
         '
-        Me.ComboBox_Dentelure.Location = New System.Drawing.Point(355, 341)
+        Me.ComboBox_Dentelure.Location = New System.Drawing.Point(363, 341)
         Me.ComboBox_Dentelure.Name = "ComboBox_Dentelure"
-        Me.ComboBox_Dentelure.Size = New System.Drawing.Size(150, 21)
+        Me.ComboBox_Dentelure.Size = New System.Drawing.Size(142, 21)
         Me.ComboBox_Dentelure.TabIndex = 25
         Me.ComboBox_Dentelure.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Dentelure, "Dentelure du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label19
         '
         Me.Label19.Location = New System.Drawing.Point(265, 369)
         Me.Label19.Name = "Label19"
-        Me.Label19.Size = New System.Drawing.Size(88, 16)
+        Me.Label19.Size = New System.Drawing.Size(96, 16)
         Me.Label19.TabIndex = 26
         Me.Label19.Text = "Impression"
         '
         'ComboBox_Impression
         '
-        Me.ComboBox_Impression.Location = New System.Drawing.Point(355, 366)
+        Me.ComboBox_Impression.Location = New System.Drawing.Point(363, 366)
         Me.ComboBox_Impression.Name = "ComboBox_Impression"
-        Me.ComboBox_Impression.Size = New System.Drawing.Size(150, 21)
+        Me.ComboBox_Impression.Size = New System.Drawing.Size(142, 21)
         Me.ComboBox_Impression.TabIndex = 27
         Me.ComboBox_Impression.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Impression, "Procédé d'impression." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label84
         '
         Me.Label84.Location = New System.Drawing.Point(265, 394)
         Me.Label84.Name = "Label84"
-        Me.Label84.Size = New System.Drawing.Size(88, 16)
+        Me.Label84.Size = New System.Drawing.Size(96, 16)
         Me.Label84.TabIndex = 28
         Me.Label84.Text = "Graveur"
         '
         'ComboBox_Graveur
         '
-        Me.ComboBox_Graveur.Location = New System.Drawing.Point(355, 391)
+        Me.ComboBox_Graveur.Location = New System.Drawing.Point(363, 391)
         Me.ComboBox_Graveur.Name = "ComboBox_Graveur"
-        Me.ComboBox_Graveur.Size = New System.Drawing.Size(150, 21)
+        Me.ComboBox_Graveur.Size = New System.Drawing.Size(142, 21)
         Me.ComboBox_Graveur.TabIndex = 29
         Me.ComboBox_Graveur.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Graveur, "Graveur du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label4
         '
         Me.Label4.Location = New System.Drawing.Point(265, 419)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(88, 16)
+        Me.Label4.Size = New System.Drawing.Size(96, 16)
         Me.Label4.TabIndex = 30
         Me.Label4.Text = "Dessinateur"
         '
         'ComboBox_Dessinateur
         '
-        Me.ComboBox_Dessinateur.Location = New System.Drawing.Point(355, 416)
+        Me.ComboBox_Dessinateur.Location = New System.Drawing.Point(363, 416)
         Me.ComboBox_Dessinateur.Name = "ComboBox_Dessinateur"
-        Me.ComboBox_Dessinateur.Size = New System.Drawing.Size(150, 21)
+        Me.ComboBox_Dessinateur.Size = New System.Drawing.Size(142, 21)
         Me.ComboBox_Dessinateur.TabIndex = 31
         Me.ComboBox_Dessinateur.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Dessinateur, "Dessinateur du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label26
         '
@@ -2216,6 +2247,7 @@ Partial Class Collector
         Me.TextBox_Description.TabIndex = 34
         Me.TextBox_Description.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
         Me.TextBox_Description.Multiline = True
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_Description, "Description du timbre (512 caractères au plus)." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'TextBox2
         '
@@ -2243,6 +2275,7 @@ Partial Class Collector
         Me.ComboBox_Thème.TabIndex = 37
         Me.ComboBox_Thème.Text = "Ajouter un mot-clé"
         Me.ComboBox_Thème.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Thème, "Ajouter un mot-clé aux observations." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ComboBox_Rubrique
         '
@@ -2253,6 +2286,7 @@ Partial Class Collector
         Me.ComboBox_Rubrique.TabIndex = 38
         Me.ComboBox_Rubrique.Text = "Ajouter une rubrique"
         Me.ComboBox_Rubrique.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Rubrique, "Ajouter une rubrique aux observations." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Car_Obs
         '
@@ -2269,6 +2303,7 @@ Partial Class Collector
         Me.RichTextBox_Observation.Size = New System.Drawing.Size(488, 43)
         Me.RichTextBox_Observation.TabIndex = 40
         Me.RichTextBox_Observation.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.RichTextBox_Observation, "Observations sur le timbre (512 caractères au plus)." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'TextBox1
         '
@@ -2511,6 +2546,7 @@ Partial Class Collector
         Me.Bouton_Statistiques.TabIndex = 1
         Me.Bouton_Statistiques.Text = "Actualiser les statistiques"
         Me.Bouton_Statistiques.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Statistiques, "Actualiser les statistiques générales des catalogues et de la Collection de timbres." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'GroupBox9
         '
@@ -2533,6 +2569,7 @@ Partial Class Collector
         Me.Bouton_Précédent.TabIndex = 0
         Me.Bouton_Précédent.Text = "<"
         Me.Bouton_Précédent.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Précédent, "Timbre précédent." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Suivant
         '
@@ -2542,6 +2579,7 @@ Partial Class Collector
         Me.Bouton_Suivant.TabIndex = 1
         Me.Bouton_Suivant.Text = ">"
         Me.Bouton_Suivant.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Suivant, "Timbre suivant." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'PictureBox_Possession
         '
@@ -2584,6 +2622,7 @@ Partial Class Collector
         Me.PictureBox_Gestion_Catalogue.TabIndex = 1
         Me.PictureBox_Gestion_Catalogue.Cursor = System.Windows.Forms.Cursors.Hand
         Me.PictureBox_Gestion_Catalogue.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.ToolTip_Aide.SetToolTip(Me.PictureBox_Gestion_Catalogue, "Photo du timbre : clic pour agrandir ou réduire." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Panel_Collection
         '
@@ -2638,6 +2677,7 @@ Partial Class Collector
         Me.ComboBox_NbNeuf.Size = New System.Drawing.Size(70, 21)
         Me.ComboBox_NbNeuf.TabIndex = 2
         Me.ComboBox_NbNeuf.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_NbNeuf, "Nombre de timbres neufs." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label83
         '
@@ -2655,6 +2695,7 @@ Partial Class Collector
         Me.ComboBox_NbOblitere.Size = New System.Drawing.Size(70, 21)
         Me.ComboBox_NbOblitere.TabIndex = 4
         Me.ComboBox_NbOblitere.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_NbOblitere, "Nombre de timbres oblitérés." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label82
         '
@@ -2688,6 +2729,7 @@ Partial Class Collector
         Me.ComboBox_Qualité.Size = New System.Drawing.Size(224, 21)
         Me.ComboBox_Qualité.TabIndex = 8
         Me.ComboBox_Qualité.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Qualité, "Qualité du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label81
         '
@@ -2704,6 +2746,7 @@ Partial Class Collector
         Me.TextBox_Valeur.Size = New System.Drawing.Size(100, 20)
         Me.TextBox_Valeur.TabIndex = 10
         Me.TextBox_Valeur.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_Valeur, "Valeur ou prix d'achat du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Pourcent_Collection
         '
@@ -2728,6 +2771,7 @@ Partial Class Collector
         Me.CheckBox_Série.Text = "Série complète"
         Me.CheckBox_Série.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
         Me.CheckBox_Série.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.CheckBox_Série, "Le timbre fait partie d'une série complète." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'CheckBox_TauxCollec
         '
@@ -2737,6 +2781,7 @@ Partial Class Collector
         Me.CheckBox_TauxCollec.TabIndex = 14
         Me.CheckBox_TauxCollec.Text = "Taux de la cote"
         Me.CheckBox_TauxCollec.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.CheckBox_TauxCollec, "Calculer la valeur à partir d'un pourcentage de la cote." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ComboBox_TauxNeufCollec
         '
@@ -2746,6 +2791,7 @@ Partial Class Collector
         Me.ComboBox_TauxNeufCollec.Size = New System.Drawing.Size(80, 21)
         Me.ComboBox_TauxNeufCollec.TabIndex = 15
         Me.ComboBox_TauxNeufCollec.Text = "à 100%"
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_TauxNeufCollec, "Pourcentage de la cote des timbres neufs." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ComboBox_TauxOblitCollec
         '
@@ -2755,6 +2801,7 @@ Partial Class Collector
         Me.ComboBox_TauxOblitCollec.Size = New System.Drawing.Size(80, 21)
         Me.ComboBox_TauxOblitCollec.TabIndex = 16
         Me.ComboBox_TauxOblitCollec.Text = "à 100%"
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_TauxOblitCollec, "Pourcentage de la cote des timbres oblitérés." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Valider_Collection
         '
@@ -2764,6 +2811,7 @@ Partial Class Collector
         Me.Bouton_Valider_Collection.TabIndex = 17
         Me.Bouton_Valider_Collection.Text = "Valider"
         Me.Bouton_Valider_Collection.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Valider_Collection, "Enregistrer les quantités, la qualité et la valeur du timbre en Collection." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'TextBox_Valeur_Sauve
         '
@@ -2835,6 +2883,7 @@ Partial Class Collector
         Me.ComboBox_NbNeuf1.Size = New System.Drawing.Size(70, 21)
         Me.ComboBox_NbNeuf1.TabIndex = 2
         Me.ComboBox_NbNeuf1.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_NbNeuf1, "Nombre de timbres neufs." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label87
         '
@@ -2852,6 +2901,7 @@ Partial Class Collector
         Me.ComboBox_NbOblitere1.Size = New System.Drawing.Size(70, 21)
         Me.ComboBox_NbOblitere1.TabIndex = 4
         Me.ComboBox_NbOblitere1.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_NbOblitere1, "Nombre de timbres oblitérés." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label86
         '
@@ -2885,6 +2935,7 @@ Partial Class Collector
         Me.ComboBox_QualitéManco.Size = New System.Drawing.Size(224, 21)
         Me.ComboBox_QualitéManco.TabIndex = 8
         Me.ComboBox_QualitéManco.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_QualitéManco, "Qualité du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label23
         '
@@ -2901,6 +2952,7 @@ Partial Class Collector
         Me.TextBox_Valeur1.Size = New System.Drawing.Size(100, 20)
         Me.TextBox_Valeur1.TabIndex = 10
         Me.TextBox_Valeur1.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_Valeur1, "Valeur ou prix d'achat du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Pourcent_Mancoliste
         '
@@ -2925,6 +2977,7 @@ Partial Class Collector
         Me.CheckBox_SérieManco.Text = "Série complète"
         Me.CheckBox_SérieManco.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
         Me.CheckBox_SérieManco.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.CheckBox_SérieManco, "Le timbre fait partie d'une série complète." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'CheckBox_TauxManco
         '
@@ -2934,6 +2987,7 @@ Partial Class Collector
         Me.CheckBox_TauxManco.TabIndex = 14
         Me.CheckBox_TauxManco.Text = "Taux de la cote"
         Me.CheckBox_TauxManco.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.CheckBox_TauxManco, "Calculer la valeur à partir d'un pourcentage de la cote." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ComboBox_TauxNeufManco
         '
@@ -2943,6 +2997,7 @@ Partial Class Collector
         Me.ComboBox_TauxNeufManco.Size = New System.Drawing.Size(80, 21)
         Me.ComboBox_TauxNeufManco.TabIndex = 15
         Me.ComboBox_TauxNeufManco.Text = "à 100%"
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_TauxNeufManco, "Pourcentage de la cote des timbres neufs." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ComboBox_TauxOblitManco
         '
@@ -2952,6 +3007,7 @@ Partial Class Collector
         Me.ComboBox_TauxOblitManco.Size = New System.Drawing.Size(80, 21)
         Me.ComboBox_TauxOblitManco.TabIndex = 16
         Me.ComboBox_TauxOblitManco.Text = "à 100%"
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_TauxOblitManco, "Pourcentage de la cote des timbres oblitérés." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Valider_Mancoliste
         '
@@ -2961,6 +3017,7 @@ Partial Class Collector
         Me.Bouton_Valider_Mancoliste.TabIndex = 17
         Me.Bouton_Valider_Mancoliste.Text = "Valider"
         Me.Bouton_Valider_Mancoliste.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Valider_Mancoliste, "Enregistrer les quantités, la qualité et la valeur du timbre en MANCOLISTE." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'TextBox_Valeur_Sauve1
         '
@@ -3032,6 +3089,7 @@ Partial Class Collector
         Me.ComboBox_NbNeuf2.Size = New System.Drawing.Size(70, 21)
         Me.ComboBox_NbNeuf2.TabIndex = 2
         Me.ComboBox_NbNeuf2.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_NbNeuf2, "Nombre de timbres neufs." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label32
         '
@@ -3049,6 +3107,7 @@ Partial Class Collector
         Me.ComboBox_NbOblitere2.Size = New System.Drawing.Size(70, 21)
         Me.ComboBox_NbOblitere2.TabIndex = 4
         Me.ComboBox_NbOblitere2.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_NbOblitere2, "Nombre de timbres oblitérés." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label25
         '
@@ -3082,6 +3141,7 @@ Partial Class Collector
         Me.ComboBox_QualitéDispo.Size = New System.Drawing.Size(224, 21)
         Me.ComboBox_QualitéDispo.TabIndex = 8
         Me.ComboBox_QualitéDispo.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_QualitéDispo, "Qualité du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label22
         '
@@ -3098,6 +3158,7 @@ Partial Class Collector
         Me.TextBox_Valeur2.Size = New System.Drawing.Size(100, 20)
         Me.TextBox_Valeur2.TabIndex = 10
         Me.TextBox_Valeur2.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_Valeur2, "Valeur ou prix de vente du timbre." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Pourcent_Dispoliste
         '
@@ -3122,6 +3183,7 @@ Partial Class Collector
         Me.CheckBox_SérieDispo.Text = "Série complète"
         Me.CheckBox_SérieDispo.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
         Me.CheckBox_SérieDispo.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.CheckBox_SérieDispo, "Le timbre fait partie d'une série complète." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'CheckBox_TauxDispo
         '
@@ -3131,6 +3193,7 @@ Partial Class Collector
         Me.CheckBox_TauxDispo.TabIndex = 14
         Me.CheckBox_TauxDispo.Text = "Taux de la cote"
         Me.CheckBox_TauxDispo.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.CheckBox_TauxDispo, "Calculer la valeur à partir d'un pourcentage de la cote." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ComboBox_TauxNeufDispo
         '
@@ -3140,6 +3203,7 @@ Partial Class Collector
         Me.ComboBox_TauxNeufDispo.Size = New System.Drawing.Size(80, 21)
         Me.ComboBox_TauxNeufDispo.TabIndex = 15
         Me.ComboBox_TauxNeufDispo.Text = "à 100%"
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_TauxNeufDispo, "Pourcentage de la cote des timbres neufs." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ComboBox_TauxOblitDispo
         '
@@ -3149,6 +3213,7 @@ Partial Class Collector
         Me.ComboBox_TauxOblitDispo.Size = New System.Drawing.Size(80, 21)
         Me.ComboBox_TauxOblitDispo.TabIndex = 16
         Me.ComboBox_TauxOblitDispo.Text = "à 100%"
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_TauxOblitDispo, "Pourcentage de la cote des timbres oblitérés." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Valider_Dispoliste
         '
@@ -3158,6 +3223,7 @@ Partial Class Collector
         Me.Bouton_Valider_Dispoliste.TabIndex = 17
         Me.Bouton_Valider_Dispoliste.Text = "Valider"
         Me.Bouton_Valider_Dispoliste.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Valider_Dispoliste, "Enregistrer les quantités, la qualité et la valeur du timbre en DISPOLISTE." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'TextBox_Valeur_Sauve2
         '
@@ -3201,6 +3267,7 @@ Partial Class Collector
         Me.Bouton_Précédent1.TabIndex = 5
         Me.Bouton_Précédent1.Text = "<"
         Me.Bouton_Précédent1.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Précédent1, "Timbre précédent." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Suivant1
         '
@@ -3210,6 +3277,7 @@ Partial Class Collector
         Me.Bouton_Suivant1.TabIndex = 6
         Me.Bouton_Suivant1.Text = ">"
         Me.Bouton_Suivant1.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Suivant1, "Timbre suivant." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label28
         '
@@ -3226,6 +3294,7 @@ Partial Class Collector
         Me.ComboBox_Album.Size = New System.Drawing.Size(320, 21)
         Me.ComboBox_Album.TabIndex = 1
         Me.ComboBox_Album.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Album, "Nom de l'album : choisir dans la liste ou saisir au clavier." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Appliquer
         '
@@ -3235,6 +3304,7 @@ Partial Class Collector
         Me.Bouton_Appliquer.TabIndex = 2
         Me.Bouton_Appliquer.Text = "Appliquer"
         Me.Bouton_Appliquer.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Appliquer, "Classer le timbre ou les années sélectionnées dans l'album choisi." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Panel_Pochette2
         '
@@ -3269,6 +3339,7 @@ Partial Class Collector
         Me.ComboBox_Page.Size = New System.Drawing.Size(120, 21)
         Me.ComboBox_Page.TabIndex = 1
         Me.ComboBox_Page.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Page, "Page de l'album." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label43
         '
@@ -3285,6 +3356,7 @@ Partial Class Collector
         Me.TextBox_Numero2.Size = New System.Drawing.Size(120, 20)
         Me.TextBox_Numero2.TabIndex = 3
         Me.TextBox_Numero2.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_Numero2, "Position du timbre sur la page." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label39
         '
@@ -3301,6 +3373,7 @@ Partial Class Collector
         Me.ComboBox_Numero3.Size = New System.Drawing.Size(120, 21)
         Me.ComboBox_Numero3.TabIndex = 5
         Me.ComboBox_Numero3.ContextMenuStrip = Me.ComboBox_ContextMenuStrip
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Numero3, "Dimensions de la pochette en mm (largeur x hauteur)." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label97
         '
@@ -3318,6 +3391,7 @@ Partial Class Collector
         Me.TextBox_DimensionsProposées.TabIndex = 7
         Me.TextBox_DimensionsProposées.Cursor = System.Windows.Forms.Cursors.Hand
         Me.TextBox_DimensionsProposées.ReadOnly = True
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_DimensionsProposées, "Dimensions de pochette proposées d'après la photo : clic pour les appliquer." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label89
         '
@@ -3328,6 +3402,7 @@ Partial Class Collector
         Me.Label89.Text = "Appliquer"
         Me.Label89.Cursor = System.Windows.Forms.Cursors.Hand
         Me.Label89.ForeColor = System.Drawing.Color.Blue
+        Me.ToolTip_Aide.SetToolTip(Me.Label89, "Appliquer les dimensions proposées à la pochette." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Alerte_Pochette
         '
@@ -3369,6 +3444,7 @@ Partial Class Collector
         Me.PictureBox_Pochette.TabIndex = 0
         Me.PictureBox_Pochette.Dock = System.Windows.Forms.DockStyle.Fill
         Me.PictureBox_Pochette.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.ToolTip_Aide.SetToolTip(Me.PictureBox_Pochette, "Aperçu du timbre dans sa pochette." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Précédent2
         '
@@ -3378,6 +3454,7 @@ Partial Class Collector
         Me.Bouton_Précédent2.TabIndex = 5
         Me.Bouton_Précédent2.Text = "<"
         Me.Bouton_Précédent2.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Précédent2, "Timbre précédent." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Suivant2
         '
@@ -3387,6 +3464,7 @@ Partial Class Collector
         Me.Bouton_Suivant2.TabIndex = 6
         Me.Bouton_Suivant2.Text = ">"
         Me.Bouton_Suivant2.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Suivant2, "Timbre suivant." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label53
         '
@@ -3531,6 +3609,7 @@ Partial Class Collector
         Me.Bouton_ImpRecherche.TabIndex = 16
         Me.Bouton_ImpRecherche.Text = "Imprimer"
         Me.Bouton_ImpRecherche.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_ImpRecherche, "Imprimer la liste des résultats de la recherche." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_ExportXLS2
         '
@@ -3709,6 +3788,7 @@ Partial Class Collector
         Me.DataGrid_Activités.AllowUserToAddRows = False
         Me.DataGrid_Activités.AllowUserToDeleteRows = False
         Me.DataGrid_Activités.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.ToolTip_Aide.SetToolTip(Me.DataGrid_Activités, "Activités philatéliques : les cellules se modifient directement." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'DataGridViewTextBoxColumn1
         '
@@ -3861,6 +3941,7 @@ Partial Class Collector
         Me.Bouton_AjoutActivité.TabIndex = 14
         Me.Bouton_AjoutActivité.Text = "Ajouter"
         Me.Bouton_AjoutActivité.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_AjoutActivité, "Ajouter l'activité saisie." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_ModActivité
         '
@@ -3870,6 +3951,7 @@ Partial Class Collector
         Me.Bouton_ModActivité.TabIndex = 15
         Me.Bouton_ModActivité.Text = "Modifier"
         Me.Bouton_ModActivité.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_ModActivité, "Modifier l'activité sélectionnée." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_SupprActivité
         '
@@ -3879,6 +3961,7 @@ Partial Class Collector
         Me.Bouton_SupprActivité.TabIndex = 16
         Me.Bouton_SupprActivité.Text = "Supprimer"
         Me.Bouton_SupprActivité.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_SupprActivité, "Supprimer l'activité sélectionnée." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_ToutVoir
         '
@@ -3888,6 +3971,7 @@ Partial Class Collector
         Me.Bouton_ToutVoir.TabIndex = 17
         Me.Bouton_ToutVoir.Text = "Tout voir"
         Me.Bouton_ToutVoir.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_ToutVoir, "Afficher toutes les activités." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Revenus
         '
@@ -3897,6 +3981,7 @@ Partial Class Collector
         Me.Bouton_Revenus.TabIndex = 18
         Me.Bouton_Revenus.Text = "Revenus"
         Me.Bouton_Revenus.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Revenus, "Afficher les revenus." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Dépenses
         '
@@ -3906,6 +3991,7 @@ Partial Class Collector
         Me.Bouton_Dépenses.TabIndex = 19
         Me.Bouton_Dépenses.Text = "Dépenses"
         Me.Bouton_Dépenses.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Dépenses, "Afficher les dépenses." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_ImpBudget
         '
@@ -3915,6 +4001,7 @@ Partial Class Collector
         Me.Bouton_ImpBudget.TabIndex = 20
         Me.Bouton_ImpBudget.Text = "Imprimer"
         Me.Bouton_ImpBudget.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_ImpBudget, "Imprimer la liste des activités." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_ExportActivités
         '
@@ -3924,6 +4011,7 @@ Partial Class Collector
         Me.Bouton_ExportActivités.TabIndex = 21
         Me.Bouton_ExportActivités.Text = "Exporter"
         Me.Bouton_ExportActivités.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_ExportActivités, "Exporter les activités dans une base .mdb." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label56
         '
@@ -3948,6 +4036,7 @@ Partial Class Collector
         Me.Bouton_RechActiv.TabIndex = 24
         Me.Bouton_RechActiv.Text = "Rechercher"
         Me.Bouton_RechActiv.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_RechActiv, "Rechercher le texte saisi dans les activités." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label57
         '
@@ -4595,6 +4684,7 @@ Partial Class Collector
         Me.Bouton_Info_Timbres.TabIndex = 0
         Me.Bouton_Info_Timbres.Text = "Infos timbres"
         Me.Bouton_Info_Timbres.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Info_Timbres, "Informations générales sur les timbres." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Notes_Perso
         '
@@ -4604,6 +4694,7 @@ Partial Class Collector
         Me.Bouton_Notes_Perso.TabIndex = 1
         Me.Bouton_Notes_Perso.Text = "Notes personnelles"
         Me.Bouton_Notes_Perso.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Notes_Perso, "Afficher vos notes personnelles." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Enregistrer
         '
@@ -4613,6 +4704,7 @@ Partial Class Collector
         Me.Bouton_Enregistrer.TabIndex = 2
         Me.Bouton_Enregistrer.Text = "Enregistrer"
         Me.Bouton_Enregistrer.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Enregistrer, "Enregistrer vos notes personnelles." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Effacer
         '
@@ -4622,6 +4714,7 @@ Partial Class Collector
         Me.Bouton_Effacer.TabIndex = 3
         Me.Bouton_Effacer.Text = "Effacer"
         Me.Bouton_Effacer.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Effacer, "Effacer vos notes personnelles." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_LOGI_Collector
         '
@@ -4631,6 +4724,7 @@ Partial Class Collector
         Me.Bouton_LOGI_Collector.TabIndex = 4
         Me.Bouton_LOGI_Collector.Text = "PHILA-Collector"
         Me.Bouton_LOGI_Collector.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_LOGI_Collector, "PHILA-Collector." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_MC_Timbres
         '
@@ -4640,6 +4734,7 @@ Partial Class Collector
         Me.Bouton_MC_Timbres.TabIndex = 5
         Me.Bouton_MC_Timbres.Text = "MC Timbres"
         Me.Bouton_MC_Timbres.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_MC_Timbres, "Ouvrir le site de l'application MC Timbres." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_JalmeVio
         '
@@ -4877,9 +4972,9 @@ Partial Class Collector
         '
         'CheckBox_RetAuto
         '
-        Me.CheckBox_RetAuto.Location = New System.Drawing.Point(1112, 52)
+        Me.CheckBox_RetAuto.Location = New System.Drawing.Point(1112, 40)
         Me.CheckBox_RetAuto.Name = "CheckBox_RetAuto"
-        Me.CheckBox_RetAuto.Size = New System.Drawing.Size(140, 20)
+        Me.CheckBox_RetAuto.Size = New System.Drawing.Size(140, 36)
         Me.CheckBox_RetAuto.TabIndex = 17
         Me.CheckBox_RetAuto.Text = "Retouche automatique"
         Me.CheckBox_RetAuto.UseVisualStyleBackColor = True
@@ -4997,6 +5092,7 @@ Partial Class Collector
         Me.ComboBox_Fichier.Name = "ComboBox_Fichier"
         Me.ComboBox_Fichier.Size = New System.Drawing.Size(300, 21)
         Me.ComboBox_Fichier.TabIndex = 0
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Fichier, "Choisir le type de fichiers partagés à afficher." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'TextBox_RechercherGrille
         '
@@ -5005,6 +5101,7 @@ Partial Class Collector
         Me.TextBox_RechercherGrille.Size = New System.Drawing.Size(250, 20)
         Me.TextBox_RechercherGrille.TabIndex = 1
         Me.TextBox_RechercherGrille.Text = "Saisir le texte à rechercher"
+        Me.ToolTip_Aide.SetToolTip(Me.TextBox_RechercherGrille, "Texte à rechercher dans la liste des fichiers partagés." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_RechercheBDD
         '
@@ -5014,6 +5111,7 @@ Partial Class Collector
         Me.Bouton_RechercheBDD.TabIndex = 2
         Me.Bouton_RechercheBDD.Text = "Rechercher"
         Me.Bouton_RechercheBDD.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_RechercheBDD, "Rechercher le texte saisi dans la liste des fichiers partagés." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_Actualiser2
         '
@@ -5023,6 +5121,7 @@ Partial Class Collector
         Me.Bouton_Actualiser2.TabIndex = 3
         Me.Bouton_Actualiser2.Text = "Actualiser"
         Me.Bouton_Actualiser2.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_Actualiser2, "Actualiser la liste des fichiers partagés." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_ImportBdd
         '
@@ -5032,6 +5131,7 @@ Partial Class Collector
         Me.Bouton_ImportBdd.TabIndex = 4
         Me.Bouton_ImportBdd.Text = "Importer"
         Me.Bouton_ImportBdd.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_ImportBdd, "Télécharger et importer le fichier sélectionné." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ProgressBar_Partage
         '
@@ -5057,9 +5157,6 @@ Partial Class Collector
         Me.DataGridView_BddImages.AllowUserToAddRows = False
         Me.DataGridView_BddImages.AllowUserToDeleteRows = False
         Me.DataGridView_BddImages.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.DataGridView_BddImages.ReadOnly = True
-        Me.DataGridView_BddImages.RowHeadersVisible = False
-        Me.DataGridView_BddImages.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         '
         'DataGridViewTextBoxColumn16
         '
@@ -5183,6 +5280,7 @@ Partial Class Collector
         Me.PictureBox_Avatar.TabIndex = 0
         Me.PictureBox_Avatar.Cursor = System.Windows.Forms.Cursors.Hand
         Me.PictureBox_Avatar.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+        Me.ToolTip_Aide.SetToolTip(Me.PictureBox_Avatar, "Avatar du compte : clic pour le changer." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label_Compte
         '
@@ -5192,6 +5290,7 @@ Partial Class Collector
         Me.Label_Compte.TabIndex = 1
         Me.Label_Compte.Text = "Compte MC Timbres"
         Me.Label_Compte.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.ToolTip_Aide.SetToolTip(Me.Label_Compte, "Pseudo du compte." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Label30
         '
@@ -5214,6 +5313,7 @@ Partial Class Collector
         Me.ComboBox_Filtrer_Exporter_MC.Name = "ComboBox_Filtrer_Exporter_MC"
         Me.ComboBox_Filtrer_Exporter_MC.Size = New System.Drawing.Size(300, 21)
         Me.ComboBox_Filtrer_Exporter_MC.TabIndex = 4
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Filtrer_Exporter_MC, "Pays ou thématique à exporter vers l'application." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_EXP_ANDROID
         '
@@ -5223,6 +5323,7 @@ Partial Class Collector
         Me.Bouton_EXP_ANDROID.TabIndex = 5
         Me.Bouton_EXP_ANDROID.Text = "Exporter vers l'application"
         Me.Bouton_EXP_ANDROID.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_EXP_ANDROID, "Exporter la collection vers l'application MC Timbres." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ComboBox_Filtrer_Import_Bourse
         '
@@ -5230,6 +5331,7 @@ Partial Class Collector
         Me.ComboBox_Filtrer_Import_Bourse.Name = "ComboBox_Filtrer_Import_Bourse"
         Me.ComboBox_Filtrer_Import_Bourse.Size = New System.Drawing.Size(300, 21)
         Me.ComboBox_Filtrer_Import_Bourse.TabIndex = 6
+        Me.ToolTip_Aide.SetToolTip(Me.ComboBox_Filtrer_Import_Bourse, "Catalogue à importer depuis l'application." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ListBox_Catalogues
         '
@@ -5247,6 +5349,7 @@ Partial Class Collector
         Me.Bouton_IMP_ANDROID.TabIndex = 8
         Me.Bouton_IMP_ANDROID.Text = "Importer depuis l'application"
         Me.Bouton_IMP_ANDROID.UseVisualStyleBackColor = True
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_IMP_ANDROID, "Importer la collection depuis l'application MC Timbres." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'ProgressBar_Android
         '
@@ -6480,7 +6583,6 @@ Partial Class Collector
         Me.Controls.Add(Me.Onglets)
         Me.MinimumSize = New System.Drawing.Size(1024, 768)
         Me.Name = "Collector"
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "PHILA-Collector"
         Me.Bouton_ContextMenuStrip.ResumeLayout(False)
         Me.ComboBox_ContextMenuStrip.ResumeLayout(False)
