@@ -374,7 +374,7 @@ NEXT_TEXTE:
         AlbumsModif = True
     End Sub
 
-    Private Sub Bouton_JalmeVio_Click(sender As Object, e As EventArgs) Handles Bouton_JalmeVio.Click
+    Private Sub Bouton_JalmeVio_Click(sender As Object, e As EventArgs) Handles Bouton_LOGI_Collector.Click
         Bouton_Effacer.Enabled = False
         Bouton_Enregistrer.Enabled = False
         ' Notes are saved before leaving the application for the browser.

@@ -40,7 +40,6 @@ Partial Class Collector
     Friend WithEvents Label37 As System.Windows.Forms.Label
     Friend WithEvents Label36 As System.Windows.Forms.Label
     Friend WithEvents TextBox_Tirage As System.Windows.Forms.TextBox
-    Friend WithEvents Bouton_JalmeVio As System.Windows.Forms.Button
 
     'Requis par le Concepteur Windows Form
     'Il peut être modifié à l'aide du Concepteur Windows Form.
@@ -459,7 +458,6 @@ Partial Class Collector
         Me.Bouton_Effacer = New System.Windows.Forms.Button()
         Me.Bouton_LOGI_Collector = New System.Windows.Forms.Button()
         Me.Bouton_MC_Timbres = New System.Windows.Forms.Button()
-        Me.Bouton_JalmeVio = New System.Windows.Forms.Button()
         Me.GroupBox5 = New System.Windows.Forms.GroupBox()
         Me.PictureBox28 = New System.Windows.Forms.PictureBox()
         Me.GroupBox10 = New System.Windows.Forms.GroupBox()
@@ -1042,7 +1040,6 @@ Partial Class Collector
         Me.TabPageAide.Controls.Add(Me.Bouton_Effacer)
         Me.TabPageAide.Controls.Add(Me.Bouton_LOGI_Collector)
         Me.TabPageAide.Controls.Add(Me.Bouton_MC_Timbres)
-        Me.TabPageAide.Controls.Add(Me.Bouton_JalmeVio)
         Me.TabPageAide.Controls.Add(Me.GroupBox5)
         Me.TabPageAide.Controls.Add(Me.GroupBox10)
         Me.TabPageAide.Controls.Add(Me.Label_Aides_Internet)
@@ -4724,7 +4721,7 @@ Partial Class Collector
         Me.Bouton_LOGI_Collector.TabIndex = 4
         Me.Bouton_LOGI_Collector.Text = "PHILA-Collector"
         Me.Bouton_LOGI_Collector.UseVisualStyleBackColor = True
-        Me.ToolTip_Aide.SetToolTip(Me.Bouton_LOGI_Collector, "PHILA-Collector." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
+        Me.ToolTip_Aide.SetToolTip(Me.Bouton_LOGI_Collector, "Ouvrir le site Internet de PHILA-Collector." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
         'Bouton_MC_Timbres
         '
@@ -4736,14 +4733,6 @@ Partial Class Collector
         Me.Bouton_MC_Timbres.UseVisualStyleBackColor = True
         Me.ToolTip_Aide.SetToolTip(Me.Bouton_MC_Timbres, "Ouvrir le site de l'application MC Timbres." & vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.")
         '
-        'Bouton_JalmeVio
-        '
-        Me.Bouton_JalmeVio.Location = New System.Drawing.Point(750, 6)
-        Me.Bouton_JalmeVio.Name = "Bouton_JalmeVio"
-        Me.Bouton_JalmeVio.Size = New System.Drawing.Size(120, 28)
-        Me.Bouton_JalmeVio.TabIndex = 6
-        Me.Bouton_JalmeVio.Text = "Site Internet"
-        Me.Bouton_JalmeVio.UseVisualStyleBackColor = True
         '
         'GroupBox5
         '
