@@ -38,7 +38,7 @@ Partial Public Class Collector
         If Reponse = vbNo Then GoTo Timbres_Import_Annulé
         Me.Cursor = Cursors.WaitCursor
 
-        Dim URL$ = "https://www.mobilecollections.fr/public/phila/"
+        Dim URL$ = CStr(My.Computer.Registry.GetValue(sRegPHILA, "AdresseMCTimbres", "https://www.mobilecollections.fr/public/phila/"))
         Dim NomFichierZipOrigine$ = Dossier_Appli + "\Archives\import-mc-timbres.xml"
         Dim NomFichierZip$ = Dossier_Appli + "\Archives\import-mc-timbres.zip"
         Dim NomFichierXMLDestination$ = Dossier_Appli + "\Archives\export_mc_timbres_" + MailAndroid + ".xml"
