@@ -269,17 +269,17 @@ Partial Public Class Collector
                 If Liste_Pays.Items.IndexOf(ListBox_PaysAlbum.SelectedItem) <> -1 Then Timbres_Titres.CommandText = "SELECT Numero, Clef, Utilisateur2, Numero2, Numero3 FROM Timbres WHERE (Pays = " & GetStringSQL(ListBox_PaysAlbum.SelectedItem) & ")" _
                     & " AND (Annee > 1800)" _
                     & " AND (Lot IS NULL)" _
-                    & " AND (Numero2 <> NULL) AND (Numero3 <> NULL)" _
+                    & " AND (Numero2 IS NOT NULL) AND (Numero3 IS NOT NULL)" _
                     & " AND (Page=" & GetStringSQL(Trim(ListBox_PagesAlbum.SelectedItem)) & ")" _
                     & " ORDER BY Numero"
                 If Liste_Lots_Thèmes.Items.IndexOf(ListBox_PaysAlbum.SelectedItem) <> -1 Then Timbres_Titres.CommandText = "SELECT Numero, Clef, Utilisateur2, Numero2, Numero3 FROM Timbres WHERE (Lot = " & GetStringSQL(ListBox_PaysAlbum.SelectedItem) & ")" _
                 & " AND (Annee > 1800)" _
-                & " AND (Numero2 <> NULL) AND (Numero3 <> NULL)" _
+                & " AND (Numero2 IS NOT NULL) AND (Numero3 IS NOT NULL)" _
                 & " AND (Page=" & GetStringSQL(Trim(ListBox_PagesAlbum.SelectedItem)) & ")" _
                 & " ORDER BY Numero"
                 If ListBox_PaysAlbum.SelectedItem = "MANCOLISTE" Or ListBox_PaysAlbum.SelectedItem = "DISPOLISTE" Then Timbres_Titres.CommandText = "SELECT Numero, Clef, Utilisateur2, Numero2, Numero3 FROM Timbres WHERE (Lot = " & GetStringSQL(ListBox_PaysAlbum.SelectedItem) & ")" _
                 & " AND (Annee > 1800)" _
-                & " AND (Numero2 <> NULL) AND (Numero3 <> NULL)" _
+                & " AND (Numero2 IS NOT NULL) AND (Numero3 IS NOT NULL)" _
                 & " AND (Page=" & GetStringSQL(Trim(ListBox_PagesAlbum.SelectedItem)) & ")" _
                 & " ORDER BY Numero"
 

@@ -242,4 +242,57 @@ Partial Public Class MiseEnPage
         Label_ErreurTexte.Text = "Centrer sur plusieurs lignes dans le cadre."
     End Sub
 
+    ' Centrage vertical des timbres sélectionnés : comme PictureAlignCentre_Click, sur les lignes du cadre (HCadre).
+    Private Sub PictureAlignVertical_Click(sender As Object, e As EventArgs) Handles PictureAlignVertical.Click
+        Dim Nb As Integer = Liste_Timbres_Page.SelectedItems.Count
+        If Nb = 0 Then Exit Sub
+        Dim Reponse(Nb), Indice_New(Nb) As Integer
+        Dim EspaceLig As Double = (Collector.HCadre + 24) / (Nb + 1)
+        Dim DebCadre As Double = (297 - Collector.HCadre - 24) / 2
+        For J = 1 To Nb
+            Reponse(J) = Liste_Timbres_Page.SelectedIndices(J - 1)
+        Next
+        For J = 1 To Nb
+            Liste_Timbres_Page.ClearSelected()
+            Liste_Timbres_Page.SelectedIndex = Reponse(J)
+            Indice_New(J) = DebCadre + EspaceLig * J - Val(Mid(TextBox_LHTexte.Text, InStr(TextBox_LHTexte.Text, "x") + 1)) / 2
+        Next
+        ' Seul Y change : X est gardé.
+        For J = 1 To Nb
+            Liste_Timbres_Page.ClearSelected()
+            Liste_Timbres_Page.SelectedIndex = Reponse(J)
+            TextBox_XYTexte.Text = Val(TextBox_XYTexte.Text) & "x" & Indice_New(J)
+            Bouton_ModTexte_Click(Nothing, Nothing)
+        Next
+        Label_ErreurTexte.Text = ""
+        Collector.TexteAlbum_Temp = ""
+    End Sub
+
+    ' Une seule case d'alignement cochée à la fois (L, C ou R dans le code de style).
+    Private Sub cbAlignement_CheckedChanged(sender As Object, e As EventArgs) Handles cbGauche.CheckedChanged, cbCentre.CheckedChanged, cbDroite.CheckedChanged
+        If Not sender.Checked Then Exit Sub
+        For Each Case_Alignement In {cbGauche, cbCentre, cbDroite}
+            If Case_Alignement IsNot sender Then Case_Alignement.Checked = False
+        Next
+    End Sub
+
+    ' Le texte saisi se montre dans le style et la taille choisis.
+    Private Sub Style_Texte_Changed(sender As Object, e As EventArgs) Handles cbGras.CheckedChanged, cbItalique.CheckedChanged, cbSouligné.CheckedChanged, ComboBox_Taille.SelectedIndexChanged
+        Dim Style As FontStyle = FontStyle.Regular
+        If cbGras.Checked Then Style = Style Or FontStyle.Bold
+        If cbItalique.Checked Then Style = Style Or FontStyle.Italic
+        If cbSouligné.Checked Then Style = Style Or FontStyle.Underline
+        TextBox_Texte.Font = New Font(TextBox_Texte.Font.FontFamily, If(sender Is ComboBox_Taille, CSng(Val(ComboBox_Taille.Text)), TextBox_Texte.Font.Size), Style, If(sender Is ComboBox_Taille, GraphicsUnit.Pixel, TextBox_Texte.Font.Unit))
+    End Sub
+
+    Private Sub TextBox_Texte_Enter(sender As Object, e As EventArgs) Handles TextBox_Texte.Enter, TextBox_Texte.MouseEnter
+        Collector.TexteAlbum_Temp = Label_ErreurTexte.Text
+        Label_ErreurTexte.Text = "Saisir le texte du TEXTE-XX, puis Modifier ou Créer."
+    End Sub
+
+    ' En revenant sur la fenêtre, le message d'état mis de côté reparaît.
+    Private Sub MiseEnPage_Activated(sender As Object, e As EventArgs) Handles Me.Activated
+        Label_ErreurTexte.Text = Collector.TexteAlbum_Temp
+    End Sub
+
 End Class

@@ -92,14 +92,23 @@ Public Module Programme
     ''' <summary>
     ''' Installation neuve : la base vide à la place de Timbres.mdb, le fichier d'initialisation
     ''' d'origine, sans archives ni notes ; puis le formulaire principal du programme, chargé.
+    ''' Sql, s'il est donné, est exécuté sur la base neuve avant le démarrage (des timbres déjà saisis).
     ''' </summary>
-    Public Function Démarrer_Programme() As Global.Collector.Collector
+    Public Function Démarrer_Programme(Optional Sql As String = Nothing) As Global.Collector.Collector
         SurUI(Sub()
                   For Each f In Application.OpenForms.Cast(Of Form).ToList
                       If f IsNot Pilote Then f.Dispose()
                   Next
               End Sub)
         File.Copy(Path.Combine(Dossier, "Archives", "Vide.mdb"), Path.Combine(Dossier, "Timbres.mdb"), True)
+        If Sql IsNot Nothing Then
+            Using Base As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Dossier, "Timbres.mdb"))
+                Base.Open()
+                Using Commande As New Mono.Data.Sqlite.SqliteCommand(Sql, Base)
+                    Commande.ExecuteNonQuery()
+                End Using
+            End Using
+        End If
         File.Copy(Path.Combine(Dossier, "Archives", "Origine.ini"), Path.Combine(Dossier, "Archives", "Timbres.ini"), True)
         For Each Archive In Directory.GetFiles(Path.Combine(Dossier, "Archives"), "*.mdb")
             If Path.GetFileName(Archive) <> "Vide.mdb" Then File.Delete(Archive)
