@@ -248,8 +248,8 @@ Partial Public Class Collector
                 Else
                     sHtmlTimbre += "text-decoration:normal;"
                 End If
-                ' Encoding comes before inserting <br>, so the line breaks are not escaped.
-                sHtmlTimbre += """>" + WebUtility.HtmlEncode(sObservation).Replace(vbLf, "<br>")
+                ' Encoding comes before inserting <br> and restoring the &nbsp spaces, so neither is escaped.
+                sHtmlTimbre += """>" + WebUtility.HtmlEncode(sObservation).Replace("&amp;nbsp", "&nbsp").Replace(vbLf, "<br>")
                 sHtmlTimbre += "</font>"
                 sHtmlTimbre += "</div>"
             End If

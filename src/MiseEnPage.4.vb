@@ -11,7 +11,7 @@ Partial Public Class MiseEnPage
     Sub Bouton_ModTexte_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles Bouton_ModTexte.Click
 
-        Dim X As Integer
+        Dim X As Integer = 1
         Dim Numero, Numero_Base, Grp As String
         Dim X_, Lot As Object
         Dim ReqBddTimbres As OleDbCommand

@@ -5,7 +5,7 @@ Partial Public Class MiseEnPage
     Private Sub Bouton_SupTexte_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Bouton_SupTexte.Click
 
         Dim sClef, sPays, sAlbum As Object
-        Dim vCpt, n As Integer
+        Dim vCpt As Integer, n As Integer = 1
         Dim cmdDel As OleDb.OleDbCommand
         Dim cmdSelect As OleDb.OleDbCommand
         Dim drTimbres As OleDb.OleDbDataReader
@@ -63,7 +63,7 @@ Partial Public Class MiseEnPage
 
         Liste_Textes.Items.Clear()
 
-        ' n starts at 0, the default for a VB Integer local. Rows of Textes past the new count
+        ' n starts at 1, like the other fills of Textes. Rows of Textes past the new count
         ' keep their old contents.
         While drTimbres.Read
             Liste_Textes.Items.Add(drTimbres.GetString(1))

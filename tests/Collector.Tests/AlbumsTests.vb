@@ -1,0 +1,136 @@
+Imports Mono.Data.Sqlite
+
+Public Class AlbumsTests
+
+    ' Deux timbres de France 1950 : le n° 1 placé en page 01 de l'album, le n° 2 pas encore placé.
+    Private Const Timbres As String = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Pays, Page, Numero2, Numero3, Utilisateur2, Utilisateur3) VALUES " &
+        "('1', 1950, '15c rouge', 'Marianne', 1.5, 0.5, 1, 0, 'France', '01', '50x60', '30x40', 'Mon album', 'XXXXQ0X'), " &
+        "('2', 1950, '20c bleu', 'Cérès', 2, 1, 1, 1, 'France', 'A définir', NULL, NULL, NULL, 'XXXXQ0X')"
+
+    Private Shared Function Lire(Sql As String) As Object
+        Using Base As New SqliteConnection("Data Source=" & Path.Combine(Dossier, "Timbres.mdb"))
+            Base.Open()
+            Using Commande As New SqliteCommand(Sql, Base)
+                Return Commande.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Shared Function Fichier(Nom As String) As String
+        Return File.ReadAllText(Path.Combine(Dossier, Nom))
+    End Function
+
+    ' L'onglet Albums, la France et sa première page, comme un utilisateur les choisit.
+    Private Shared Function Ouvrir_Page() As Global.Collector.Collector
+        Dim Fiche = Démarrer_Programme(Timbres)
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 4
+                  Fiche.ListBox_PaysAlbum.SelectedItem = "France"
+                  Fiche.ListBox_PagesAlbum.SelectedIndex = 0
+              End Sub)
+        Return Fiche
+    End Function
+
+    <Fact>
+    Public Sub A1_La_page_d_album_s_écrit_dans_Album_html_et_les_options_la_redessinent()
+        Dim Fiche = Ouvrir_Page()
+        SurUI(Sub()
+                  Assert.Equal("Mon album - Page 01 - 1 timbre", Fiche.Label_Page.Text)
+                  Assert.Contains("<div id=""1"" style=""position:absolute; left:", Fichier("Album.html"))
+                  Assert.DoesNotContain("MARIANNE", Fichier("Album.html").ToUpper)
+                  Fiche.cbNumerotation.Checked = True
+                  Assert.Contains("color=black>1</font>", Fichier("Album.html"))
+                  Fiche.cbTitre.Checked = True
+                  Assert.Contains("<b> FRANCE </b>", Fichier("Album.html"))
+                  Fiche.cbPhotos.Checked = True
+                  Assert.Contains("Photos/MANQUANT.JPG", Fichier("Album.html"))
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A2_L_année_en_photos_et_en_bandes()
+        Dim Fiche = Ouvrir_Page()
+        SurUI(Sub()
+                  Fiche.TabControl_Albums.SelectedIndex = 1
+                  Fiche.ListBox_AnnéesAlbum.SelectedItem = 1950.0
+                  Assert.Contains("<b>FRANCE - 1950 - 2 timbres - </b>", Fichier("Annee.html"))
+                  Assert.Contains("n° 2 - 20c bleu<br>Cérès", Fichier("Annee.html"))
+                  Fiche.TabControl_Albums.SelectedIndex = 2
+                  Fiche.ListBox_AnnéesAlbum.SelectedIndex = -1
+                  Fiche.ListBox_AnnéesAlbum.SelectedItem = 1950.0
+                  Assert.Contains("<b>FRANCE - 1950 - 2 timbres - </b>", Fichier("Timbre.html"))
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A3_Un_timbre_placé_sur_une_page_paraît_dans_la_mise_en_page()
+        Dim Fiche = Ouvrir_Page()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 1
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Fiche.Liste_Années.SelectedIndex = 0
+                  Fiche.Liste_Timbres.SelectedItem = "2"
+                  Fiche.TabControl_Fiche.SelectedIndex = 2
+                  Fiche.ComboBox_Page.Text = "01"
+                  Fiche.TextBox_Numero2.Text = "100x60"
+                  Fiche.ComboBox_Numero3.Text = "30x40"
+                  Fiche.ComboBox_Album.Text = "Mon album"
+                  Fiche.Bouton_Appliquer.PerformClick()
+              End Sub)
+        Assert.Equal("01|100x60|30x40|Mon album", Lire("SELECT Page || '|' || Numero2 || '|' || Numero3 || '|' || Utilisateur2 FROM Timbres WHERE Numero = '2'"))
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 4
+                  Fiche.ListBox_PagesAlbum.SelectedIndex = -1
+                  Fiche.ListBox_PagesAlbum.SelectedIndex = 0
+                  Assert.Equal({"1", "2"}, Global.Collector.My.MyProject.Forms.MiseEnPage.Liste_Timbres_Page.Items.Cast(Of String))
+                  Assert.Equal("Mon album - Page 01 - 2 timbres", Fiche.Label_Page.Text)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A4_Les_textes_de_la_page_se_créent_se_modifient_se_déplacent_et_se_suppriment()
+        Dim Fiche = Ouvrir_Page()
+        Dim MEP = SurUI(Function() Global.Collector.My.MyProject.Forms.MiseEnPage)
+        SurUI(Sub()
+                  Fiche.cbTextes.Checked = True
+                  Fiche.Bouton_Texte.PerformClick()
+                  Assert.True(MEP.Visible)
+                  Assert.Equal("50x60", MEP.TextBox_XYTexte.Text)
+                  MEP.Bouton_AjoutTexte.PerformClick()
+                  MEP.TextBox_Texte.Text = "Second"
+                  MEP.Bouton_AjoutTexte.PerformClick()
+                  Assert.Equal({"TEXTE-01", "TEXTE-02"}, MEP.Liste_Textes.Items.Cast(Of String))
+                  Assert.Contains(">Mon&nbspnouveau&nbsptexte&nbspest&nbspici</font>", Fichier("Album.html"))
+              End Sub)
+        Assert.Equal("1000|01|10x65|10px-#000000-L", Lire("SELECT CAST(Annee AS INTEGER) || '|' || Page || '|' || Numero2 || '|' || ValeurCouleur FROM Timbres WHERE Numero = 'TEXTE-01'"))
+        ' Deux modifications de suite du premier texte : gras, centré, puis un autre texte.
+        SurUI(Sub()
+                  MEP.Liste_Textes.SelectedItem = "TEXTE-01"
+                  MEP.TextBox_Texte.Text = "Titre"
+                  MEP.cbGras.Checked = True
+                  MEP.cbCentre.Checked = True
+                  Assert.False(MEP.cbGauche.Checked)
+                  Assert.True(MEP.TextBox_Texte.Font.Bold)
+                  MEP.Bouton_ModTexte.PerformClick()
+                  MEP.Liste_Textes.SelectedItem = "TEXTE-01"
+                  MEP.TextBox_Texte.Text = "Titre de la page"
+                  MEP.Bouton_ModTexte.PerformClick()
+              End Sub)
+        Assert.Equal("Titre de la page|10px-G#000000-C", Lire("SELECT Observation || '|' || ValeurCouleur FROM Timbres WHERE Numero = 'TEXTE-01'"))
+        Assert.Equal("Second", Lire("SELECT Observation FROM Timbres WHERE Numero = 'TEXTE-02'"))
+        ' Déplacer d'un pas vers le bas, aligner à gauche sur l'autre texte, puis supprimer.
+        SurUI(Sub()
+                  MEP.Liste_Textes.SelectedItem = "TEXTE-02"
+                  MEP.PictureBas.GetType.GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MEP.PictureBas, {EventArgs.Empty})
+              End Sub)
+        Assert.Equal("10x75", Lire("SELECT Numero2 FROM Timbres WHERE Numero = 'TEXTE-02'"))
+        SurUI(Sub()
+                  MEP.Liste_Textes.SelectedItem = "TEXTE-01"
+                  MEP.Bouton_SupTexte.PerformClick()
+                  Assert.Equal({"TEXTE-02"}, MEP.Liste_Textes.Items.Cast(Of String))
+                  MEP.Bouton_SupTexte.PerformClick()
+              End Sub)
+        Assert.Equal(0L, Lire("SELECT COUNT(*) FROM Timbres WHERE Numero LIKE 'TEXTE%'"))
+    End Sub
+
+End Class
