@@ -20,9 +20,14 @@ Public Class AlbumsTests
         Return File.ReadAllText(Path.Combine(Dossier, Nom))
     End Function
 
+    ' Clic sur une image (PictureBox n'a pas de PerformClick).
+    Private Shared Sub Cliquer(Image As PictureBox)
+        Image.GetType.GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Image, {EventArgs.Empty})
+    End Sub
+
     ' L'onglet Albums, la France et sa première page, comme un utilisateur les choisit.
-    Private Shared Function Ouvrir_Page() As Global.Collector.Collector
-        Dim Fiche = Démarrer_Programme(Timbres)
+    Private Shared Function Ouvrir_Page(Optional Autres As String = "") As Global.Collector.Collector
+        Dim Fiche = Démarrer_Programme(Timbres & Autres)
         SurUI(Sub()
                   Fiche.Onglets.SelectedIndex = 4
                   Fiche.ListBox_PaysAlbum.SelectedItem = "France"
@@ -121,7 +126,7 @@ Public Class AlbumsTests
         ' Déplacer d'un pas vers le bas, aligner à gauche sur l'autre texte, puis supprimer.
         SurUI(Sub()
                   MEP.Liste_Textes.SelectedItem = "TEXTE-02"
-                  MEP.PictureBas.GetType.GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MEP.PictureBas, {EventArgs.Empty})
+                  Cliquer(MEP.PictureBas)
               End Sub)
         Assert.Equal("10x75", Lire("SELECT Numero2 FROM Timbres WHERE Numero = 'TEXTE-02'"))
         SurUI(Sub()
@@ -131,6 +136,29 @@ Public Class AlbumsTests
                   MEP.Bouton_SupTexte.PerformClick()
               End Sub)
         Assert.Equal(0L, Lire("SELECT COUNT(*) FROM Timbres WHERE Numero LIKE 'TEXTE%'"))
+    End Sub
+
+    <Fact>
+    Public Sub A4_Copie_vers_la_page_suivante_centrage_vertical_et_préface()
+        Dim Fiche = Ouvrir_Page(", ('3', 1951, '1f vert', 'Coq', 3, 1, 0, 0, 'France', '02', '20x200', '30x40', 'Mon album', 'XXXXQ0X')")
+        Dim MEP = SurUI(Function() Global.Collector.My.MyProject.Forms.MiseEnPage)
+        SurUI(Sub()
+                  Fiche.Bouton_Texte.PerformClick()
+                  MEP.Bouton_AjoutTexte.PerformClick()
+                  MEP.Liste_Textes.SelectedItem = "TEXTE-01"
+                  MEP.Bouton_CopieTexte.PerformClick()
+              End Sub)
+        Assert.Equal("Mon nouveau texte est ici", Lire("SELECT Observation FROM Timbres WHERE Numero = 'TEXTE-01' AND Page = '02'"))
+        ' Un timbre centré verticalement dans le cadre de 260 : (297 - 260 - 24) / 2 + 284 / 2 - 40 / 2.
+        SurUI(Sub()
+                  Fiche.ListBox_PagesAlbum.SelectedIndex = 0
+                  MEP.Liste_Timbres_Page.SelectedItem = "1"
+                  Cliquer(MEP.PictureAlignVertical)
+              End Sub)
+        Assert.Equal("50x128", Lire("SELECT Numero2 FROM Timbres WHERE Numero = '1'"))
+        SurUI(Sub() Fiche.Bouton_Préface.PerformClick())
+        Assert.Equal("Rédiger la page de garde de l'Album virtuel.|12px-GS#000000-L", Lire("SELECT Observation || '|' || ValeurCouleur FROM Timbres WHERE Page = '-PRÉFACE-'"))
+        SurUI(Sub() Assert.Equal("-PRÉFACE-", Fiche.ListBox_PagesAlbum.SelectedItem))
     End Sub
 
 End Class
