@@ -161,4 +161,41 @@ Public Class AlbumsTests
         SurUI(Sub() Assert.Equal("-PRÉFACE-", Fiche.ListBox_PagesAlbum.SelectedItem))
     End Sub
 
+    <Fact>
+    Public Sub A5_Le_diaporama_feuillette_les_pages_en_plein_écran()
+        Dim Fiche = Ouvrir_Page(", ('3', 1951, '1f vert', 'Coq', 3, 1, 0, 0, 'France', '02', '20x200', '30x40', 'Mon album', 'XXXXQ0X')")
+        SurUI(Sub()
+                  File.Delete(Path.Combine(Dossier, "Album.html"))
+                  Fiche.Bouton_Feuilleter.PerformClick()
+                  Assert.True(Fiche.Bouton_Pleinecran.Visible)
+              End Sub)
+        Threading.Thread.Sleep(3000)
+        SurUI(Sub()
+                  Assert.True(File.Exists(Path.Combine(Dossier, "Album.html")))
+                  Fiche.Bouton_Pleinecran.PerformClick()
+                  Assert.Equal(" PHILA-Collector - Diaporama de l'Album virtuel France", Fiche.Text)
+                  Fiche.Bouton_Pleinecran.PerformClick()
+                  Assert.Equal("Feuilleter", Fiche.Bouton_Feuilleter.Text)
+                  Assert.False(Fiche.Timer_3s.Enabled)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A6_Aperçu_police_des_textes_et_taille_du_cadre()
+        Dim Fiche = Ouvrir_Page()
+        SurUI(Sub()
+                  Fiche.cbTitre.Checked = True
+                  Fiche.ComboBox_Polices.SelectedItem = "Georgia"
+                  Fiche.ListBox_PagesAlbum.SelectedIndex = 0
+                  Assert.Contains("<font face=""Georgia""", Fichier("Album.html"))
+                  Fiche.ComboBox_Cadre.SelectedItem = "200x280"
+                  Assert.Contains("Width=760px; height=2px;", Fichier("Album.html"))
+                  ' L'aperçu avant impression du WebBrowser n'existe pas sous Mono : seuls les réglages de page écrits avant se vérifient.
+                  Assert.Throws(Of NotImplementedException)(Sub() Fiche.Bouton_ImpPage.PerformClick())
+              End Sub)
+        Assert.Equal("200", Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\PHILA-Collector", "LCadre", Nothing).ToString)
+        Assert.Equal("Georgia", Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\PHILA-Collector", "PoliceAlbums", Nothing))
+        Assert.Equal("0.000000", Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Internet Explorer\PageSetup", "margin_left", Nothing))
+    End Sub
+
 End Class
