@@ -244,7 +244,8 @@ NEXT_TEXTE:
             ' Column 1 of Clef_Timbre holds the saved position and column 0 holds the record key,
             ' with rows offset by one from the list.
             Dim_PochetteSauve = Clef_Timbre(i + 1, 1)
-            If Dim_PochetteSauve <> Dim_POCHETTE And Dim_POCHETTE <> "1x1" Then
+            ' As for the texts, "0x0" only comes from GetDetail giving up, so it is never saved.
+            If Dim_PochetteSauve <> Dim_POCHETTE And Dim_POCHETTE <> "1x1" And Dim_POCHETTE <> "0x0" Then
                 Clef_Timbre(i + 1, 1) = Dim_POCHETTE
                 If i = Indice_Sélec Then MiseEnPage.TextBox_XYTexte.Text = Dim_POCHETTE
                 '***********MISE A JOUR DANS LA BASE DE DONNEES********
