@@ -380,8 +380,8 @@ Private Sub DataGrid_Activités_SelectionChanged(sender As Object, e As System.E
         rw -= 1
         ' Row 0 would otherwise become -1.
         If rw = -1 Then rw = 0
-        DataGrid_Activités.CurrentCell = DataGrid_Activités.Rows(rw).Cells(cl)
         ModeEditionGrid = False
+        DataGrid_Activités.CurrentCell = DataGrid_Activités.Rows(rw).Cells(cl)
     End If
 
     Maj_Activité()

@@ -27,6 +27,19 @@ Public Class GestionTests
         Fiche.Bouton_AjoutActivité.PerformClick()
     End Sub
 
+    ''' <summary>Édite une cellule de la première ligne de la grille du budget par ses gestionnaires (début et fin d'édition).</summary>
+    Private Shared Sub Éditer(Fiche As Global.Collector.Collector, Colonne As Integer, Valeur As String)
+        Dim Grille = Fiche.DataGrid_Activités
+        Grille.CurrentCell = Grille.Item(Colonne, 0)
+        Appeler(Fiche, "DataGrid_Activités_CellBeginEdit", Grille, Nothing)
+        Grille.CurrentCell.Value = Valeur
+        Appeler(Fiche, "DataGrid_Activités_CellEndEdit", Grille, Nothing)
+    End Sub
+
+    Private Shared Sub Appeler(Objet As Object, Nom As String, ParamArray Arguments() As Object)
+        Objet.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Objet, Arguments)
+    End Sub
+
     <Fact>
     Public Sub Budget_ajouter_une_dépense_et_un_revenu_puis_les_totaux()
         Dim Fiche = Démarrer_Programme()
@@ -51,6 +64,40 @@ Public Class GestionTests
                   Assert.Equal("Bloc", Fiche.DataGrid_Activités.Item(3, 0).Value)
                   Assert.Contains("Total des revenus : 30,00 €", Fiche.TextBox_Aide_Activités.Text)
               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Budget_rechercher_modifier_éditer_dans_la_grille_et_supprimer()
+        Dim Fiche = Démarrer_Programme()
+        Dim Requête = "SELECT ValeurCouleur, Description, CoteNeuf, CoteOblitere, Observation FROM Timbres WHERE Annee = 1002 ORDER BY Clef"
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "10", "0", "bourse de Lyon", #3/2/2024#)
+                  Ajouter_Activité(Fiche, "Revenu", "Bloc", "30", "0", "vente", #3/5/2024#)
+                  Fiche.TextBox_SaisieRechActiv.Text = "lyon"
+                  Fiche.Bouton_RechActiv.PerformClick()
+                  Assert.Equal(1, Fiche.DataGrid_Activités.RowCount)
+                  Assert.Equal("Carnet", Fiche.DataGrid_Activités.Item(3, 0).Value)
+                  ' Modifier la ligne choisie depuis les champs de saisie.
+                  Fiche.ComboBox_Produits.Text = "Carnet Croix-Rouge"
+                  Fiche.TextBox_Prix.Text = "11,25"
+                  Fiche.Bouton_ModActivité.PerformClick()
+              End Sub)
+        Assert.Equal("Dépense|Carnet Croix-Rouge|11,25|0|bourse de Lyon", Lignes(Requête)(0))
+        SurUI(Sub()
+                  ' Édition du prix puis de l'observation dans la grille : la base et le bilan suivent.
+                  Éditer(Fiche, 5, "14.75")
+                  Assert.Contains("Total des dépenses : 14,75 €", Fiche.TextBox_Aide_Activités.Text)
+                  Éditer(Fiche, 4, "Lyon, stand 4")
+              End Sub)
+        Assert.Equal("Dépense|Carnet Croix-Rouge|14,75|0|Lyon, stand 4", Lignes(Requête)(0))
+        SurUI(Sub()
+                  ' Supprimer (menu contextuel de la grille) la ligne choisie.
+                  Fiche.DataGrid_Activités.CurrentCell = Fiche.DataGrid_Activités.Item(1, 0)
+                  Fiche.ConfirmerToolStripMenuItem2.PerformClick()
+                  Assert.Equal(1, Fiche.DataGrid_Activités.RowCount)
+              End Sub)
+        Assert.Equal({"Revenu|Bloc|30|0|vente"}, Lignes(Requête))
     End Sub
 
 End Class
