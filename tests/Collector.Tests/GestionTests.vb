@@ -100,4 +100,44 @@ Public Class GestionTests
         Assert.Equal({"Revenu|Bloc|30|0|vente"}, Lignes(Requête))
     End Sub
 
+    <Fact>
+    Public Sub Budget_imprimer_la_liste()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Fiche.Bouton_ImpBudget.PerformClick()
+              End Sub)
+        Dim Liste = File.ReadAllText(Path.Combine(Dossier, "Liste.html"))
+        Assert.Contains("Total des dépenses : 12,50 €", Liste)
+        Assert.Contains("Carnet", Liste)
+    End Sub
+
+    <Fact>
+    Public Sub Sauvegarder_vider_puis_restaurer_la_collection()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Appeler(Fiche, "Bouton_Sauvegarde_Click", Nothing, Nothing)
+              End Sub)
+        Assert.Single(Lignes("SELECT Clef FROM Timbres WHERE Annee = 1002", "Archives/Exporter0.mdb"))
+        SurUI(Sub() Appeler(Fiche, "Bouton_Vider_Click", Nothing, Nothing))
+        Assert.Empty(Lignes("SELECT Clef FROM Timbres"))
+        SurUI(Sub() Appeler(Fiche, "Bouton_Restaurer_Click", Nothing, Nothing))
+        Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002"))
+    End Sub
+
+    <Fact>
+    Public Sub Notes_enregistrées_effacées_et_page_d_aide()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.RichTextBox.Text = "Penser à la bourse de mars"
+                  Appeler(Fiche, "Bouton_Enregistrer_Click", Nothing, Nothing)
+                  Appeler(Fiche, "Bouton_Effacer_Click", Nothing, Nothing)
+                  Assert.Equal("", Fiche.RichTextBox.Text)
+              End Sub)
+        Assert.Contains("Penser à la bourse de mars", File.ReadAllText(Path.Combine(Dossier, "Aide", "Notes.rtf")))
+    End Sub
+
 End Class
