@@ -136,8 +136,11 @@ Public Class GestionTests
                   Appeler(Fiche, "Bouton_Enregistrer_Click", Nothing, Nothing)
                   Appeler(Fiche, "Bouton_Effacer_Click", Nothing, Nothing)
                   Assert.Equal("", Fiche.RichTextBox.Text)
+                  Appeler(Fiche, "Bouton_Notes_Perso_Click", Nothing, Nothing)
+                  Assert.Equal("Penser à la bourse de mars", Fiche.RichTextBox.Text.TrimEnd())
+                  Appeler(Fiche, "Bouton_Info_Timbres_Click", Nothing, Nothing)
+                  Assert.EndsWith("Aide\Infos.html", CStr(Champ(Fiche, "Fichier_InfoGénérales")))
               End Sub)
-        Assert.Contains("Penser à la bourse de mars", File.ReadAllText(Path.Combine(Dossier, "Aide", "Notes.rtf")))
     End Sub
 
 End Class
