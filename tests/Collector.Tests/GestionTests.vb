@@ -143,4 +143,20 @@ Public Class GestionTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Changer_de_collection_archive_l_une_et_charge_l_autre()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Fiche.CheckedList_Collections.SelectedIndex = 1
+                  Assert.Equal(" PHILA-Collector - Collection 2 / Utilisateur 1", Fiche.Text)
+              End Sub)
+        Assert.Single(Lignes("SELECT Clef FROM Timbres WHERE Annee = 1002", "Archives/Timbres0.mdb"))
+        Assert.Empty(Lignes("SELECT Clef FROM Timbres"))
+        SurUI(Sub() Fiche.CheckedList_Collections.SelectedIndex = 0)
+        Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002"))
+        Assert.True(File.Exists(Path.Combine(Dossier, "Archives", "Timbres1.mdb")))
+    End Sub
+
 End Class
