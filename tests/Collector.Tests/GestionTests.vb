@@ -1,0 +1,162 @@
+Imports Mono.Data.Sqlite
+
+Public Class GestionTests
+
+    ''' <summary>Lignes d'une requête sur Timbres.mdb (ou une autre base), champs séparés par "|".</summary>
+    Private Shared Function Lignes(Sql As String, Optional Base As String = "Timbres.mdb") As List(Of String)
+        Dim Résultat As New List(Of String)
+        Using Cnx As New SqliteConnection("Data Source=" & Path.Combine(Dossier, Base))
+            Cnx.Open()
+            Using Cmd As New SqliteCommand(Sql, Cnx), Lecteur = Cmd.ExecuteReader()
+                While Lecteur.Read()
+                    Résultat.Add(String.Join("|", Enumerable.Range(0, Lecteur.FieldCount).Select(Function(i) Convert.ToString(Lecteur.GetValue(i)))))
+                End While
+            End Using
+        End Using
+        Return Résultat
+    End Function
+
+    ''' <summary>Saisit une activité dans l'onglet Budget et clique Ajouter.</summary>
+    Private Shared Sub Ajouter_Activité(Fiche As Global.Collector.Collector, Activité As String, Produit As String, Prix As String, Cote As String, Obs As String, Jour As Date)
+        Fiche.ComboBox_Activités.Text = Activité
+        Fiche.ComboBox_Produits.Text = Produit
+        Fiche.TextBox_Prix.Text = Prix
+        Fiche.TextBox_CoteActivité.Text = Cote
+        Fiche.TextBox_ObsActivité.Text = Obs
+        Fiche.Calendrier.SetDate(Jour)
+        Fiche.Bouton_AjoutActivité.PerformClick()
+    End Sub
+
+    ''' <summary>Édite une cellule de la première ligne de la grille du budget par ses gestionnaires (début et fin d'édition).</summary>
+    Private Shared Sub Éditer(Fiche As Global.Collector.Collector, Colonne As Integer, Valeur As String)
+        Dim Grille = Fiche.DataGrid_Activités
+        Grille.CurrentCell = Grille.Item(Colonne, 0)
+        Appeler(Fiche, "DataGrid_Activités_CellBeginEdit", Grille, Nothing)
+        Grille.CurrentCell.Value = Valeur
+        Appeler(Fiche, "DataGrid_Activités_CellEndEdit", Grille, Nothing)
+    End Sub
+
+    Private Shared Sub Appeler(Objet As Object, Nom As String, ParamArray Arguments() As Object)
+        Objet.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Objet, Arguments)
+    End Sub
+
+    <Fact>
+    Public Sub Budget_ajouter_une_dépense_et_un_revenu_puis_les_totaux()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Ajouter_Activité(Fiche, "Revenu", "Bloc", "30", "25,5", "vente", #3/5/2024#)
+              End Sub)
+        Assert.Equal({"ACTIVITE|1002|Dépense|Carnet|12,5|20|achat|France", "ACTIVITE|1002|Revenu|Bloc|30|25,5|vente|France"},
+                     Lignes("SELECT Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, Observation, Pays FROM Timbres WHERE Annee = 1002 ORDER BY Clef"))
+        SurUI(Sub()
+                  Fiche.Bouton_ToutVoir.PerformClick()
+                  Assert.Equal(2, Fiche.DataGrid_Activités.RowCount)
+                  Assert.Equal("02/03/2024", Fiche.DataGrid_Activités.Item(1, 0).Value)
+                  Assert.Contains("Bilan financier des activités philatéliques : 17,50 €", Fiche.TextBox_Aide_Activités.Text)
+                  Assert.Contains("Total des dépenses : 12,50 €", Fiche.TextBox_Aide_Activités.Text)
+                  Assert.Contains("Cote totale représentée par mes ventes : 25,50 €", Fiche.TextBox_Aide_Activités.Text)
+                  Fiche.Bouton_Dépenses.PerformClick()
+                  Assert.Equal(1, Fiche.DataGrid_Activités.RowCount)
+                  Assert.Equal("Carnet", Fiche.DataGrid_Activités.Item(3, 0).Value)
+                  Fiche.Bouton_Revenus.PerformClick()
+                  Assert.Equal("Bloc", Fiche.DataGrid_Activités.Item(3, 0).Value)
+                  Assert.Contains("Total des revenus : 30,00 €", Fiche.TextBox_Aide_Activités.Text)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Budget_rechercher_modifier_éditer_dans_la_grille_et_supprimer()
+        Dim Fiche = Démarrer_Programme()
+        Dim Requête = "SELECT ValeurCouleur, Description, CoteNeuf, CoteOblitere, Observation FROM Timbres WHERE Annee = 1002 ORDER BY Clef"
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "10", "0", "bourse de Lyon", #3/2/2024#)
+                  Ajouter_Activité(Fiche, "Revenu", "Bloc", "30", "0", "vente", #3/5/2024#)
+                  Fiche.TextBox_SaisieRechActiv.Text = "lyon"
+                  Fiche.Bouton_RechActiv.PerformClick()
+                  Assert.Equal(1, Fiche.DataGrid_Activités.RowCount)
+                  Assert.Equal("Carnet", Fiche.DataGrid_Activités.Item(3, 0).Value)
+                  ' Modifier la ligne choisie depuis les champs de saisie.
+                  Fiche.ComboBox_Produits.Text = "Carnet Croix-Rouge"
+                  Fiche.TextBox_Prix.Text = "11,25"
+                  Fiche.Bouton_ModActivité.PerformClick()
+              End Sub)
+        Assert.Equal("Dépense|Carnet Croix-Rouge|11,25|0|bourse de Lyon", Lignes(Requête)(0))
+        SurUI(Sub()
+                  ' Édition du prix puis de l'observation dans la grille : la base et le bilan suivent.
+                  Éditer(Fiche, 5, "14.75")
+                  Assert.Contains("Total des dépenses : 14,75 €", Fiche.TextBox_Aide_Activités.Text)
+                  Éditer(Fiche, 4, "Lyon, stand 4")
+              End Sub)
+        Assert.Equal("Dépense|Carnet Croix-Rouge|14,75|0|Lyon, stand 4", Lignes(Requête)(0))
+        SurUI(Sub()
+                  ' Supprimer (menu contextuel de la grille) la ligne choisie.
+                  Fiche.DataGrid_Activités.CurrentCell = Fiche.DataGrid_Activités.Item(1, 0)
+                  Fiche.ConfirmerToolStripMenuItem2.PerformClick()
+                  Assert.Equal(1, Fiche.DataGrid_Activités.RowCount)
+              End Sub)
+        Assert.Equal({"Revenu|Bloc|30|0|vente"}, Lignes(Requête))
+    End Sub
+
+    <Fact>
+    Public Sub Budget_imprimer_la_liste()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Fiche.Bouton_ImpBudget.PerformClick()
+              End Sub)
+        Dim Liste = File.ReadAllText(Path.Combine(Dossier, "Liste.html"))
+        Assert.Contains("Total des dépenses : 12,50 €", Liste)
+        Assert.Contains("Carnet", Liste)
+    End Sub
+
+    <Fact>
+    Public Sub Sauvegarder_vider_puis_restaurer_la_collection()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Appeler(Fiche, "Bouton_Sauvegarde_Click", Nothing, Nothing)
+              End Sub)
+        Assert.Single(Lignes("SELECT Clef FROM Timbres WHERE Annee = 1002", "Archives/Exporter0.mdb"))
+        SurUI(Sub() Appeler(Fiche, "Bouton_Vider_Click", Nothing, Nothing))
+        Assert.Empty(Lignes("SELECT Clef FROM Timbres"))
+        SurUI(Sub() Appeler(Fiche, "Bouton_Restaurer_Click", Nothing, Nothing))
+        Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002"))
+    End Sub
+
+    <Fact>
+    Public Sub Notes_enregistrées_effacées_et_page_d_aide()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.RichTextBox.Text = "Penser à la bourse de mars"
+                  Appeler(Fiche, "Bouton_Enregistrer_Click", Nothing, Nothing)
+                  Appeler(Fiche, "Bouton_Effacer_Click", Nothing, Nothing)
+                  Assert.Equal("", Fiche.RichTextBox.Text)
+                  Appeler(Fiche, "Bouton_Notes_Perso_Click", Nothing, Nothing)
+                  Assert.Equal("Penser à la bourse de mars", Fiche.RichTextBox.Text.TrimEnd())
+                  Appeler(Fiche, "Bouton_Info_Timbres_Click", Nothing, Nothing)
+                  Assert.EndsWith("Aide\Infos.html", CStr(Champ(Fiche, "Fichier_InfoGénérales")))
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Changer_de_collection_archive_l_une_et_charge_l_autre()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Fiche.CheckedList_Collections.SelectedIndex = 1
+                  Assert.Equal(" PHILA-Collector - Collection 2 / Utilisateur 1", Fiche.Text)
+              End Sub)
+        Assert.Single(Lignes("SELECT Clef FROM Timbres WHERE Annee = 1002", "Archives/Timbres0.mdb"))
+        Assert.Empty(Lignes("SELECT Clef FROM Timbres"))
+        SurUI(Sub() Fiche.CheckedList_Collections.SelectedIndex = 0)
+        Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002"))
+        Assert.True(File.Exists(Path.Combine(Dossier, "Archives", "Timbres1.mdb")))
+    End Sub
+
+End Class
