@@ -1,0 +1,117 @@
+Imports Mono.Data.Sqlite
+
+''' <summary>
+''' Collection, mancoliste et dispoliste (M1-M8) : menus des timbres et des années, panneau Gérer.
+''' </summary>
+Public Class CollectionTests
+
+    ''' <summary>
+    ''' Installation neuve avec la France 1960 : n° 1 absent, n° 2 (1 neuf), n° 3 (1 neuf, 1 oblitéré),
+    ''' n° 2 en mancoliste (clé 4), n° 3 en dispoliste (clé 5), et 1961 : n° 1 (clé 6). Le pays et
+    ''' l'année 1960 sont choisis comme le ferait l'utilisateur.
+    ''' </summary>
+    Private Function Préparer() As Global.Collector.Collector
+        Démarrer_Programme()
+        Base("INSERT INTO Timbres (Numero, Annee, Pays, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Utilisateur3, Lot) VALUES " &
+             "('1', 1960, 'France', 2, 1, 0, 0, 0, NULL, NULL), ('2', 1960, 'France', 4, 2, 1, 0, 0, 'XXXXQ2X', NULL), " &
+             "('3', 1960, 'France', 10, 5, 2, 1, 0, 'XXXXQ5X', NULL), ('2', 1960, 'France', 4, 2, 1, 0, 0, 'XXXXQ2X', 'MANCOLISTE'), " &
+             "('3', 1960, 'France', 10, 5, 1, 1, 0, 'XXXXQ5X', 'DISPOLISTE'), ('1', 1961, 'France', 3, 1, 0, 0, 0, NULL, NULL)")
+        Return SurUI(Function()
+                         Global.Collector.My.MyProject.Forms.Collector.Dispose()
+                         Dim Fiche = Global.Collector.My.MyProject.Forms.Collector
+                         Fiche.Show()
+                         Fiche.Liste_Pays.SelectedIndex = 0
+                         Fiche.Liste_Années.SelectedIndex = 0
+                         Return Fiche
+                     End Function)
+    End Function
+
+    ''' <summary>Exécute Sql sur Timbres.mdb ; rend les lignes lues, colonnes séparées par « | ».</summary>
+    Private Function Base(Sql As String) As String
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(Dossier, "Timbres.mdb"))
+            c.Open()
+            Using Cmd = c.CreateCommand
+                Cmd.CommandText = Sql
+                Using r = Cmd.ExecuteReader
+                    Dim Lignes As New List(Of String)
+                    While r.Read
+                        Lignes.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(i) r.GetValue(i).ToString)))
+                    End While
+                    Return String.Join(";", Lignes)
+                End Using
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>NbTbrTotal|NbOblitere|Utilisateur3 de la ligne Clef.</summary>
+    Private Function Ligne(Clef As Integer) As String
+        Return Base("SELECT NbTbrTotal, NbOblitere, Utilisateur3 FROM Timbres WHERE Clef = " & Clef)
+    End Function
+
+    <Fact>
+    Public Sub M1_Marquer_neuf_ou_oblitéré()
+        Dim Fiche = Préparer()
+        SurUI(Sub()
+                  Fiche.Liste_Timbres.SelectedIndex = 0
+                  Fiche.Liste_Timbres.SetSelected(1, True)
+                  Fiche.ToolStripMenu_Oblitéré.PerformClick()
+              End Sub)
+        Assert.Equal("1|1|XXXXQ5X", Ligne(1))
+        Assert.Equal("1|1|XXXXQ5X", Ligne(2))
+        SurUI(Sub()
+                  Assert.Equal({"1", "2", "3"}, Fiche.Liste_Timbres2.Items.Cast(Of String))
+                  Assert.Equal("1", Fiche.ComboBox_NbOblitere.Text)
+                  ' Mancoliste : le n° 2 passe en neuf par le menu des listes.
+                  Fiche.Bouton_M.PerformClick()
+                  Fiche.ListBox_Mancoliste.SelectedIndex = 0
+                  Fiche.ToolStripMenu_Oblitéré2.PerformClick()
+              End Sub)
+        Assert.Equal("1|1|XXXXQ5X", Ligne(4))
+    End Sub
+
+    <Fact>
+    Public Sub M2_Ajouter_et_enlever_un_exemplaire()
+        Dim Fiche = Préparer()
+        SurUI(Sub()
+                  Fiche.Liste_Timbres.SelectedIndex = 2
+                  Fiche.ToolStripMenu_AjoutNeuf.PerformClick()
+                  Assert.Equal("3", Fiche.ComboBox_NbTotal.Text)
+                  Assert.Equal("2", Fiche.ComboBox_NbNeuf.Text)
+              End Sub)
+        Assert.Equal("3|1|XXXXQ5X", Ligne(3))
+        SurUI(Sub()
+                  Fiche.Bouton_D.PerformClick()
+                  Fiche.ListBox_Dispoliste.SelectedIndex = 0
+                  Fiche.ToolStripMenu_AjoutOblitéré2.PerformClick()
+                  Assert.Equal("2", Fiche.ComboBox_NbOblitere2.Text)
+              End Sub)
+        Assert.Equal("2|2|XXXXQ5X", Ligne(5))
+        SurUI(Sub()
+                  Fiche.SoustraireUnTimbreOblitéréOblToolStripMenuItem.PerformClick()
+                  Assert.Equal({"3"}, Fiche.ListBox_Dispoliste.Items.Cast(Of String))
+                  ' Le seul neuf de la mancoliste enlevé : la ligne disparaît de la liste.
+                  Fiche.Bouton_M.PerformClick()
+                  Fiche.ListBox_Mancoliste.SelectedIndex = 0
+                  Fiche.EnleverUnTimbreNeufNToolStripMenuItem.PerformClick()
+                  Assert.Equal(0, Fiche.ListBox_Mancoliste.Items.Count)
+              End Sub)
+        Assert.Equal("1|1|XXXXQ5X", Ligne(5))
+        Assert.Equal("", Ligne(4))
+    End Sub
+
+    <Fact>
+    Public Sub M3_Toute_l_année_neuf_ou_oblitéré()
+        Dim Fiche = Préparer()
+        SurUI(Sub()
+                  Fiche.Liste_Années.SetSelected(1, True)
+                  Fiche.ToolStripMenu_AnnéeNeuf.PerformClick()
+              End Sub)
+        Assert.Equal("1|0|XXXXQ2X;1|0|XXXXQ2X;1|0|XXXXQ2X;1|0|XXXXQ2X", Base("SELECT NbTbrTotal, NbOblitere, Utilisateur3 FROM Timbres WHERE Lot IS NULL ORDER BY Clef"))
+        SurUI(Sub()
+                  Fiche.ToolStripMenuItem6.PerformClick()
+                  Assert.Equal({"1", "2", "3"}, Fiche.Liste_Timbres2.Items.Cast(Of String))
+              End Sub)
+        Assert.Equal("1|1|XXXXQ5X;1|1|XXXXQ5X;1|1|XXXXQ5X;1|1|XXXXQ5X", Base("SELECT NbTbrTotal, NbOblitere, Utilisateur3 FROM Timbres WHERE Lot IS NULL ORDER BY Clef"))
+    End Sub
+
+End Class
