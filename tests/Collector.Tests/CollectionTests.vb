@@ -8,7 +8,7 @@ Public Class CollectionTests
     ''' <summary>
     ''' Installation neuve avec la France 1960 : n° 1 absent, n° 2 (1 neuf), n° 3 (1 neuf, 1 oblitéré),
     ''' n° 2 en mancoliste (clé 4), n° 3 en dispoliste (clé 5), et 1961 : n° 1 (clé 6). Le pays et
-    ''' l'année 1960 sont choisis comme le ferait l'utilisateur.
+    ''' l'année 1960 sont choisis comme le ferait l'utilisateur, sur l'onglet Gérer de la fiche.
     ''' </summary>
     Private Function Préparer() As Global.Collector.Collector
         Démarrer_Programme()
@@ -20,6 +20,8 @@ Public Class CollectionTests
                          Global.Collector.My.MyProject.Forms.Collector.Dispose()
                          Dim Fiche = Global.Collector.My.MyProject.Forms.Collector
                          Fiche.Show()
+                         Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
+                         Fiche.TabControl_Fiche.SelectedTab = Fiche.TabPage_Gérer
                          Fiche.Liste_Pays.SelectedIndex = 0
                          Fiche.Liste_Années.SelectedIndex = 0
                          Return Fiche
@@ -112,6 +114,47 @@ Public Class CollectionTests
                   Assert.Equal({"1", "2", "3"}, Fiche.Liste_Timbres2.Items.Cast(Of String))
               End Sub)
         Assert.Equal("1|1|XXXXQ5X;1|1|XXXXQ5X;1|1|XXXXQ5X;1|1|XXXXQ5X", Base("SELECT NbTbrTotal, NbOblitere, Utilisateur3 FROM Timbres WHERE Lot IS NULL ORDER BY Clef"))
+    End Sub
+
+    ''' <summary>Appelle le gestionnaire privé Nom du formulaire, comme son événement le ferait.</summary>
+    Private Sub Appeler(Fiche As Object, Nom As String, Optional Émetteur As Object = Nothing)
+        Fiche.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Fiche, {Émetteur, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub M4_Enregistrer_une_possession()
+        Dim Fiche = Préparer()
+        SurUI(Sub()
+                  ' Collection : n° 3 (1 neuf, 1 oblitéré, cotes 10 et 5) payé 12 €.
+                  Fiche.Liste_Timbres.SelectedIndex = 2
+                  Fiche.TextBox_Valeur.Text = "12"
+                  Appeler(Fiche, "TextBox_Valeur_Leave", Fiche.TextBox_Valeur)
+                  Assert.Equal("(80 % de la cote)", Fiche.Label_Pourcent_Collection.Text)
+                  Fiche.ComboBox_Qualité.SelectedIndex = 3
+                  Fiche.CheckBox_Série.Checked = True
+                  Fiche.Bouton_Valider_Collection.PerformClick()
+              End Sub)
+        Assert.Equal("2|1|SXXXQ3X|12", Base("SELECT NbTbrTotal, NbOblitere, Utilisateur3, Valeur FROM Timbres WHERE Clef = 3"))
+        SurUI(Sub()
+                  ' Mancoliste : 2 oblitérés de plus cherchés à 3 € ; la ligne de la mancoliste change.
+                  Fiche.Bouton_M.PerformClick()
+                  Fiche.ListBox_Mancoliste.SelectedIndex = 0
+                  Fiche.ComboBox_NbOblitere1.Text = "2"
+                  Fiche.TextBox_Valeur1.Text = "3"
+                  Fiche.Bouton_Valider_Mancoliste.PerformClick()
+              End Sub)
+        Assert.Equal("3|2|XXXXQ2X|3", Base("SELECT NbTbrTotal, NbOblitere, Utilisateur3, Valeur FROM Timbres WHERE Clef = 4"))
+        Assert.Equal("1|0|XXXXQ2X", Ligne(2))
+        SurUI(Sub()
+                  ' Dispoliste : plus aucun exemplaire, la ligne est supprimée.
+                  Fiche.Bouton_D.PerformClick()
+                  Fiche.ListBox_Dispoliste.SelectedIndex = 0
+                  Fiche.ComboBox_NbNeuf2.Text = "aucun"
+                  Fiche.ComboBox_NbOblitere2.Text = "aucun"
+                  Fiche.Bouton_Valider_Dispoliste.PerformClick()
+                  Assert.Equal(0, Fiche.ListBox_Dispoliste.Items.Count)
+              End Sub)
+        Assert.Equal("", Ligne(5))
     End Sub
 
 End Class
