@@ -157,4 +157,23 @@ Public Class CollectionTests
         Assert.Equal("", Ligne(5))
     End Sub
 
+    <Fact>
+    Public Sub M5_Mancoliste_timbres_et_année()
+        Dim Fiche = Préparer()
+        ' Manquants de l'année en neuf : seul le n° 1 n'a aucun neuf ; le n° 2 déjà cherché reste à 1 neuf.
+        SurUI(Sub() Fiche.ToolStripMenuItem20.PerformClick())
+        Assert.Equal("4|1|0|XXXXQ2X;7|1|0|XXXXQ2X", Base("SELECT Clef, NbTbrTotal, NbOblitere, Utilisateur3 FROM Timbres WHERE Lot = 'MANCOLISTE' ORDER BY Clef"))
+        SurUI(Sub()
+                  ' 1 oblitéré des n° 1 et 2 sélectionnés (deux clics : l'image du premier se charge entre eux) :
+                  ' ajouté à leurs lignes de la mancoliste.
+                  Fiche.Liste_Timbres.SelectedIndex = 0
+              End Sub)
+        SurUI(Sub() Fiche.Liste_Timbres.SetSelected(1, True))
+        SurUI(Sub()
+                  Fiche.ToolStripMenuItem26.PerformClick()
+                  Assert.Equal({"1", "2"}, Fiche.ListBox_Mancoliste.Items.Cast(Of String))
+              End Sub)
+        Assert.Equal("4|2|1|XXXXQ5X;7|2|1|XXXXQ5X", Base("SELECT Clef, NbTbrTotal, NbOblitere, Utilisateur3 FROM Timbres WHERE Lot = 'MANCOLISTE' ORDER BY Clef"))
+    End Sub
+
 End Class
