@@ -111,13 +111,13 @@ Partial Public Class Collector
                                 If NbOblRécup > 0 Then
                                     ' The moved count is added to the totals already on the
                                     ' existing dispoliste row.
-                                    RequeteBddTimbres.CommandText = "SELECT NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = " & IndexLa(i)
+                                    RequeteBddTimbres.CommandText = "SELECT NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = " & IndexLa(ListBox_Dispoliste.Items.IndexOf(IndexEn(i)))
                                     RowBdd = RequeteBddTimbres.ExecuteReader
                                     RowBdd.Read()
                                     NbTotalTotal = RowBdd.GetValue(0) + NbTotalRécup
                                     NbOblTotal = RowBdd.GetValue(1) + NbTotalRécup  ' L'ajout de NbOblRécup provoque une erreur de calcul
                                     RowBdd.Close()
-                                    RequeteBddTimbres.CommandText = "UPDATE Timbres SET NbTbrTotal = " & NbTotalTotal & ", NbOblitere = " & NbOblTotal & " WHERE Clef = " & IndexLa(i)
+                                    RequeteBddTimbres.CommandText = "UPDATE Timbres SET NbTbrTotal = " & NbTotalTotal & ", NbOblitere = " & NbOblTotal & " WHERE Clef = " & IndexLa(ListBox_Dispoliste.Items.IndexOf(IndexEn(i)))
                                     RequeteBddTimbres.ExecuteNonQuery()
                                 End If
                             End If
@@ -244,7 +244,7 @@ Partial Public Class Collector
                                 RequeteBddTimbres.CommandText = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3) SELECT Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, " & NbTotalRécup2 & ", " & NbTotalRécup & ", 0, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, NULL, Numero3, 'DISPOLISTE', NULL, Utilisateur1, NULL, Utilisateur3 FROM Timbres WHERE Clef = " & TimbresEn(i)
                                 RequeteBddTimbres.ExecuteNonQuery()
                             Else
-                                RequeteBddTimbres.CommandText = "SELECT NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = " & IndexLa(i)
+                                RequeteBddTimbres.CommandText = "SELECT NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = " & IndexLa(ListBox_Dispoliste.Items.IndexOf(IndexEn(i)))
                                 RowBdd = RequeteBddTimbres.ExecuteReader
                                 RowBdd.Read()
                                 NbTotalTotal = RowBdd.GetValue(0) + NbTotalRécup2
@@ -253,7 +253,7 @@ Partial Public Class Collector
                                 NbOblTotal = RowBdd.GetValue(1)
                                 RowBdd.Close()
                                 ' Timbre neuf ou non dans la dispoliste : on actualise la dispoliste
-                                RequeteBddTimbres.CommandText = "UPDATE Timbres SET NbTbrTotal = " & NbTotalTotal & ", NbOblitere = " & NbOblTotal & " WHERE Clef = " & IndexLa(i)
+                                RequeteBddTimbres.CommandText = "UPDATE Timbres SET NbTbrTotal = " & NbTotalTotal & ", NbOblitere = " & NbOblTotal & " WHERE Clef = " & IndexLa(ListBox_Dispoliste.Items.IndexOf(IndexEn(i)))
                                 RequeteBddTimbres.ExecuteNonQuery()
                             End If
                             ' Met à jour le nombre de total de timbres NEUFS + OBLITEREs de cette année. 

@@ -176,4 +176,24 @@ Public Class CollectionTests
         Assert.Equal("4|2|1|XXXXQ5X;7|2|1|XXXXQ5X", Base("SELECT Clef, NbTbrTotal, NbOblitere, Utilisateur3 FROM Timbres WHERE Lot = 'MANCOLISTE' ORDER BY Clef"))
     End Sub
 
+    <Fact>
+    Public Sub M6_Dispoliste_ajout_et_doubles()
+        Dim Fiche = Préparer()
+        SurUI(Sub()
+                  ' 1 neuf du n° 3 (déjà 1 oblitéré en dispoliste) : ajouté à sa ligne.
+                  Fiche.Liste_Timbres.SelectedIndex = 2
+                  Fiche.Ajouter1NeufDansLaDISPOLISTEToolStripMenuItem1.PerformClick()
+              End Sub)
+        Assert.Equal("2|1|XXXXQ5X", Ligne(5))
+        ' Le n° 3 a 3 neufs et 1 oblitéré en collection : 2 neufs en double passent à la dispoliste.
+        Base("UPDATE Timbres SET NbTbrTotal = 4 WHERE Clef = 3")
+        SurUI(Sub()
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Fiche.DéplacerLesDoublesNVersLaDispolisteToolStripMenuItem.PerformClick()
+                  Assert.Equal({"3"}, Fiche.ListBox_Dispoliste.Items.Cast(Of String))
+              End Sub)
+        Assert.Equal("2|1", Base("SELECT NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = 3"))
+        Assert.Equal("4|1", Base("SELECT NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = 5"))
+    End Sub
+
 End Class
