@@ -196,4 +196,34 @@ Public Class CollectionTests
         Assert.Equal("4|1", Base("SELECT NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = 5"))
     End Sub
 
+    <Fact>
+    Public Sub M7_Supprimer_des_listes_et_des_années()
+        Dim Fiche = Préparer()
+        SurUI(Sub()
+                  ' Le n° 3 quitte la collection : ses nombres passent à 0, la ligne reste au catalogue.
+                  Fiche.Liste_Timbres.SelectedIndex = 2
+                  Fiche.ConfirmerToolStripMenuItem1.PerformClick()
+                  Assert.Equal({"2"}, Fiche.Liste_Timbres2.Items.Cast(Of String))
+              End Sub)
+        Assert.Equal("0|0|XXXXQ0X|0", Base("SELECT NbTbrTotal, NbOblitere, Utilisateur3, Valeur FROM Timbres WHERE Clef = 3"))
+        SurUI(Sub()
+                  ' Le n° 2 de la mancoliste : sa ligne est supprimée.
+                  Fiche.Bouton_M.PerformClick()
+                  Fiche.ListBox_Mancoliste.SelectedIndex = 0
+                  Fiche.ToolStripMenuItem23.PerformClick()
+                  Assert.Equal(0, Fiche.ListBox_Mancoliste.Items.Count)
+              End Sub)
+        Assert.Equal("", Ligne(4))
+        ' Toute l'année 1960 vidée de la collection.
+        SurUI(Sub() Fiche.ConfirmerToolStripMenuItem6.PerformClick())
+        Assert.Equal("0", Base("SELECT SUM(NbTbrTotal) FROM Timbres WHERE Lot IS NULL"))
+        SurUI(Sub()
+                  ' L'année 1960 de la DISPOLISTE, choisie comme lot, est supprimée.
+                  Fiche.Liste_Lots_Thèmes.SelectedItem = "DISPOLISTE"
+                  Fiche.Liste_Années.SelectedIndex = 0
+                  Fiche.ToolStripMenuItem31.PerformClick()
+              End Sub)
+        Assert.Equal("0", Base("SELECT COUNT(*) FROM Timbres WHERE Lot = 'DISPOLISTE'"))
+    End Sub
+
 End Class
