@@ -37,7 +37,7 @@ Public Class CollectionTests
                 Using r = Cmd.ExecuteReader
                     Dim Lignes As New List(Of String)
                     While r.Read
-                        Lignes.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(i) r.GetValue(i).ToString)))
+                        Lignes.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(i) Convert.ToString(r.GetValue(i), Globalization.CultureInfo.InvariantCulture))))
                     End While
                     Return String.Join(";", Lignes)
                 End Using
@@ -224,6 +224,29 @@ Public Class CollectionTests
                   Fiche.ToolStripMenuItem31.PerformClick()
               End Sub)
         Assert.Equal("0", Base("SELECT COUNT(*) FROM Timbres WHERE Lot = 'DISPOLISTE'"))
+    End Sub
+
+    <Fact>
+    Public Sub M8_Qualité_et_valeur_de_la_sélection()
+        Dim Fiche = Préparer()
+        SurUI(Sub()
+                  ' Toute la collection sélectionnée, passée en « Neuf * » (qualité 3).
+                  Fiche.Bouton_C.PerformClick()
+                  Fiche.ToolStripMenuItem8.PerformClick()
+                  Assert.Equal(2, Fiche.Liste_Timbres2.SelectedItems.Count)
+              End Sub)
+        SurUI(Sub() Fiche.ToolStripMenuItem14.PerformClick())
+        Assert.Equal("XXXXQ3X;XXXXQ3X", Base("SELECT Utilisateur3 FROM Timbres WHERE Clef IN (2, 3) ORDER BY Clef"))
+        SurUI(Sub()
+                  ' Réévaluées à 50 % de la cote : 4 € x 1 neuf ; 10 € x 1 neuf + 5 € x 1 oblitéré.
+                  Fiche.ToolStripComboBox2.SelectedIndex = 5
+                  Fiche.ConfirmerToolStripMenuItem10.PerformClick()
+              End Sub)
+        Assert.Equal("2|real;7.5|real", Base("SELECT Valeur, typeof(Valeur) FROM Timbres WHERE Clef IN (2, 3) ORDER BY Clef"))
+        SurUI(Sub()
+                  Fiche.ToolStripMenu_Inverser.PerformClick()
+                  Assert.Equal(0, Fiche.Liste_Timbres2.SelectedItems.Count)
+              End Sub)
     End Sub
 
 End Class
