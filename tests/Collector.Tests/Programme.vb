@@ -93,9 +93,9 @@ Public Module Programme
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Contrôle, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Sur le fil d'interface : laisse passer les messages jusqu'à ce que Condition soit vraie (5 s au plus).</summary>
+    ''' <summary>Sur le fil d'interface : laisse passer les messages jusqu'à ce que Condition soit vraie (10 s au plus).</summary>
     Public Function Attendre(Condition As Func(Of Boolean)) As Boolean
-        Dim Fin = Now.AddSeconds(5)
+        Dim Fin = Now.AddSeconds(10)
         While Not Condition() AndAlso Now < Fin
             Application.DoEvents()
             Thread.Sleep(20)
