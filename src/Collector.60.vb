@@ -516,7 +516,9 @@ Partial Public Class Collector
 
     Private Sub ComboBox_Numero3_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBox_Numero3.SelectedIndexChanged
 
-        ' The text is expected as width "x" height; spaces and case are ignored.
+        ' The text is expected as width "x" height; spaces and case are ignored. An empty text
+        ' (a size refused by ComboBox_Numero3_Leave) leaves the pocket as it is.
+        If ComboBox_Numero3.Text = "" Then Exit Sub
         Dim dims = Split(Trim(ComboBox_Numero3.Text.ToLower.Replace(" ", "")), "x")
         Dim l = CInt(dims(0))
         Dim h = CInt(dims(1))
