@@ -8,12 +8,12 @@ Public Class FicheTests
 
     ''' <summary>Ajoute un timbre par le bouton Ajouter de la fiche, comme un utilisateur.</summary>
     Private Shared Sub Ajouter(Fiche As Global.Collector.Collector, Pays As String, Année As String, Numéro As String, Optional CoteNeuf As String = "")
+        Fiche.Liste_Timbres.ClearSelected()
         Fiche.ComboBox_Pays.Text = Pays
         Fiche.ComboBox_Lots.Text = ""
         Fiche.TextBox_Année.Text = Année
         Fiche.TextBox_Numero_Timbre.Text = Numéro
         Fiche.TextBox_CoteNeuf.Text = CoteNeuf
-        Fiche.Liste_Timbres.ClearSelected()
         Fiche.Bouton_Ajouter.PerformClick()
     End Sub
 
@@ -125,6 +125,68 @@ Public Class FicheTests
                   Assert.Equal("", Fiche.TextBox_Description.Text)
                   Fiche.ComboBox_ContextMenuStrip4.PerformClick()
                   Assert.Equal("gandon", Fiche.TextBox_Description.Text)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub La_modification_en_masse_suit_le_champ_actif_et_copie_dans_une_thématique()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  Ajouter(Fiche, "France", "1950", "1")
+                  Ajouter(Fiche, "France", "1950", "2")
+                  Fiche.Liste_Timbres.SetSelected(0, True)
+                  Fiche.Liste_Timbres.SetSelected(1, True)
+                  Fiche.TextBox_Description.Focus()
+                  Fiche.TextBox_Description.Text = "Marianne"
+                  Fiche.ComboBox_ContextMenuStrip2.PerformClick()
+              End Sub)
+        Assert.Equal({"Marianne", "Marianne"}, Lire("SELECT Description FROM Timbres ORDER BY Numero"))
+        SurUI(Sub()
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Appeler(Fiche, "Listes_MouseUp", Fiche.Liste_Années, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                  Fiche.Liste_Timbres.SetSelected(0, True)
+                  Fiche.Liste_Timbres.SetSelected(1, True)
+                  Fiche.ComboBox_Lots.Focus()
+                  Fiche.ComboBox_Lots.Text = "Fleurs"
+                  Fiche.ComboBox_ContextMenuStrip2.PerformClick()
+              End Sub)
+        Assert.Equal({"1", "2"}, Lire("SELECT Numero FROM Timbres WHERE Lot = 'Fleurs' AND Pays = 'France' AND NbTbrTotal = 0 ORDER BY Numero"))
+        Assert.Equal(2, Lire("SELECT Clef FROM Timbres WHERE Lot IS NULL").Count)
+    End Sub
+
+    <Fact>
+    Public Sub Les_statistiques_comptent_les_timbres_saisis_et_le_drapeau_s_affiche()
+        Dim Fiche = Démarrer_Programme()
+        Dim Drapeaux = Path.Combine(Dossier, "Photos", "Drapeaux")
+        Directory.CreateDirectory(Drapeaux)
+        Using Drapeau As New Bitmap(3, 2) : Drapeau.Save(Path.Combine(Drapeaux, "France.bmp"), Imaging.ImageFormat.Bmp) : End Using
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  Ajouter(Fiche, "France", "1950", "1", "2")
+                  Ajouter(Fiche, "France", "1950", "2", "3")
+                  Ajouter(Fiche, "Monaco", "1960", "1", "9")
+                  Fiche.Liste_Pays.ClearSelected()
+                  Fiche.Bouton_Statistiques.PerformClick()
+                  Assert.Equal("Sélectionner un pays ou une thématique avant d'exécuter le calcul.", Fiche.Label_Photo.Text)
+              End Sub)
+        Lire("UPDATE Timbres SET NbTbrTotal = 3, NbOblitere = 1, CoteOblitere = 0.5, Valeur = 4 WHERE Pays = 'France' AND Numero = '1'")
+        SurUI(Sub()
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Assert.True(Fiche.PictureBox_Drapeau1.Visible)
+                  Assert.Equal(3, Fiche.PictureBox_Drapeau1.Image.Width)
+                  Fiche.Liste_Années.SelectedItem = 1950.0
+                  Fiche.Bouton_Statistiques.PerformClick()
+                  Assert.Equal("2 pays, 0 thématique(s), 3 timbres référencés.", Fiche.Label_Collection.Text)
+                  Assert.Equal("Le catalogue France comporte 2 référence(s) de timbre(s).", Fiche.Label_EtatPays.Text)
+                  Assert.Equal("Je possède 3 timbre(s) dont 2 neuf(s) et 1 oblitéré(s),", Fiche.Label_NbTimbres_Pays.Text)
+                  Assert.Equal("coté(s) à 4,50 €, valorisé(s) à 4,00 €.", Fiche.Label_EtatPays2.Text)
+                  Assert.Equal("Cote totale N** de l'année 1950 : 5,00 €.", Fiche.Label_CoteTot_Année.Text)
+                  Assert.Equal("Valeur moyenne de chaque timbre : 1,33 €.", Fiche.Label_CoteMoyAnnée_Collection.Text)
+                  Fiche.Liste_Pays.SelectedItem = "Monaco"
+                  Assert.False(Fiche.PictureBox_Drapeau1.Visible)
               End Sub)
     End Sub
 
