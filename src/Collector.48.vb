@@ -243,13 +243,13 @@ Partial Public Class Collector
                 ' photo is then deleted from disk. When the file was missing, Fichier_Photo_Temp
                 ' already pointed at the placeholder, which is why the two lines above only switch
                 ' it when the file existed.
-                ImageOriginale = Bitmap.FromFile(Fichier_Photo_Temp)
+                ImageOriginale = Bitmap.FromFile(Fichier_Photo_Temp.Replace("\", "/"))
                 If CptDos = 0 And System.IO.File.Exists(Fichier_Photo) Then IO.File.Delete(Fichier_Photo)
                 If CptDos = 1 And System.IO.File.Exists(Fichier_PhotoDos) Then IO.File.Delete(Fichier_PhotoDos)
             End Try
 
             PictureBox_Timbre.Image = ImageOriginale
-            PictureBox_Timbre.ImageLocation = Fichier_Photo_Temp
+            PictureBox_Timbre.ImageLocation = Fichier_Photo_Temp.Replace("\", "/")
             PictureBox_Pochette.Image = ImageOriginale
             PictureBox_Gestion_Catalogue.Image = ImageOriginale
 

@@ -46,9 +46,9 @@ Partial Public Class Collector
         If InStr(Fichier_Photo, "MANQUANT") <> 0 Then Exit Sub
 
         Try
-            If File.Exists(Fichier_Photo.ToLower) = True Then File.Delete(Fichier_Photo.ToLower)
+            If File.Exists(Fichier_Photo) = True Then File.Delete(Fichier_Photo)
             ' Mise_A_Jour_Image_Perso is called only when no back photo remains for this stamp.
-            If File.Exists(Fichier_Photo.Replace(".jpg", "-d.jpg").ToLower) = False Then Mise_A_Jour_Image_Perso("X")
+            If File.Exists(Fichier_Photo.Replace(".jpg", "-D.jpg")) = False Then Mise_A_Jour_Image_Perso("X")
 
             Dim MinFile As String
             ' The thumbnail path replaces every "photos" in the lowercased path, e.g.
@@ -78,9 +78,9 @@ Partial Public Class Collector
         If InStr(Fichier_PhotoDos, "MANQUANT") <> 0 Then Exit Sub
 
         Try
-            If File.Exists(Fichier_PhotoDos.ToLower) = True Then File.Delete(Fichier_PhotoDos.ToLower)
+            If File.Exists(Fichier_PhotoDos) = True Then File.Delete(Fichier_PhotoDos)
             ' Mise_A_Jour_Image_Perso is called only when the front photo is also gone.
-            If File.Exists(Fichier_Photo.ToLower) = False Then Mise_A_Jour_Image_Perso("X")
+            If File.Exists(Fichier_Photo) = False Then Mise_A_Jour_Image_Perso("X")
             Dim MinFile As String
             MinFile = Fichier_PhotoDos.ToLower.Replace("photos", "miniatures")
             If File.Exists(MinFile) = True Then File.Delete(MinFile)

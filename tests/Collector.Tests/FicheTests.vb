@@ -22,6 +22,15 @@ Public Class FicheTests
         Fiche.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(Fiche, If(Arguments.Length = 0, New Object() {Nothing, EventArgs.Empty}, Arguments))
     End Sub
 
+    ''' <summary>Largeur de l'image de la fiche, une fois son chargement (asynchrone sous Mono) fini.</summary>
+    Private Shared Function Largeur_Photo(Fiche As Global.Collector.Collector) As Integer
+        For i = 1 To 50
+            If Not SurUI(Function() Fiche.PictureBox_Timbre.Image Is Fiche.PictureBox_Timbre.InitialImage) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return SurUI(Function() Fiche.PictureBox_Timbre.Image.Width)
+    End Function
+
     ''' <summary>Première colonne des lignes de Timbres.mdb rendues par la requête.</summary>
     Private Shared Function Lire(Requête As String) As List(Of String)
         Dim Valeurs As New List(Of String)
@@ -188,6 +197,48 @@ Public Class FicheTests
                   Fiche.Liste_Pays.SelectedItem = "Monaco"
                   Assert.False(Fiche.PictureBox_Drapeau1.Visible)
               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Une_photo_s_affecte_s_affiche_recto_verso_se_zoome_et_s_efface()
+        Dim Fiche = Démarrer_Programme()
+        Dim Scan = Path.Combine(Dossier, "Scan.jpg")
+        Using Image As New Bitmap(60, 40) : Image.Save(Scan, Imaging.ImageFormat.Jpeg) : End Using
+        Dim Photo = Path.Combine(Dossier, "Photos", "France", "N1.jpg")
+        If File.Exists(Photo) Then File.Delete(Photo)
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  Ajouter(Fiche, "France", "1950", "1")
+              End Sub)
+        Répondre(Scan)
+        SurUI(Sub() Fiche.Bouton_Chemin_Image.PerformClick())
+        Assert.True(File.Exists(Photo))
+        Assert.Equal({"XXXXQ0P"}, Lire("SELECT Utilisateur3 FROM Timbres"))
+        Assert.Equal(60, Largeur_Photo(Fiche))
+        SurUI(Sub() Fiche.Bouton_Image2.PerformClick())
+        Assert.EndsWith("N1-D.jpg manquante.", SurUI(Function() Fiche.Label_Photo.Text))
+        Assert.NotEqual(60, Largeur_Photo(Fiche))
+        SurUI(Sub() Fiche.Bouton_Image1.PerformClick())
+        Assert.Equal(60, Largeur_Photo(Fiche))
+        SurUI(Sub()
+                  Dim Taille = Fiche.PictureBox_Timbre.Width
+                  Appeler(Fiche, "PictureBox_Timbre_Click")
+                  Assert.True(Fiche.PictureBox_Timbre.Width > Taille)
+                  Appeler(Fiche, "PictureBox_Timbre_Click")
+                  Taille = Fiche.TabPage_Fiche.Width - 337
+                  Assert.Equal(Taille, Fiche.PictureBox_Timbre.Width)
+                  Fiche.Bouton_Loupe.PerformClick()
+                  Assert.True(Fiche.CheckBox_Loupe.Checked And Fiche.Panel_Zoom.Visible)
+                  Appeler(Fiche, "PictureBox_Timbre_Click")
+                  Assert.Equal(Taille, Fiche.PictureBox_Timbre.Width)
+                  Fiche.Bouton_Loupe.PerformClick()
+                  Assert.False(Fiche.CheckBox_Loupe.Checked Or Fiche.Panel_Zoom.Visible)
+
+                  Fiche.ToolStripMenuItem39.PerformClick()
+              End Sub)
+        Assert.False(File.Exists(Photo))
+        Assert.Equal({"XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres"))
     End Sub
 
 End Class
