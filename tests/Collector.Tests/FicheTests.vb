@@ -119,7 +119,7 @@ Public Class FicheTests
                   Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
                   Fiche.TabControl_Fiche.SelectedIndex = 0
                   Fiche.TextBox_Description.Text = "marianne de gandon"
-                  Fiche.TextBox_Description.Focus()
+                  Fiche.ActiveControl = Fiche.TextBox_Description
                   Fiche.TextBox_Description.Select(0, 8)
                   Appeler(Fiche, "ComboBox_ContextMenuStrip_Opening", Nothing, New ComponentModel.CancelEventArgs)
                   Fiche.ComboBox_ContextMenuStrip6.PerformClick()
@@ -147,7 +147,7 @@ Public Class FicheTests
                   Ajouter(Fiche, "France", "1950", "2")
                   Fiche.Liste_Timbres.SetSelected(0, True)
                   Fiche.Liste_Timbres.SetSelected(1, True)
-                  Fiche.TextBox_Description.Focus()
+                  Fiche.ActiveControl = Fiche.TextBox_Description
                   Fiche.TextBox_Description.Text = "Marianne"
                   Fiche.ComboBox_ContextMenuStrip2.PerformClick()
               End Sub)
@@ -157,7 +157,7 @@ Public Class FicheTests
                   Appeler(Fiche, "Listes_MouseUp", Fiche.Liste_Années, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
                   Fiche.Liste_Timbres.SetSelected(0, True)
                   Fiche.Liste_Timbres.SetSelected(1, True)
-                  Fiche.ComboBox_Lots.Focus()
+                  Fiche.ActiveControl = Fiche.ComboBox_Lots
                   Fiche.ComboBox_Lots.Text = "Fleurs"
                   Fiche.ComboBox_ContextMenuStrip2.PerformClick()
               End Sub)

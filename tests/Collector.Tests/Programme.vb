@@ -138,6 +138,7 @@ Public Module Programme
         Return SurUI(Function()
                          Dim Fiche = Global.Collector.My.MyProject.Forms.Collector
                          Fiche.Show()
+                         Fiche.Activate()
                          Return Fiche
                      End Function)
     End Function
