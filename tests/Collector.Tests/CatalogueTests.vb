@@ -93,4 +93,66 @@ Public Class CatalogueTests
         Assert.Empty(Lire("SELECT Clef FROM Timbres"))
     End Sub
 
+    <Fact>
+    Public Sub Parcourir_un_pays_une_année_et_une_thématique()
+        Dim Fiche = Démarrer_Avec({1, "1", 1950.0, "France", Nothing, 1}, {2, "2", 1950.0, "France", Nothing, 0},
+                                  {3, "2", 1950.0, "France", "MANCOLISTE", 0}, {4, "1", 1950.0, "France", "DISPOLISTE", 1},
+                                  {5, "7", 1960.0, "France", "Fleurs", 0}, {6, "3", 1951.0, "Monaco", Nothing, 0})
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 1
+                  Assert.Equal({"France", "Monaco"}, Textes(Fiche.Liste_Pays))
+                  Assert.Contains("Fleurs", Textes(Fiche.Liste_Lots_Thèmes))
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Assert.Equal({"1950"}, Textes(Fiche.Liste_Années))
+                  Fiche.Liste_Années.SelectedIndex = 0
+                  Assert.Equal({"1", "2"}, Textes(Fiche.Liste_Timbres))
+                  Assert.Equal({"1"}, Textes(Fiche.Liste_Timbres2))
+                  Assert.Equal({"2"}, Textes(Fiche.ListBox_Mancoliste))
+                  Assert.Equal({"1"}, Textes(Fiche.ListBox_Dispoliste))
+                  Fiche.Liste_Lots_Thèmes.SelectedItem = "Fleurs"
+                  Assert.Equal({"1960"}, Textes(Fiche.Liste_Années))
+                  Fiche.Liste_Années.SelectedIndex = 0
+                  Assert.Equal({"7"}, Textes(Fiche.Liste_Timbres))
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub La_fiche_montre_chaque_champ_enregistré_et_la_photo_puis_suit_les_boutons_et_la_vue_M()
+        Dim Fiche = Démarrer_Avec({1, "1", 1950.0, "France", Nothing, 0}, {2, "2", 1950.0, "France", Nothing, 0},
+                                  {3, "2", 1950.0, "France", "MANCOLISTE", 1})
+        Lire("UPDATE Timbres SET ValeurCouleur = '10c rouge', Description = 'Cérès', CoteNeuf = 18.5, CoteOblitere = 2, " &
+             "Observation = 'Note', DateEmission = '1950-07-14', DateRetrait = '1951-01-02', Tirage = 5000, Dentelure = '13', " &
+             "Impression = 'Typo', Graveur = 'Piel', Utilisateur1 = 'Mazelin' WHERE Clef = 1")
+        Lire("UPDATE Timbres SET Observation = 'Manque' WHERE Clef = 3")
+        Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France"))
+        Using Photo As New Bitmap(30, 20) : Photo.Save(Path.Combine(Dossier, "Photos", "France", "N1.jpg"), Imaging.ImageFormat.Jpeg) : End Using
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 1
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Fiche.Liste_Années.SelectedIndex = 0
+                  Fiche.Liste_Timbres.SelectedIndex = 0
+                  Assert.Equal({"1", "1950", "10c rouge", "Cérès", "18,50 €", "2,00 €", "Note", "14/07/1950", "02/01/1951", "5000", "13", "Typo", "Piel", "France", "", "Mazelin"},
+                               {Fiche.TextBox_Numero_Timbre.Text, Fiche.TextBox_Année.Text, Fiche.TextBox_ValeurCouleur.Text, Fiche.TextBox_Description.Text,
+                                Fiche.TextBox_CoteNeuf.Text, Fiche.TextBox_CoteOblitere.Text, Fiche.RichTextBox_Observation.Text, Fiche.TextBox_DateEmission.Text,
+                                Fiche.TextBox_DateRetrait.Text, Fiche.TextBox_Tirage.Text, Fiche.ComboBox_Dentelure.Text, Fiche.ComboBox_Impression.Text,
+                                Fiche.ComboBox_Graveur.Text, Fiche.ComboBox_Pays.Text, Fiche.ComboBox_Lots.Text, Fiche.ComboBox_Dessinateur.Text})
+                  Assert.EndsWith("N1.jpg", Fiche.PictureBox_Timbre.ImageLocation)
+              End Sub)
+        ' L'image de ImageLocation se charge en tâche de fond (WaitOnLoad = False).
+        Threading.Thread.Sleep(1000)
+        SurUI(Sub()
+                  Assert.Equal(30, Fiche.PictureBox_Timbre.Image.Width)
+                  Fiche.Bouton_Suivant.PerformClick()
+                  Assert.Equal("2", Fiche.TextBox_Numero_Timbre.Text)
+                  Assert.EndsWith("MANQUANT.JPG", Fiche.PictureBox_Timbre.ImageLocation)
+                  Fiche.Bouton_M.PerformClick()
+                  Fiche.ListBox_Mancoliste.SelectedIndex = 0
+                  Assert.Equal("Manque", Fiche.RichTextBox_Observation.Text)
+                  Assert.Equal("1", Fiche.ComboBox_NbTotal1.Text)
+                  Fiche.Bouton_Précédent.PerformClick()
+                  Assert.Equal("1", Fiche.TextBox_Numero_Timbre.Text)
+              End Sub)
+    End Sub
+
 End Class
