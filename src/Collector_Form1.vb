@@ -267,7 +267,7 @@ Partial Public Class Collector
             Dim Début_Timbre As String = ""
             ' Finds the first item equal to the number and how many match. With matches at 4, 5
             ' and 6, the selection goes to 4 + 3 - 1 = 6, the last one, which assumes the matches
-            ' are adjacent. Without a match, Début_Timbre stays "" and CDbl below throws.
+            ' are adjacent. Without a match (a whole year copied, no number), nothing is selected.
             For Index_Items As Integer = 0 To Liste_Timbres.Items.Count - 1
                 If Liste_Timbres.Items(Index_Items) = ChoixNumero Then
                     If Début_Timbre = "" Then
@@ -279,7 +279,7 @@ Partial Public Class Collector
             ' A single-item list is selected whatever its number.
             If Liste_Timbres.Items.Count = 1 Then
                 Liste_Timbres.SelectedIndex = 0
-            Else
+            ElseIf Début_Timbre <> "" Then
                 Liste_Timbres.SelectedIndex = CDbl(Début_Timbre) + Compteur - 1
             End If
 

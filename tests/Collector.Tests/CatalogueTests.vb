@@ -138,10 +138,6 @@ Public Class CatalogueTests
                                 Fiche.TextBox_DateRetrait.Text, Fiche.TextBox_Tirage.Text, Fiche.ComboBox_Dentelure.Text, Fiche.ComboBox_Impression.Text,
                                 Fiche.ComboBox_Graveur.Text, Fiche.ComboBox_Pays.Text, Fiche.ComboBox_Lots.Text, Fiche.ComboBox_Dessinateur.Text})
                   Assert.EndsWith("N1.jpg", Fiche.PictureBox_Timbre.ImageLocation)
-              End Sub)
-        ' L'image de ImageLocation se charge en tâche de fond (WaitOnLoad = False).
-        Threading.Thread.Sleep(1000)
-        SurUI(Sub()
                   Assert.Equal(30, Fiche.PictureBox_Timbre.Image.Width)
                   Fiche.Bouton_Suivant.PerformClick()
                   Assert.Equal("2", Fiche.TextBox_Numero_Timbre.Text)
@@ -153,6 +149,48 @@ Public Class CatalogueTests
                   Fiche.Bouton_Précédent.PerformClick()
                   Assert.Equal("1", Fiche.TextBox_Numero_Timbre.Text)
               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Ajouter_dans_une_thématique_un_timbre_une_sélection_ou_une_année_sans_doublon()
+        Dim Fiche = Démarrer_Avec({1, "1", 1950.0, "France", Nothing, 2}, {2, "2", 1950.0, "France", Nothing, 0}, {3, "3", 1950.0, "France", Nothing, 0})
+        Dim Thème = Function(Lot As String) String.Join(" ", Lire("SELECT Numero || '/' || Pays || '/' || NbTbrTotal FROM Timbres WHERE Lot = '" & Lot & "' ORDER BY Numero"))
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 1
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  ' Deux timbres sélectionnés : Créer_Timbres_Thématique.
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Fiche.Liste_Années.SelectedIndex = 0
+                  Fiche.Liste_Timbres.SelectedIndices.Add(0)
+                  Fiche.Liste_Timbres.SelectedIndices.Add(2)
+                  Fiche.ComboBox_Lots.Text = "Fleurs"
+                  Fiche.Bouton_Ajouter.PerformClick()
+              End Sub)
+        Assert.Equal("1/France/0 3/France/0", Thème("Fleurs"))
+        SurUI(Sub()
+                  ' Aucun timbre sélectionné, un pays et une année : Créer_Année_Thématique, deux fois.
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Fiche.Liste_Années.SelectedIndex = 0
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Saisir(Fiche, "France", "Oiseaux", "1950", "")
+                  Fiche.Bouton_Ajouter.PerformClick()
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Fiche.Liste_Années.SelectedIndex = 0
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Saisir(Fiche, "France", "Oiseaux", "1950", "")
+                  Fiche.Bouton_Ajouter.PerformClick()
+              End Sub)
+        Assert.Equal("1/France/0 2/France/0 3/France/0", Thème("Oiseaux"))
+        SurUI(Sub()
+                  ' Un timbre nouveau saisi dans la thématique : Ajout_Dans_Lot.
+                  Fiche.Liste_Lots_Thèmes.SelectedItem = "Fleurs"
+                  Fiche.Liste_Années.SelectedIndex = 0
+                  Fiche.Liste_Timbres.SelectedIndex = 0
+                  Saisir(Fiche, "France", "Fleurs", "1950", "9")
+                  Fiche.Bouton_Ajouter.PerformClick()
+                  Assert.Equal({"1", "3", "9"}, Textes(Fiche.Liste_Timbres))
+              End Sub)
+        Assert.Equal("1/France/0 3/France/0 9/France/0", Thème("Fleurs"))
     End Sub
 
 End Class
