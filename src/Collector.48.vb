@@ -249,7 +249,7 @@ Partial Public Class Collector
             End Try
 
             PictureBox_Timbre.Image = ImageOriginale
-            PictureBox_Timbre.ImageLocation = Fichier_Photo_Temp
+            PictureBox_Timbre.ImageLocation = Fichier_Photo_Temp.Replace("\", "/")
             PictureBox_Pochette.Image = ImageOriginale
             PictureBox_Gestion_Catalogue.Image = ImageOriginale
 

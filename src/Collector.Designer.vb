@@ -1888,6 +1888,7 @@ Partial Class Collector
         '
         Me.PictureBox_Timbre.Location = New System.Drawing.Point(15, 15)
         Me.PictureBox_Timbre.Name = "PictureBox_Timbre"
+        Me.PictureBox_Timbre.WaitOnLoad = True
         Me.PictureBox_Timbre.Size = New System.Drawing.Size(489, 190)
         Me.PictureBox_Timbre.TabIndex = 1
         Me.PictureBox_Timbre.BackColor = System.Drawing.Color.Black
