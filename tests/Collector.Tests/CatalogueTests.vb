@@ -45,6 +45,18 @@ Public Class CatalogueTests
         Return Liste.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray
     End Function
 
+    ''' <summary>Clic de l'utilisateur sur la ligne Index d'une liste : sélection puis MouseUp.</summary>
+    Private Shared Sub Cliquer(Liste As ListBox, Index As Integer)
+        Liste.ClearSelected()
+        Liste.SelectedIndex = Index
+        Lever(Liste, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+    End Sub
+
+    ''' <summary>Lève un évènement du contrôle (OnMouseUp, OnMouseEnter...) comme le ferait la souris.</summary>
+    Private Shared Sub Lever(Contrôle As Control, Méthode As String, Args As EventArgs)
+        GetType(Control).GetMethod(Méthode, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Contrôle, {Args})
+    End Sub
+
     Private Shared Sub Saisir(Fiche As Global.Collector.Collector, Pays As String, Lot As String, Année As String, Numéro As String)
         Fiche.ComboBox_Pays.Text = Pays
         Fiche.ComboBox_Lots.Text = Lot
@@ -191,6 +203,67 @@ Public Class CatalogueTests
                   Assert.Equal({"1", "3", "9"}, Textes(Fiche.Liste_Timbres))
               End Sub)
         Assert.Equal("1/France/0 3/France/0 9/France/0", Thème("Fleurs"))
+    End Sub
+
+    <Fact>
+    Public Sub Modifier_une_fiche_son_numéro_et_sa_photo_puis_proposer_d_enregistrer()
+        Dim Fiche = Démarrer_Avec({1, "1", 1950.0, "France", Nothing, 0}, {2, "2", 1950.0, "France", Nothing, 0})
+        Dim Photos = Path.Combine(Dossier, "Photos", "France")
+        If Directory.Exists(Photos) Then Directory.Delete(Photos, True)
+        Directory.CreateDirectory(Photos)
+        Using Photo As New Bitmap(30, 20) : Photo.Save(Path.Combine(Photos, "N1.jpg"), Imaging.ImageFormat.Jpeg) : End Using
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 1
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Cliquer(Fiche.Liste_Années, 0)
+                  Cliquer(Fiche.Liste_Timbres, 0)
+                  Fiche.TextBox_Numero_Timbre.Text = "1a"
+                  Fiche.TextBox_ValeurCouleur.Text = "10c vermillon"
+                  Fiche.TextBox_CoteNeuf.Text = "2,5"
+                  Fiche.Bouton_Modifier.PerformClick()
+                  Assert.Equal({"1a", "2"}, Textes(Fiche.Liste_Timbres))
+                  ' Une saisie laissée en suspens : Non l'abandonne, Oui l'enregistre.
+                  Cliquer(Fiche.Liste_Timbres, 1)
+                  Fiche.TextBox_Description.Text = "Non"
+                  Répondre(MsgBoxResult.No)
+                  Lever(Fiche.Liste_Timbres, "OnMouseEnter", EventArgs.Empty)
+                  Fiche.TextBox_Description.Text = "Oui"
+                  Répondre(MsgBoxResult.Yes)
+                  Lever(Fiche.Liste_Timbres, "OnMouseEnter", EventArgs.Empty)
+              End Sub)
+        Assert.Equal(2, Vues.Where(Function(v) v.StartsWith("Enregistrer les modifications ?")).Count)
+        Assert.Equal({"1a|10c vermillon|2.5|", "2||0.0|Oui"}, Lire("SELECT Numero || '|' || IFNULL(ValeurCouleur, '') || '|' || IFNULL(CoteNeuf, '') || '|' || IFNULL(Description, '') FROM Timbres ORDER BY Clef"))
+        Assert.True(File.Exists(Path.Combine(Photos, "N1a.jpg")))
+        Assert.False(File.Exists(Path.Combine(Photos, "N1.jpg")))
+    End Sub
+
+    <Fact>
+    Public Sub Renommer_un_pays_déplace_ses_timbres_ses_listes_et_son_dossier_de_photos()
+        Dim Fiche = Démarrer_Avec({1, "1", 1950.0, "France", Nothing, 0}, {2, "1", 1950.0, "France", "MANCOLISTE", 1},
+                                  {3, "1", 1950.0, "France", "Fleurs", 0}, {4, "5", 1960.0, "Monaco", Nothing, 0})
+        For Each Dossier_Pays In {"France", "Gaule"}
+            If Directory.Exists(Path.Combine(Dossier, "Photos", Dossier_Pays)) Then Directory.Delete(Path.Combine(Dossier, "Photos", Dossier_Pays), True)
+        Next
+        Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France"))
+        File.WriteAllText(Path.Combine(Dossier, "Photos", "France", "N1.jpg"), "")
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 1
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  ' Un nom déjà pris est refusé.
+                  Fiche.ComboBox_Pays.Text = "Monaco"
+                  Fiche.Bouton_Modifier.PerformClick()
+                  Assert.Equal("Impossible de renommer « France » vers « Monaco » qui existe déjà.", Fiche.Label_Photo.Text)
+                  Fiche.ComboBox_Pays.Text = "Gaule"
+                  Répondre(MsgBoxResult.Ok)
+                  Fiche.Bouton_Modifier.PerformClick()
+                  Assert.Equal({"Gaule", "Monaco"}, Textes(Fiche.Liste_Pays))
+              End Sub)
+        Assert.StartsWith("Renommer un Catalogue de timbres", Vues.Single)
+        Assert.Equal({"Gaule", "Gaule", "France", "Monaco"}, Lire("SELECT Pays FROM Timbres ORDER BY Clef"))
+        Assert.True(File.Exists(Path.Combine(Dossier, "Photos", "Gaule", "N1.jpg")))
+        Assert.False(Directory.Exists(Path.Combine(Dossier, "Photos", "France")))
     End Sub
 
 End Class
