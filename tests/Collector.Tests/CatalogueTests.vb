@@ -266,4 +266,31 @@ Public Class CatalogueTests
         Assert.False(Directory.Exists(Path.Combine(Dossier, "Photos", "France")))
     End Sub
 
+    <Fact>
+    Public Sub Supprimer_des_timbres_avec_leurs_lignes_M_et_D_puis_des_années_entières()
+        Dim Fiche = Démarrer_Avec({1, "1", 1950.0, "France", Nothing, 0}, {2, "2", 1950.0, "France", Nothing, 0},
+                                  {3, "2", 1950.0, "France", "MANCOLISTE", 1}, {4, "1", 1950.0, "France", "DISPOLISTE", 1},
+                                  {5, "2", 1950.0, "France", "Fleurs", 0}, {6, "3", 1951.0, "France", Nothing, 0},
+                                  {7, "4", 1952.0, "France", Nothing, 0}, {8, "4", 1952.0, "France", "DISPOLISTE", 1})
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 1
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Cliquer(Fiche.Liste_Années, 0)
+                  Cliquer(Fiche.Liste_Timbres, 1)
+                  Fiche.ConfirmerToolStripMenuItem5.PerformClick()
+                  Assert.Equal({"1"}, Textes(Fiche.Liste_Timbres))
+              End Sub)
+        Assert.Equal({1L, 4L, 5L, 6L, 7L, 8L}, Lire("SELECT Clef FROM Timbres ORDER BY Clef").Cast(Of Long))
+        SurUI(Sub()
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Cliquer(Fiche.Liste_Années, 1)
+                  Fiche.Liste_Années.SelectedIndices.Add(2)
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Fiche.ConfirmerToolStripMenuItem4.PerformClick()
+                  Fiche.Liste_Pays.SelectedItem = "France"
+                  Assert.Equal({"1950"}, Textes(Fiche.Liste_Années))
+              End Sub)
+        Assert.Equal({1L, 4L, 5L}, Lire("SELECT Clef FROM Timbres ORDER BY Clef").Cast(Of Long))
+    End Sub
+
 End Class
