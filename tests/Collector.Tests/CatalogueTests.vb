@@ -293,4 +293,24 @@ Public Class CatalogueTests
         Assert.Equal({1L, 4L, 5L}, Lire("SELECT Clef FROM Timbres ORDER BY Clef").Cast(Of Long))
     End Sub
 
+    <Fact>
+    Public Sub La_fermeture_compacte_la_base_dans_son_archive_et_le_démarrage_suivant_la_retrouve()
+        Dim Fiche = Démarrer_Avec({7, "1", 1950.0, "France", Nothing, 0})
+        Répondre(MsgBoxResult.No)
+        SurUI(Sub() Fiche.Close())
+        Assert.StartsWith("Archiver la session de travail puis Quitter", Vues.Single)
+        Assert.Equal({7L}, Lire("SELECT Clef FROM Timbres").Cast(Of Long))
+        ' L'archive de la collection 1 (Ancien_Bdd = 0) est la base compactée.
+        Using Cnx As New SqliteConnection("Data Source=" & Path.Combine(Dossier, "Archives", "Timbres0.mdb")), Cmd As New SqliteCommand("SELECT Numero FROM Timbres", Cnx)
+            Cnx.Open()
+            Assert.Equal("1", Cmd.ExecuteScalar)
+        End Using
+        Assert.False(File.Exists(Path.Combine(Dossier, "Archives", "Compact.mdb")))
+        SurUI(Sub()
+                  Dim Suivante = Global.Collector.My.MyProject.Forms.Collector
+                  Suivante.Show()
+                  Assert.Equal({"France"}, Textes(Suivante.Liste_Pays))
+              End Sub)
+    End Sub
+
 End Class
