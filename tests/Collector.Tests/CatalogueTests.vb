@@ -313,4 +313,29 @@ Public Class CatalogueTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Le_dialecte_Jet_du_catalogue_compare_sans_casse_ni_accent_et_filtre_par_LIKE()
+        ' Jet compare le texte sans égard à la casse (É = é) : DISTINCT Pays, Pays = ..., LIKE 'TEXTE%', LIKE '%OLISTE'.
+        Dim Fiche = Démarrer_Avec({1, "1", 1950.0, "Réunion", Nothing, 0}, {2, "2", 1950.0, "RÉUNION", Nothing, 0},
+                                  {3, "texte 1", 1960.0, "réunion", Nothing, 0}, {4, "2", 1950.0, "Réunion", "mancoliste", 0},
+                                  {5, "1", 1950.0, "Réunion", "Fleurs", 0})
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedIndex = 1
+                  Assert.Equal(1, Fiche.Liste_Pays.Items.Count)
+                  Fiche.Liste_Pays.SelectedIndex = 0
+                  Assert.Equal({"1950"}, Textes(Fiche.Liste_Années))
+                  ' Renommer le pays emporte toutes ses lignes, « mancoliste » comprise.
+                  Fiche.ComboBox_Pays.Text = "La Réunion"
+                  Fiche.Bouton_Modifier.PerformClick()
+                  Cliquer(Fiche.Liste_Années, 0)
+                  Assert.Equal({"1", "2"}, Textes(Fiche.Liste_Timbres))
+                  ' L'année copiée dans la thématique saisie en capitales (Créer_Année_Thématique) n'y double pas le timbre 1.
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Saisir(Fiche, "RÉUNION", "FLEURS", "1950", "1")
+                  Fiche.Bouton_Ajouter.PerformClick()
+              End Sub)
+        Assert.Equal({"La Réunion"}, Lire("SELECT DISTINCT Pays FROM Timbres WHERE Clef < 5").Cast(Of String))
+        Assert.Equal({"1", "2"}, Lire("SELECT Numero FROM Timbres WHERE Lot = 'Fleurs' ORDER BY Numero").Cast(Of String))
+    End Sub
+
 End Class
