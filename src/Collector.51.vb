@@ -278,7 +278,7 @@ Partial Public Class Collector
             ' keeps more detail and gives a larger file.
             eps.Param(0) = New Imaging.EncoderParameter(Imaging.Encoder.Quality, lCompression)
             Dim ici As Imaging.ImageCodecInfo = GetEncoderInfo("image/jpeg")
-            image.Save(szFileName, ici, eps)
+            image.Save(szFileName.Replace("\", "/"), ici, eps)
             Return True
         Catch e As Exception
             ' Any failure, including a missing encoder or an unwritable path, returns False

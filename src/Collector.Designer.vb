@@ -5056,6 +5056,7 @@ Partial Class Collector
         Me.pbImage.TabIndex = 0
         Me.pbImage.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.pbImage.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        Me.pbImage.WaitOnLoad = True
         '
         'Label_ImgRetouchée
         '

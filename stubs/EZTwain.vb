@@ -29,6 +29,12 @@ Namespace EZTwainLibrary
                 End Using
                 Page.Save(Fichier, ImageFormat.Jpeg)
             End Using
+            ' libgdiplus n'écrit pas la résolution : l'en-tête JFIF reçoit 300 points par pouce.
+            Dim Octets = IO.File.ReadAllBytes(Fichier)
+            Octets(13) = 1
+            Octets(14) = 1 : Octets(15) = 44
+            Octets(16) = 1 : Octets(17) = 44
+            IO.File.WriteAllBytes(Fichier, Octets)
             Return Fichier
         End Function
 
