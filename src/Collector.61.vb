@@ -399,7 +399,7 @@ Partial Public Class Collector
                                 ' The file length is read before the stream is closed.
                                 fs.Close()
 
-                                pbImage.ImageLocation = Fichier_Photo_Temp
+                                pbImage.ImageLocation = Fichier_Photo_Temp.Replace("\", "/")
                                 m_ImageFileName = Fichier_Photo_Temp
 
                                 ' The resolution is rounded up, e.g. 299.97 DPI becomes 300.

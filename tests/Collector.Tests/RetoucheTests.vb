@@ -16,6 +16,20 @@ Public Class RetoucheTests
     End Sub
 
     <Fact>
+    Public Sub La_photo_du_timbre_choisi_s_ouvre_en_entrant_dans_l_onglet()
+        Dim Fiche = Démarrer_Programme()
+        Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France"))
+        File.Copy(Timbre("N1.jpg"), Path.Combine(Dossier, "Photos", "France", "N1.jpg"), True)
+        SurUI(Sub()
+                  ' Le chemin que la fiche du timbre laisse (Collector.48.vb:194).
+                  Fiche.GetType.GetField("Fichier_Photo_Temp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(Fiche, Dossier & "\Photos\France\N1.jpg")
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageRetoucher
+                  Assert.Equal(New Size(600, 400), Fiche.pbImage.Image.Size)
+                  Assert.StartsWith("600 x 400 px à ", Fiche.Label_DimScan.Text)
+              End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Les_retouches_transforment_l_image_retouchée()
         Dim Fiche = Démarrer_Programme()
         Dim Fichier = Timbre("Bords.jpg")
