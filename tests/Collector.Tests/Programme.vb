@@ -109,7 +109,7 @@ Public Module Programme
 
     ''' <summary>
     ''' Installation neuve : la base vide à la place de Timbres.mdb, le fichier d'initialisation
-    ''' d'origine, sans archives ni notes ; puis le formulaire principal du programme, chargé.
+    ''' d'origine, sans archives, notes ni photos ; puis le formulaire principal du programme, chargé.
     ''' Sql, s'il est donné, est exécuté sur la base neuve avant le démarrage (des timbres déjà saisis).
     ''' </summary>
     Public Function Démarrer_Programme(Optional Sql As String = Nothing) As Global.Collector.Collector
@@ -132,6 +132,13 @@ Public Module Programme
             If Path.GetFileName(Archive) <> "Vide.mdb" Then File.Delete(Archive)
         Next
         If File.Exists(Path.Combine(Dossier, "Aide", "Notes.rtf")) Then File.Delete(Path.Combine(Dossier, "Aide", "Notes.rtf"))
+        ' Photos\ comme à l'installation : ses seuls fichiers livrés, sans dossiers de pays.
+        For Each Dossier_Photos In Directory.GetDirectories(Path.Combine(Dossier, "Photos"))
+            Directory.Delete(Dossier_Photos, True)
+        Next
+        For Each Photo In Directory.GetFiles(Path.Combine(Dossier, "Photos"))
+            If Not {"MANQUANT.JPG", "MANQUANT-D.JPG", "WHITE.JPG", "Timbre.gif"}.Contains(Path.GetFileName(Photo)) Then File.Delete(Photo)
+        Next
         Vues.Clear()
         ' Le serveur de l'éditeur est remplacé par cette machine (aucun serveur sur le port 1).
         Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\PHILA-Collector", "AdresseHOSTFTP", AdresseServeur)
