@@ -35,7 +35,7 @@ Partial Public Class Collector
             Bdd_Access = OpenFileDialog1.FileName
         End If
         Dim TimbresAccess_Base As String = ""
-        If Bdd_Access <> "" Then TimbresAccess_Base = Mid(Bdd_Access, InStrRev(Bdd_Access, "\"))
+        If Bdd_Access <> "" Then TimbresAccess_Base = Mid(Bdd_Access, InStrRev(Bdd_Access.Replace("/", "\"), "\"))
         If Bdd_Access = "" Or InStr(TimbresAccess_Base, "Export") <> 0 Or InStr(TimbresAccess_Base, "Vide") <> 0 Or InStr(TimbresAccess_Base, "Timbre") <> 0 Then
             Table_Access = "Timbre"
             GoTo Pas_Compatible
@@ -51,7 +51,7 @@ Partial Public Class Collector
             Dim ReponseActiv As System.Object, ActivActu As Object
             If Strings.Right(Bdd_Access, 3).ToUpper = "MDB" Then
                 Me.Cursor = Cursors.WaitCursor
-                Table_Access = Mid(Bdd_Access, InStrRev(Bdd_Access, "\") + 1)
+                Table_Access = Mid(Bdd_Access, InStrRev(Bdd_Access.Replace("/", "\"), "\") + 1)
                 BddImport = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Bdd_Access)
                 BddImport.Open()
                 Dim RequeteExportMC As OleDb.OleDbCommand = BddTimbres.CreateCommand()

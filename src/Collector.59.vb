@@ -313,8 +313,8 @@ Partial Public Class Collector
             ' The folder is kept as chosen. The bare file name is stripped of characters because
             ' it also becomes the table name in SELECT INTO. Example: "Mes Activités (2).mdb"
             ' gives the table MesActivités2.
-            Dim Repertoire As Object = Mid(SaveFileDialog1.FileName, 1, InStrRev(SaveFileDialog1.FileName, "\"))
-            NewName = Mid(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName, "\") + 1, Len(SaveFileDialog1.FileName))
+            Dim Repertoire As Object = Mid(SaveFileDialog1.FileName, 1, InStrRev(SaveFileDialog1.FileName.Replace("/", "\"), "\"))
+            NewName = Mid(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName.Replace("/", "\"), "\") + 1, Len(SaveFileDialog1.FileName))
             NewName = NewName.Replace(".mdb", "")
             NewName = NewName.Replace(".MDB", "")
             NewName = NewName.Replace(".", "")

@@ -159,4 +159,40 @@ Public Class GestionTests
         Assert.True(File.Exists(Path.Combine(Dossier, "Archives", "Timbres1.mdb")))
     End Sub
 
+    <Fact>
+    Public Sub Exporter_les_activités_puis_les_réimporter_à_la_place_des_présentes()
+        Dim Fichier = Path.Combine(Dossier, "Budget2024.mdb")
+        If File.Exists(Fichier) Then File.Delete(Fichier)
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Ajouter_Activité(Fiche, "Revenu", "Bloc", "30", "25,5", "vente", #3/5/2024#)
+                  ' Le nom saisi perd ses blancs : il devient aussi le nom de l'unique table du fichier.
+                  Répondre(Path.Combine(Dossier, "Budget 2024.mdb"))
+                  Fiche.Bouton_ExportActivités.PerformClick()
+              End Sub)
+        Assert.Equal({"Carnet", "Bloc"}, Lignes("SELECT Description FROM Budget2024 ORDER BY Clef", "Budget2024.mdb"))
+        Assert.Equal({"Budget2024"}, Lignes("SELECT name FROM sqlite_master WHERE type = 'table' AND name <> 'sqlite_sequence'", "Budget2024.mdb"))
+
+        Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Album", "40", "0", "", #1/1/2024#)
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  ' Répondre « Non » garde les activités présentes.
+                  Répondre(Fichier, MsgBoxResult.No)
+                  Fiche.Bouton_ImportAccess.PerformClick()
+              End Sub)
+        Assert.Equal({"Album"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002"))
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Répondre(Fichier, MsgBoxResult.Yes)
+                  Fiche.Bouton_ImportAccess.PerformClick()
+                  Assert.Same(Fiche.TabPageBudget, Fiche.Onglets.SelectedTab)
+              End Sub)
+        Assert.Equal({"Dépense|Carnet|12,5|achat", "Revenu|Bloc|30|vente"},
+                     Lignes("SELECT ValeurCouleur, Description, CoteNeuf, Observation FROM Timbres WHERE Annee = 1002 ORDER BY Clef"))
+    End Sub
+
 End Class
