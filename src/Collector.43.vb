@@ -222,10 +222,10 @@ Partial Public Class Collector
                     ' ---------------------------------------------------------------------------------------------------------------------------
                     ' Sauvegarde la base de données evec le nom proposé par l'utilisateur
                     ' ---------------------------------------------------------------------------------------------------------------------------
-                    Dim Dossier As Object = Mid$(SaveFileDialog1.FileName, 1, InStrRev(SaveFileDialog1.FileName, "\"))
+                    Dim Dossier As Object = Mid$(SaveFileDialog1.FileName, 1, InStrRev(SaveFileDialog1.FileName.Replace("/", "\"), "\"))
                     ' Example: "...\France 1872-1926.mdb" gives Nom_Fichier "France1872_1926.mdb"
                     ' and table "France1872_1926". Spaces are removed before "-" turns into "_".
-                    Nom_Recherche_Actuelle = Mid$(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName, "\") + 1, Len(SaveFileDialog1.FileName))
+                    Nom_Recherche_Actuelle = Mid$(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName.Replace("/", "\"), "\") + 1, Len(SaveFileDialog1.FileName))
                     Nom_Recherche_Actuelle = Nom_Recherche_Actuelle.Replace(".mdb", "")
                     Nom_Recherche_Actuelle = Nom_Recherche_Actuelle.Replace(".MDB", "")
                     Nom_Recherche_Actuelle = Nom_Recherche_Actuelle.Replace(".", "")

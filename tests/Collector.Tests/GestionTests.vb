@@ -195,4 +195,47 @@ Public Class GestionTests
                      Lignes("SELECT ValeurCouleur, Description, CoteNeuf, Observation FROM Timbres WHERE Annee = 1002 ORDER BY Clef"))
     End Sub
 
+    <Fact>
+    Public Sub Importer_un_catalogue_ses_textes_d_album_et_ses_cotes()
+        ' Deux exports de la même recherche (tous les timbres de France, toutes années, album compris).
+        Dim Fiche = Démarrer_Programme("INSERT INTO Timbres (Numero, Annee, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Pays, Page) VALUES " &
+                                       "('1', 1900, 'Semeuse', 2, 1, 0, 0, 0, 'France', NULL), ('2', 1901, 'Blanc', 3, 1.5, 0, 0, 0, 'France', NULL), ('TEXTE1', 1000, 'Titre', 0, 0, 0, 0, 0, 'France', '1')")
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageRecherches
+                  Fiche.ListBox_Pays_Lots.SelectedItem = "France"
+                  Fiche.ListBox_Années.SelectedItem = "Toutes"
+                  Fiche.ListBox_Recherches.SelectedIndex = 39
+                  For Each Nom In {"COTES France.mdb", "Catalogue France.mdb"}
+                      Répondre(Path.Combine(Dossier, Nom), MsgBoxResult.Yes, MsgBoxResult.Yes)
+                      Fiche.Bouton_Exportmdb.PerformClick()
+                  Next
+              End Sub)
+        Dim Requête = "SELECT Numero, Description, CoteNeuf FROM Timbres ORDER BY Numero"
+        Fiche = Démarrer_Programme("INSERT INTO Timbres (Numero, Annee, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Pays, Page) VALUES " &
+                                   "('1', 1900, 'Ancienne', 1, 1, 0, 0, 0, 'France', NULL), ('TEXTE1', 1000, 'Vieux titre', 0, 0, 0, 0, 0, 'France', '1')")
+        ' Un fichier de COTES met à jour les timbres présents sans en ajouter.
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Répondre(Path.Combine(Dossier, "COTESFrance.mdb"))
+                  Fiche.Bouton_ImportAccess.PerformClick()
+                  Assert.Equal("Les cotes de 1 timbres ont été mises à jour.", Fiche.TextBox_Sauve.Text)
+              End Sub)
+        Assert.Equal({"1|Semeuse|2", "TEXTE1|Vieux titre|0"}, Lignes(Requête))
+        ' Le catalogue complet, avec ses pages d'album : le timbre manquant est ajouté, le texte d'album mis à jour.
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Répondre(Path.Combine(Dossier, "CatalogueFrance.mdb"), MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+                  Fiche.Bouton_ImportAccess.PerformClick()
+              End Sub)
+        Assert.Equal({"1|Semeuse|2", "2|Blanc|3", "TEXTE1|Titre|0"}, Lignes(Requête))
+        ' Une sauvegarde ExporterN.mdb est refusée.
+        SurUI(Sub()
+                  Appeler(Fiche, "Bouton_Sauvegarde_Click", Nothing, Nothing)
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Répondre(Path.Combine(Dossier, "Archives", "Exporter0.mdb"))
+                  Fiche.Bouton_ImportAccess.PerformClick()
+                  Assert.StartsWith("Import annulé", Fiche.TextBox_Sauve.Text)
+              End Sub)
+    End Sub
+
 End Class
