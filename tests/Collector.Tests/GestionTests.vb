@@ -40,6 +40,19 @@ Public Class GestionTests
         Objet.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Objet, Arguments)
     End Sub
 
+    ''' <summary>Ferme le programme (réponse donnée à l'archive proposée) puis le démarre de nouveau, sans rien remettre à neuf.</summary>
+    Private Shared Function Relancer(Fiche As Global.Collector.Collector, Réponse As MsgBoxResult) As Global.Collector.Collector
+        SurUI(Sub()
+                  Répondre(Réponse)
+                  Fiche.Close()
+              End Sub)
+        Return SurUI(Function()
+                         Dim Nouvelle = Global.Collector.My.MyProject.Forms.Collector
+                         Nouvelle.Show()
+                         Return Nouvelle
+                     End Function)
+    End Function
+
     <Fact>
     Public Sub Budget_ajouter_une_dépense_et_un_revenu_puis_les_totaux()
         Dim Fiche = Démarrer_Programme()
@@ -235,6 +248,37 @@ Public Class GestionTests
                   Répondre(Path.Combine(Dossier, "Archives", "Exporter0.mdb"))
                   Fiche.Bouton_ImportAccess.PerformClick()
                   Assert.StartsWith("Import annulé", Fiche.TextBox_Sauve.Text)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Renommer_la_collection_et_l_utilisateur_gardés_au_démarrage_suivant()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Fiche.TabControl_Bdd.SelectedTab = Fiche.Collections
+                  ' Un nom déjà pris (casse comprise) est refusé.
+                  Fiche.TextBox_Bdd.Text = "collection 2"
+                  Fiche.Bouton_Renommer_Bdd.PerformClick()
+                  Assert.Equal("Collection 1", Fiche.TextBox_Bdd.Text)
+                  Fiche.TextBox_Bdd.Text = "Europe"
+                  Fiche.Bouton_Renommer_Bdd.PerformClick()
+                  Assert.Equal("Europe", Fiche.CheckedList_Collections.Items(0))
+                  ' Choisir un des cinq utilisateurs le coche seul, puis le renommer.
+                  Fiche.CheckedList_Utilisateurs.SelectedIndex = 2
+                  Assert.Equal({"Utilisateur 3"}, Fiche.CheckedList_Utilisateurs.CheckedItems.Cast(Of String))
+                  Fiche.TextBox_Utilisateur.Text = "Marie"
+                  Fiche.Bouton_Renommer_Utilisateur.PerformClick()
+                  Assert.Equal(" PHILA-Collector - Europe / Marie", Fiche.Text)
+              End Sub)
+        Dim Ini = File.ReadAllLines(Path.Combine(Dossier, "Archives", "Timbres.ini"))
+        Assert.Equal({"Europe", "Europe", "Collection 2"}, Ini.Take(3))
+        Assert.Equal({"Marie", "Utilisateur 1", "Utilisateur 2", "Marie"}, Ini.Skip(11).Take(4))
+        Fiche = Relancer(Fiche, MsgBoxResult.No)
+        SurUI(Sub()
+                  Assert.Equal(" PHILA-Collector - Europe / Marie", Fiche.Text)
+                  Assert.Equal({"Europe"}, Fiche.CheckedList_Collections.CheckedItems.Cast(Of String))
+                  Assert.Equal({"Marie"}, Fiche.CheckedList_Utilisateurs.CheckedItems.Cast(Of String))
               End Sub)
     End Sub
 
