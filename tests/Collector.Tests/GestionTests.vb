@@ -282,4 +282,31 @@ Public Class GestionTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Fermer_archive_compacte_enregistre_les_préférences_et_tout_revient_au_démarrage()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Fiche.CheckBox_Loupe.Checked = True
+                  ' « Annuler » à l'archive proposée : le programme reste ouvert.
+                  Répondre(MsgBoxResult.Cancel)
+                  Fiche.Close()
+                  Assert.False(Fiche.IsDisposed)
+              End Sub)
+        Fiche = Relancer(Fiche, MsgBoxResult.Yes)
+        Try
+            Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002", "Archives/Exporter0.mdb"))
+            Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002", "Archives/Timbres0.mdb"))
+            Assert.False(File.Exists(Path.Combine(Dossier, "Archives", "Compact.mdb")))
+            Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002"))
+            SurUI(Sub()
+                      Assert.True(Fiche.CheckBox_Loupe.Checked)
+                      Assert.StartsWith("Restaurer la dernière archive manuelle Exporter0.mdb du ", Fiche.Label_Restaurer.Text)
+                  End Sub)
+        Finally
+            Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\PHILA-Collector", "Loupe", "Unchecked")
+        End Try
+    End Sub
+
 End Class
