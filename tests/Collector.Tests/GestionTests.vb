@@ -40,6 +40,19 @@ Public Class GestionTests
         Objet.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Objet, Arguments)
     End Sub
 
+    ''' <summary>Ferme le programme (réponse donnée à l'archive proposée) puis le démarre de nouveau, sans rien remettre à neuf.</summary>
+    Private Shared Function Relancer(Fiche As Global.Collector.Collector, Réponse As MsgBoxResult) As Global.Collector.Collector
+        SurUI(Sub()
+                  Répondre(Réponse)
+                  Fiche.Close()
+              End Sub)
+        Return SurUI(Function()
+                         Dim Nouvelle = Global.Collector.My.MyProject.Forms.Collector
+                         Nouvelle.Show()
+                         Return Nouvelle
+                     End Function)
+    End Function
+
     <Fact>
     Public Sub Budget_ajouter_une_dépense_et_un_revenu_puis_les_totaux()
         Dim Fiche = Démarrer_Programme()
@@ -157,6 +170,143 @@ Public Class GestionTests
         SurUI(Sub() Fiche.CheckedList_Collections.SelectedIndex = 0)
         Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002"))
         Assert.True(File.Exists(Path.Combine(Dossier, "Archives", "Timbres1.mdb")))
+    End Sub
+
+    <Fact>
+    Public Sub Exporter_les_activités_puis_les_réimporter_à_la_place_des_présentes()
+        Dim Fichier = Path.Combine(Dossier, "Budget2024.mdb")
+        If File.Exists(Fichier) Then File.Delete(Fichier)
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Ajouter_Activité(Fiche, "Revenu", "Bloc", "30", "25,5", "vente", #3/5/2024#)
+                  ' Le nom saisi perd ses blancs : il devient aussi le nom de l'unique table du fichier.
+                  Répondre(Path.Combine(Dossier, "Budget 2024.mdb"))
+                  Fiche.Bouton_ExportActivités.PerformClick()
+              End Sub)
+        Assert.Equal({"Carnet", "Bloc"}, Lignes("SELECT Description FROM Budget2024 ORDER BY Clef", "Budget2024.mdb"))
+        Assert.Equal({"Budget2024"}, Lignes("SELECT name FROM sqlite_master WHERE type = 'table' AND name <> 'sqlite_sequence'", "Budget2024.mdb"))
+
+        Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Album", "40", "0", "", #1/1/2024#)
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  ' Répondre « Non » garde les activités présentes.
+                  Répondre(Fichier, MsgBoxResult.No)
+                  Fiche.Bouton_ImportAccess.PerformClick()
+              End Sub)
+        Assert.Equal({"Album"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002"))
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Répondre(Fichier, MsgBoxResult.Yes)
+                  Fiche.Bouton_ImportAccess.PerformClick()
+                  Assert.Same(Fiche.TabPageBudget, Fiche.Onglets.SelectedTab)
+              End Sub)
+        Assert.Equal({"Dépense|Carnet|12,5|achat", "Revenu|Bloc|30|vente"},
+                     Lignes("SELECT ValeurCouleur, Description, CoteNeuf, Observation FROM Timbres WHERE Annee = 1002 ORDER BY Clef"))
+    End Sub
+
+    <Fact>
+    Public Sub Importer_un_catalogue_ses_textes_d_album_et_ses_cotes()
+        ' Deux exports de la même recherche (tous les timbres de France, toutes années, album compris).
+        Dim Fiche = Démarrer_Programme("INSERT INTO Timbres (Numero, Annee, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Pays, Page) VALUES " &
+                                       "('1', 1900, 'Semeuse', 2, 1, 0, 0, 0, 'France', NULL), ('2', 1901, 'Blanc', 3, 1.5, 0, 0, 0, 'France', NULL), ('TEXTE1', 1000, 'Titre', 0, 0, 0, 0, 0, 'France', '1')")
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageRecherches
+                  Fiche.ListBox_Pays_Lots.SelectedItem = "France"
+                  Fiche.ListBox_Années.SelectedItem = "Toutes"
+                  Fiche.ListBox_Recherches.SelectedIndex = 39
+                  For Each Nom In {"COTES France.mdb", "Catalogue France.mdb"}
+                      Répondre(Path.Combine(Dossier, Nom), MsgBoxResult.Yes, MsgBoxResult.Yes)
+                      Fiche.Bouton_Exportmdb.PerformClick()
+                  Next
+              End Sub)
+        Dim Requête = "SELECT Numero, Description, CoteNeuf FROM Timbres ORDER BY Numero"
+        Fiche = Démarrer_Programme("INSERT INTO Timbres (Numero, Annee, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Pays, Page) VALUES " &
+                                   "('1', 1900, 'Ancienne', 1, 1, 0, 0, 0, 'France', NULL), ('TEXTE1', 1000, 'Vieux titre', 0, 0, 0, 0, 0, 'France', '1')")
+        ' Un fichier de COTES met à jour les timbres présents sans en ajouter.
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Répondre(Path.Combine(Dossier, "COTESFrance.mdb"))
+                  Fiche.Bouton_ImportAccess.PerformClick()
+                  Assert.Equal("Les cotes de 1 timbres ont été mises à jour.", Fiche.TextBox_Sauve.Text)
+              End Sub)
+        Assert.Equal({"1|Semeuse|2", "TEXTE1|Vieux titre|0"}, Lignes(Requête))
+        ' Le catalogue complet, avec ses pages d'album : le timbre manquant est ajouté, le texte d'album mis à jour.
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Répondre(Path.Combine(Dossier, "CatalogueFrance.mdb"), MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+                  Fiche.Bouton_ImportAccess.PerformClick()
+              End Sub)
+        Assert.Equal({"1|Semeuse|2", "2|Blanc|3", "TEXTE1|Titre|0"}, Lignes(Requête))
+        ' Une sauvegarde ExporterN.mdb est refusée.
+        SurUI(Sub()
+                  Appeler(Fiche, "Bouton_Sauvegarde_Click", Nothing, Nothing)
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Répondre(Path.Combine(Dossier, "Archives", "Exporter0.mdb"))
+                  Fiche.Bouton_ImportAccess.PerformClick()
+                  Assert.StartsWith("Import annulé", Fiche.TextBox_Sauve.Text)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Renommer_la_collection_et_l_utilisateur_gardés_au_démarrage_suivant()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageImport
+                  Fiche.TabControl_Bdd.SelectedTab = Fiche.Collections
+                  ' Un nom déjà pris (casse comprise) est refusé.
+                  Fiche.TextBox_Bdd.Text = "collection 2"
+                  Fiche.Bouton_Renommer_Bdd.PerformClick()
+                  Assert.Equal("Collection 1", Fiche.TextBox_Bdd.Text)
+                  Fiche.TextBox_Bdd.Text = "Europe"
+                  Fiche.Bouton_Renommer_Bdd.PerformClick()
+                  Assert.Equal("Europe", Fiche.CheckedList_Collections.Items(0))
+                  ' Choisir un des cinq utilisateurs le coche seul, puis le renommer.
+                  Fiche.CheckedList_Utilisateurs.SelectedIndex = 2
+                  Assert.Equal({"Utilisateur 3"}, Fiche.CheckedList_Utilisateurs.CheckedItems.Cast(Of String))
+                  Fiche.TextBox_Utilisateur.Text = "Marie"
+                  Fiche.Bouton_Renommer_Utilisateur.PerformClick()
+                  Assert.Equal(" PHILA-Collector - Europe / Marie", Fiche.Text)
+              End Sub)
+        Dim Ini = File.ReadAllLines(Path.Combine(Dossier, "Archives", "Timbres.ini"))
+        Assert.Equal({"Europe", "Europe", "Collection 2"}, Ini.Take(3))
+        Assert.Equal({"Marie", "Utilisateur 1", "Utilisateur 2", "Marie"}, Ini.Skip(11).Take(4))
+        Fiche = Relancer(Fiche, MsgBoxResult.No)
+        SurUI(Sub()
+                  Assert.Equal(" PHILA-Collector - Europe / Marie", Fiche.Text)
+                  Assert.Equal({"Europe"}, Fiche.CheckedList_Collections.CheckedItems.Cast(Of String))
+                  Assert.Equal({"Marie"}, Fiche.CheckedList_Utilisateurs.CheckedItems.Cast(Of String))
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Fermer_archive_compacte_enregistre_les_préférences_et_tout_revient_au_démarrage()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  Ajouter_Activité(Fiche, "Dépense", "Carnet", "12,50", "20", "achat", #3/2/2024#)
+                  Fiche.CheckBox_Loupe.Checked = True
+                  ' « Annuler » à l'archive proposée : le programme reste ouvert.
+                  Répondre(MsgBoxResult.Cancel)
+                  Fiche.Close()
+                  Assert.False(Fiche.IsDisposed)
+              End Sub)
+        Fiche = Relancer(Fiche, MsgBoxResult.Yes)
+        Try
+            Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002", "Archives/Exporter0.mdb"))
+            Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002", "Archives/Timbres0.mdb"))
+            Assert.False(File.Exists(Path.Combine(Dossier, "Archives", "Compact.mdb")))
+            Assert.Equal({"Carnet"}, Lignes("SELECT Description FROM Timbres WHERE Annee = 1002"))
+            SurUI(Sub()
+                      Assert.True(Fiche.CheckBox_Loupe.Checked)
+                      Assert.StartsWith("Restaurer la dernière archive manuelle Exporter0.mdb du ", Fiche.Label_Restaurer.Text)
+                  End Sub)
+        Finally
+            Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\PHILA-Collector", "Loupe", "Unchecked")
+        End Try
     End Sub
 
 End Class
