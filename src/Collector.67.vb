@@ -473,7 +473,7 @@ Partial Public Class Collector
                 If Not Directory.Exists(Rep) Then
                     Directory.CreateDirectory(Rep)
                 End If
-                File.Copy(FichierJPG, FichierPhotoCopy, True)
+                File.Copy(MyFiles(0).ToString, FichierPhotoCopy, True)
                 Mise_A_Jour_Image_Perso("P")
                 ImagePerso = "P"
             Catch ex As Exception
@@ -508,7 +508,7 @@ Partial Public Class Collector
                     RésolutionImageCopy = PictureBox_Timbre.Image.HorizontalResolution
                 End If
                 PictureBox_Timbre.Image = BmpImage
-                PictureBox_Timbre.ImageLocation = FichierPhotoCopy.Replace(".JPG", ".jpg")
+                PictureBox_Timbre.ImageLocation = FichierPhotoCopy.Replace(".JPG", ".jpg").Replace("\", "/")
                 ' The folder comes from the front picture's path; the back picture differs only by
                 ' file name and case, which Windows treats as the same folder.
                 Dim PositionAntiSlash As Object = InStrRev(FichierPhoto, "\")
@@ -516,7 +516,7 @@ Partial Public Class Collector
                 If Not Directory.Exists(Rep) Then
                     Directory.CreateDirectory(Rep)
                 End If
-                BmpImage.Save(FichierPhotoCopy.Replace(".JPG", ".jpg"), ImageFormat.Jpeg)
+                BmpImage.Save(FichierPhotoCopy.Replace(".JPG", ".jpg").Replace("\", "/"), ImageFormat.Jpeg)
                 Mise_A_Jour_Image_Perso("P")
                 ImagePerso = "P"
             Catch ex As Exception
