@@ -353,8 +353,8 @@ NEXT_TEXTE:
         ' The placeholder image is never deleted.
         If InStr(Fichier_JPG, "MANQUANT") Then Exit Sub
         Try
-            If System.IO.File.Exists(Fichier_JPG.ToLower.Replace(".jpg", "-d.jpg")) = True Then System.IO.File.Delete(Fichier_JPG.ToLower.Replace(".jpg", "-d.jpg"))
-            If System.IO.File.Exists(Fichier_JPG.ToLower) = True Then System.IO.File.Delete(Fichier_JPG.ToLower)
+            If System.IO.File.Exists(Fichier_JPG.Replace(".jpg", "-D.jpg")) = True Then System.IO.File.Delete(Fichier_JPG.Replace(".jpg", "-D.jpg"))
+            If System.IO.File.Exists(Fichier_JPG) = True Then System.IO.File.Delete(Fichier_JPG)
             Mise_A_Jour_Image_Perso("X")
             ' Replaces every "photos" in the lowercased path.
             Chemin_Mini = Fichier_JPG.ToLower.Replace("photos", "miniatures")

@@ -276,4 +276,45 @@ Public Class FicheTests
         Assert.Equal(60, Largeur_Photo(Fiche))
     End Sub
 
+    <Fact>
+    Public Sub Les_photos_de_l_année_se_marquent_personnelles_et_le_verso_s_efface()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  For Each Numéro In {"1", "2", "3"} : Ajouter(Fiche, "France", "1950", Numéro) : Next
+              End Sub)
+        Dim Photos = Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France")).FullName
+        For Each Nom In {"N1.jpg", "N1-D.jpg", "N2-D.jpg", "N3.jpg"}
+            Using Image As New Bitmap(60, 40) : Image.Save(Path.Combine(Photos, Nom), Imaging.ImageFormat.Jpeg) : End Using
+        Next
+        Lire("UPDATE Timbres SET NbTbrTotal = 1 WHERE Numero <> '3'")
+        SurUI(Sub()
+                  Fiche.Liste_Années.SelectedItem = 1950.0
+                  Fiche.MarquerLesImagesCommepersonnellesToolStripMenuItem.PerformClick()
+              End Sub)
+        Assert.Equal({"XXXXQ0P", "XXXXQ0P", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
+        ' Le verso effacé, le timbre reste personnel tant que son recto existe.
+        SurUI(Sub()
+                  Fiche.Liste_Timbres.SelectedIndex = 0
+                  Fiche.Bouton_Image2.PerformClick()
+                  Fiche.ToolStripMenuItem42.PerformClick()
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Fiche.Liste_Timbres.SelectedIndex = 1
+                  Fiche.Bouton_Image2.PerformClick()
+                  Fiche.ToolStripMenuItem42.PerformClick()
+              End Sub)
+        Assert.Equal({"N1.jpg", "N3.jpg"}, Directory.GetFiles(Photos).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Equal({"XXXXQ0P", "XXXXQ0X", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
+        ' Recto et verso supprimés ensemble.
+        File.Copy(Path.Combine(Photos, "N1.jpg"), Path.Combine(Photos, "N1-D.jpg"))
+        SurUI(Sub()
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Fiche.Liste_Timbres.SelectedIndex = 0
+                  Fiche.ConfirmerToolStripMenuItem8.PerformClick()
+              End Sub)
+        Assert.Equal({"N3.jpg"}, Directory.GetFiles(Photos).Select(Function(f) Path.GetFileName(f)))
+        Assert.Equal({"XXXXQ0X", "XXXXQ0X", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
+    End Sub
+
 End Class
