@@ -281,10 +281,10 @@ Partial Public Class Collector
 
             FileName = foundFile
 
-            nba = InStrRev(FileName, "\")
+            nba = InStrRev(FileName.Replace("/", "\"), "\")
             FileName = Microsoft.VisualBasic.Right(FileName, FileName.ToString.Length - nba - 1)
             NomFichier = FileName
-            NumPhoto = FileName.ToString.Replace(".jpg", "").Replace(".JPG", "") ', retirer l'extension du fichier
+            NumPhoto = FileName.ToString.Replace("-D.jpg", "").Replace(".jpg", "").Replace(".JPG", "") ', retirer l'extension du fichier
 
             ' Requete 1 : récupérer la clef
             Query_Album = BddTimbres.CreateCommand

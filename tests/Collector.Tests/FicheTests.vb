@@ -317,4 +317,32 @@ Public Class FicheTests
         Assert.Equal({"XXXXQ0X", "XXXXQ0X", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
     End Sub
 
+    <Fact>
+    Public Sub L_administrateur_écarte_les_photos_sans_timbre()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  For Each Numéro In {"1", "2", "2"} : Ajouter(Fiche, "France", "1950", Numéro) : Next
+              End Sub)
+        Dim Photos = Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France")).FullName
+        For Each Nom In {"N1.jpg", "N1-D.jpg", "N7.jpg", "N7-D.jpg"}
+            File.WriteAllText(Path.Combine(Photos, Nom), "")
+        Next
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageRecherches
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageAccueil
+                  Cliquer(Fiche.Label_Admin)
+                  Fiche.TextBox_Pseudo.Text = "admin"
+                  Fiche.MaskedTextBox_Motdepasse.Text = "pacomoki"
+                  Appeler(Fiche, "MaskedTextBox_Motdepasse_Leave")
+                  Fiche.ListBox_Pays_Lots.SelectedItem = "France"
+                  Fiche.Bouton_Img_NA.PerformClick()
+              End Sub)
+        Assert.Equal({"Collector : 4 fichier(s) à traiter", "Collector : Numéro(s) en double :  / 2"}, Vues)
+        ' Les photos du timbre 1, recto et verso, restent ; celles du 7 vont, sans leur "N", dans Temp-France.
+        Assert.Equal({"N1-D.jpg", "N1.jpg"}, Directory.GetFiles(Photos).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
+        Assert.Equal({"7-D.jpg", "7.jpg"}, Directory.GetFiles(Path.Combine(Dossier, "Photos", "Temp-France")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
+    End Sub
+
 End Class
