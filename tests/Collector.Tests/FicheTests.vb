@@ -241,4 +241,108 @@ Public Class FicheTests
         Assert.Equal({"XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres"))
     End Sub
 
+    <Fact>
+    Public Sub Une_photo_se_colle_du_presse_papier_et_s_y_copie()
+        Dim Fiche = Démarrer_Programme()
+        Dim Scan = Path.Combine(Dossier, "Scan.jpg")
+        Using Image As New Bitmap(60, 40) : Image.Save(Scan, Imaging.ImageFormat.Jpeg) : End Using
+        Dim Photo = Path.Combine(Dossier, "Photos", "France", "N1.jpg")
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  Ajouter(Fiche, "France", "1950", "1")
+                  Clipboard.SetText("texte")
+                  Fiche.Picture_ContextMenuStrip2.PerformClick()
+              End Sub)
+        Assert.EndsWith("Le presse papier ne contient pas d'image." & vbCrLf & "Opération abandonnée.", Vues.Last)
+        Assert.False(File.Exists(Photo))
+        ' Un fichier copié (dont le chemin a des majuscules) devient la photo du timbre.
+        SurUI(Sub()
+                  Clipboard.SetFileDropList(New Specialized.StringCollection From {Scan})
+                  Fiche.Picture_ContextMenuStrip2.PerformClick()
+              End Sub)
+        Assert.True(File.Exists(Photo))
+        Assert.Equal({"XXXXQ0P"}, Lire("SELECT Utilisateur3 FROM Timbres"))
+        Assert.Equal(60, Largeur_Photo(Fiche))
+        ' Copier l'image la met au presse-papiers (que Mono ne sait pas relire en image).
+        SurUI(Sub()
+                  Fiche.CopierImageToolStripMenuItem.PerformClick()
+                  Assert.True(Clipboard.ContainsImage)
+                  Clipboard.SetFileDropList(New Specialized.StringCollection From {Scan})
+                  Fiche.Bouton_Image2.PerformClick()
+                  Fiche.Picture_ContextMenuStrip2.PerformClick()
+              End Sub)
+        Assert.True(File.Exists(Path.Combine(Dossier, "Photos", "France", "N1-D.jpg")))
+        Assert.Equal(60, Largeur_Photo(Fiche))
+    End Sub
+
+    <Fact>
+    Public Sub Les_photos_de_l_année_se_marquent_personnelles_et_le_verso_s_efface()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  For Each Numéro In {"1", "2", "3"} : Ajouter(Fiche, "France", "1950", Numéro) : Next
+              End Sub)
+        Dim Photos = Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France")).FullName
+        For Each Nom In {"N1.jpg", "N1-D.jpg", "N2-D.jpg", "N3.jpg"}
+            Using Image As New Bitmap(60, 40) : Image.Save(Path.Combine(Photos, Nom), Imaging.ImageFormat.Jpeg) : End Using
+        Next
+        Lire("UPDATE Timbres SET NbTbrTotal = 1 WHERE Numero <> '3'")
+        SurUI(Sub()
+                  Fiche.Liste_Années.SelectedItem = 1950.0
+                  Fiche.MarquerLesImagesCommepersonnellesToolStripMenuItem.PerformClick()
+              End Sub)
+        Assert.Equal({"XXXXQ0P", "XXXXQ0P", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
+        ' Le verso effacé, le timbre reste personnel tant que son recto existe.
+        SurUI(Sub()
+                  Fiche.Liste_Timbres.SelectedIndex = 0
+                  Fiche.Bouton_Image2.PerformClick()
+                  Fiche.ToolStripMenuItem42.PerformClick()
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Fiche.Liste_Timbres.SelectedIndex = 1
+                  Fiche.Bouton_Image2.PerformClick()
+                  Fiche.ToolStripMenuItem42.PerformClick()
+              End Sub)
+        Assert.Equal({"N1.jpg", "N3.jpg"}, Directory.GetFiles(Photos).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Equal({"XXXXQ0P", "XXXXQ0X", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
+        ' Recto et verso supprimés ensemble.
+        File.Copy(Path.Combine(Photos, "N1.jpg"), Path.Combine(Photos, "N1-D.jpg"))
+        SurUI(Sub()
+                  Fiche.Liste_Timbres.ClearSelected()
+                  Fiche.Liste_Timbres.SelectedIndex = 0
+                  Fiche.ConfirmerToolStripMenuItem8.PerformClick()
+              End Sub)
+        Assert.Equal({"N3.jpg"}, Directory.GetFiles(Photos).Select(Function(f) Path.GetFileName(f)))
+        Assert.Equal({"XXXXQ0X", "XXXXQ0X", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
+    End Sub
+
+    <Fact>
+    Public Sub L_administrateur_écarte_les_photos_sans_timbre()
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
+                  Fiche.TabControl_Fiche.SelectedIndex = 0
+                  For Each Numéro In {"1", "2", "2"} : Ajouter(Fiche, "France", "1950", Numéro) : Next
+              End Sub)
+        Dim Photos = Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France")).FullName
+        For Each Nom In {"N1.jpg", "N1-D.jpg", "N7.jpg", "N7-D.jpg"}
+            File.WriteAllText(Path.Combine(Photos, Nom), "")
+        Next
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageRecherches
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageAccueil
+                  Cliquer(Fiche.Label_Admin)
+                  Fiche.TextBox_Pseudo.Text = "admin"
+                  Fiche.MaskedTextBox_Motdepasse.Text = "pacomoki"
+                  Appeler(Fiche, "MaskedTextBox_Motdepasse_Leave")
+                  Fiche.ListBox_Pays_Lots.SelectedItem = "France"
+                  Fiche.Bouton_Img_NA.PerformClick()
+              End Sub)
+        Assert.Equal({"Collector : 4 fichier(s) à traiter", "Collector : Numéro(s) en double :  / 2"}, Vues)
+        ' Les photos du timbre 1, recto et verso, restent ; celles du 7 vont, sans leur "N", dans Temp-France.
+        Assert.Equal({"N1-D.jpg", "N1.jpg"}, Directory.GetFiles(Photos).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
+        Assert.Equal({"7-D.jpg", "7.jpg"}, Directory.GetFiles(Path.Combine(Dossier, "Photos", "Temp-France")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
+    End Sub
+
 End Class
