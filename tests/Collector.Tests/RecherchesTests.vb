@@ -1,0 +1,88 @@
+Imports Mono.Data.Sqlite
+
+''' <summary>
+''' Onglet Recherches : recherches prédéfinies, recherche de texte, filtres, travail dans la grille
+''' et exports, sur quelques timbres de deux pays, possédés ou non.
+''' </summary>
+Public Class RecherchesTests
+
+    ''' <summary>Timbres de l'essai : Clef 1-4 France (2000, 2001), 5-6 Monaco (2000).</summary>
+    Private Const Timbres As String =
+        "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, Page) VALUES " &
+        "('1', 2000, '3,00 F rouge', 'Étoile de Noël', 1.5, 0.5, 2, 1, 1.2, 'coin daté', 'France', '12'), " &
+        "('2', 2000, '4,50 F bleu', 'Marianne', 2, 1, 0, 0, 0, NULL, 'France', '12'), " &
+        "('3', 2001, '0,46 € vert', 'Château de Pau', 1, 0.3, 3, 0, 0.8, NULL, 'France', '13'), " &
+        "('A 4', 2001, '0,53 € jaune', 'Étoile filante', 3, 2, 0, 0, 0, NULL, 'France', NULL), " &
+        "('10', 2000, '5,00 F gris', 'Prince Rainier', 2.5, 1, 1, 1, 2, NULL, 'Monaco', NULL), " &
+        "('11', 2000, '6,00 F brun', 'Grand Prix', 4, 3, 0, 0, 0, NULL, 'Monaco', NULL)"
+
+    Private Shared Function Base() As SqliteConnection
+        Dim c As New SqliteConnection("Data Source=" & Path.Combine(Dossier, "Timbres.mdb"))
+        c.Open()
+        Return c
+    End Function
+
+    Private Shared Function Lire(Sql As String) As Object
+        Using c = Base(), Cde = New SqliteCommand(Sql, c)
+            Return Cde.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>Installation neuve avec les timbres de l'essai, relancée pour que les listes les chargent, sur l'onglet Recherches.</summary>
+    Private Shared Function Démarrer() As Global.Collector.Collector
+        Dim Fiche = Démarrer_Programme()
+        SurUI(Sub() Fiche.Dispose())
+        Using c = Base(), Cde = New SqliteCommand(Timbres, c)
+            Cde.ExecuteNonQuery()
+        End Using
+        Fiche = SurUI(Function()
+                          Dim F = Global.Collector.My.MyProject.Forms.Collector
+                          F.Show()
+                          F.Onglets.SelectedTab = F.TabPageRecherches
+                          Return F
+                      End Function)
+        Return Fiche
+    End Function
+
+    ''' <summary>Choisit le pays, l'année (0 = Toutes) et la recherche comme à la souris.</summary>
+    Private Shared Sub Chercher(Fiche As Global.Collector.Collector, Pays As String, Année As Integer, Recherche As Integer)
+        Fiche.ListBox_Pays_Lots.ClearSelected()
+        Fiche.ListBox_Pays_Lots.SelectedItem = Pays
+        Fiche.ListBox_Années.ClearSelected()
+        Fiche.ListBox_Années.SelectedIndex = Année
+        Fiche.ListBox_Recherches.SelectedIndex = Recherche
+    End Sub
+
+    ''' <summary>Numéros des lignes visibles de la grille.</summary>
+    Private Shared Function Numéros(Fiche As Global.Collector.Collector) As String
+        Return String.Join(" ", Fiche.DataGrid_Listes.Rows.Cast(Of DataGridViewRow).Where(Function(r) r.Visible).Select(Function(r) CStr(r.Cells(1).Value)))
+    End Function
+
+    <Fact>
+    Public Sub Les_recherches_prédéfinies_donnent_les_timbres_de_leur_libellé()
+        Dim Fiche = Démarrer()
+        Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France"))
+        File.Copy(Path.Combine(Dossier, "Photos", "MANQUANT.JPG"), Path.Combine(Dossier, "Photos", "France", "N1.jpg"), True)
+        SurUI(Sub()
+                  Assert.Equal({"France", "Monaco"}, Fiche.ListBox_Pays_Lots.Items.Cast(Of Object).Select(Function(o) CStr(o)))
+                  Chercher(Fiche, "France", 1, 0)
+                  Assert.Equal("2", Numéros(Fiche))
+                  Assert.Contains("France / 2000 / Timbres manquants", Fiche.TextBox_Résultat.Text)
+                  Assert.Contains("Nb de références extraites : 1", Fiche.TextBox_Résultat.Text)
+                  ' Pays, année (0 = Toutes), recherche : numéros attendus.
+                  For Each Cas In {({"France", 0, 0}, "2 A 4"), ({"France", 0, 1}, "2 A 4"), ({"France", 0, 2}, "2 3 A 4"),
+                                   ({"France", 0, 3}, "A 4"), ({"France", 0, 11}, "1 3"), ({"France", 0, 12}, "1 3"),
+                                   ({"France", 0, 13}, "1"), ({"France", 2, 14}, "3"), ({"France", 0, 31}, "A 4"),
+                                   ({"France", 0, 37}, "1"), ({"France", 0, 38}, "2 3 A 4"), ({"France", 0, 39}, "1 2 3 A 4"),
+                                   ({"Monaco", 0, 14}, "10"), ({"Monaco", 1, 0}, "11")}
+                      Chercher(Fiche, Cas.Item1(0), Cas.Item1(1), Cas.Item1(2))
+                      Assert.True(Cas.Item2 = Numéros(Fiche), $"{String.Join("/", Cas.Item1)} : {Numéros(Fiche)}")
+                  Next
+                  Chercher(Fiche, "France", 0, 14)
+                  Assert.Contains("Nb de timbres possédés : 5 dont 4 N** et 1 Obl.", Fiche.TextBox_Résultat.Text)
+                  Assert.Contains("Nb de références possédées : 2 N**, 1 Obl.", Fiche.TextBox_Résultat.Text)
+                  Assert.True(Fiche.Bouton_Exportcsv.Enabled)
+              End Sub)
+    End Sub
+
+End Class
