@@ -85,4 +85,30 @@ Public Class RecherchesTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub La_recherche_de_texte_ignore_les_accents_sauf_en_texte_exact()
+        Dim Fiche = Démarrer()
+        SurUI(Sub()
+                  Chercher(Fiche, "France", 0, 23)
+                  Assert.True(Fiche.Bouton_Rechercher.Enabled)
+                  Fiche.ComboBox_Texte_Saisi.Text = "etoile"
+                  Fiche.Bouton_Rechercher.PerformClick()
+                  Assert.Equal("1 A 4", Numéros(Fiche))
+                  Assert.Contains("France / Toutes / Description contenant « etoile »", Fiche.TextBox_Résultat.Text)
+                  Fiche.CheckBox_Texte_Exact.Checked = True
+                  Assert.Equal("", Numéros(Fiche))
+                  Fiche.ComboBox_Texte_Saisi.Text = "Étoile de"
+                  Fiche.Bouton_Rechercher.PerformClick()
+                  Assert.Equal("1", Numéros(Fiche))
+                  Fiche.CheckBox_Texte_Exact.Checked = False
+                  ' Critères : numéro commençant par, cote inférieure à, page.
+                  For Each Cas In {(18, "A", "A 4"), (20, "1", "1 3"), (19, "12", "1 2")}
+                      Fiche.ListBox_Recherches.SelectedIndex = Cas.Item1
+                      Fiche.ComboBox_Texte_Saisi.Text = Cas.Item2
+                      Fiche.Bouton_Rechercher.PerformClick()
+                      Assert.True(Cas.Item3 = Numéros(Fiche), $"{Cas.Item1} : {Numéros(Fiche)}")
+                  Next
+              End Sub)
+    End Sub
+
 End Class
