@@ -3576,6 +3576,7 @@ Partial Class Collector
         '
         Me.Clef.HeaderText = "Clef"
         Me.Clef.Name = "Clef"
+        Me.Clef.ReadOnly = True
         Me.Clef.Width = 50
         Me.Clef.Visible = False
         '
@@ -3583,12 +3584,14 @@ Partial Class Collector
         '
         Me.Numero_Timbre.HeaderText = "Numéro"
         Me.Numero_Timbre.Name = "Numero_Timbre"
+        Me.Numero_Timbre.ReadOnly = True
         Me.Numero_Timbre.Width = 60
         '
         'Année
         '
         Me.Année.HeaderText = "Année"
         Me.Année.Name = "Année"
+        Me.Année.ReadOnly = True
         Me.Année.Width = 50
         '
         'ValeurCouleur
@@ -3655,6 +3658,7 @@ Partial Class Collector
         '
         Me.Valeur.HeaderText = "Valeur"
         Me.Valeur.Name = "Valeur"
+        Me.Valeur.ReadOnly = True
         Me.Valeur.Width = 60
         '
         'Série
@@ -3667,6 +3671,7 @@ Partial Class Collector
         '
         Me.Achat.HeaderText = "Achat"
         Me.Achat.Name = "Achat"
+        Me.Achat.ReadOnly = True
         Me.Achat.Width = 40
         '
         'Vente
@@ -3679,6 +3684,7 @@ Partial Class Collector
         '
         Me.Pays.HeaderText = "Pays"
         Me.Pays.Name = "Pays"
+        Me.Pays.ReadOnly = True
         Me.Pays.Width = 80
         '
         'OBS
@@ -3691,12 +3697,14 @@ Partial Class Collector
         '
         Me.Photo_Rechercher.HeaderText = "Photo"
         Me.Photo_Rechercher.Name = "Photo_Rechercher"
+        Me.Photo_Rechercher.ReadOnly = True
         Me.Photo_Rechercher.Width = 100
         '
         'Lot
         '
         Me.Lot.HeaderText = "Thématique"
         Me.Lot.Name = "Lot"
+        Me.Lot.ReadOnly = True
         Me.Lot.Width = 80
         '
         'DataGrid_Activités

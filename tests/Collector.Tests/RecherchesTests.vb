@@ -111,4 +111,57 @@ Public Class RecherchesTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Chaque_filtre_montre_les_lignes_que_son_texte_nomme()
+        Dim Fiche = Démarrer()
+        SurUI(Sub()
+                  Chercher(Fiche, "France", 0, 39)
+                  Assert.True(Fiche.ComboBox_Filtrer_Recherche.Enabled)
+                  ' Lignes : 1 (1 N, 1 Obl.), 2 (aucun), 3 (3 N), A 4 (aucun).
+                  Dim Attendus = {"1 2 3 A 4", "2 A 4", "2 3 A 4", "2 A 4", "2 3 A 4", "1", "1 3", "1 3", "1", "", "3", "3", "", "1 2 3 A 4"}
+                  For i = 1 To 13
+                      Fiche.ComboBox_Filtrer_Recherche.SelectedIndex = i Mod 13
+                      Assert.True(Attendus(i) = Numéros(Fiche), $"{Fiche.ComboBox_Filtrer_Recherche.Text} : {Numéros(Fiche)}")
+                  Next
+                  Fiche.ComboBox_Filtrer_Recherche.SelectedIndex = 7
+                  Assert.Contains("Nb de références extraites : 2", Fiche.TextBox_Résultat.Text)
+                  Assert.Contains("Nb de timbres possédés : 5 dont 4 N** et 1 Obl.", Fiche.TextBox_Résultat.Text)
+              End Sub)
+    End Sub
+
+    ''' <summary>Saisie dans une cellule : l'entrée dans la cellule, la valeur tapée, puis la fin de saisie de la grille.</summary>
+    Private Shared Sub Saisir(Fiche As Global.Collector.Collector, Colonne As Integer, Ligne As Integer, Texte As String)
+        Fiche.DataGrid_Listes.CurrentCell = Fiche.DataGrid_Listes.Item(Colonne, Ligne)
+        Fiche.DataGrid_Listes.CurrentCell.Value = Texte
+        Fiche.GetType.GetMethod("DataGrid_Listes_CellEndEdit", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Fiche, {Fiche.DataGrid_Listes, New DataGridViewCellEventArgs(Colonne, Ligne)})
+    End Sub
+
+    <Fact>
+    Public Sub Les_saisies_et_les_comptes_de_la_grille_vont_dans_la_base()
+        Dim Fiche = Démarrer()
+        SurUI(Sub()
+                  Chercher(Fiche, "France", 0, 39)
+                  Saisir(Fiche, 5, 0, "2.5")
+                  Saisir(Fiche, 9, 0, "24.7x30")
+                  Saisir(Fiche, 18, 0, "coin 13")
+                  Saisir(Fiche, 11, 1, "3")
+                  Assert.Equal("2,5|24x30|coin 13", Lire("SELECT CoteNeuf || '|' || IFNULL(Numero2,'?') || '|' || IFNULL(Observation,'?') FROM Timbres WHERE Clef = 1").ToString.Replace(".", ","))
+                  Assert.Equal("3|0", Lire("SELECT NbTbrTotal || '|' || NbOblitere FROM Timbres WHERE Clef = 2"))
+                  Assert.Equal(6D, Fiche.DataGrid_Listes.Item(13, 1).Value)
+                  ' Le numéro et l'année ne s'écrivent pas depuis la grille.
+                  Assert.True(Fiche.DataGrid_Listes.Item(1, 0).ReadOnly And Fiche.DataGrid_Listes.Item(2, 0).ReadOnly)
+                  Fiche.DataGrid_Listes.CurrentCell = Fiche.DataGrid_Listes.Item(1, 2)
+                  Fiche.ToolStripGrille_AjoutNeuf.PerformClick()
+                  Fiche.ToolStripGrille_AjoutOblit.PerformClick()
+                  Assert.Equal("5|1", Lire("SELECT NbTbrTotal || '|' || NbOblitere FROM Timbres WHERE Clef = 3"))
+                  Fiche.ToolStripGrille_NeufTous.PerformClick()
+                  Fiche.ToolStripGrille_OblitTous.PerformClick()
+                  Assert.Equal("18|6", Lire("SELECT SUM(NbTbrTotal) || '|' || SUM(NbOblitere) FROM Timbres WHERE Pays = 'France'"))
+                  Fiche.ToolStripGrille_SoustraireNeufTous.PerformClick()
+                  Fiche.ToolStripGrille_SoustraireOblitTous.PerformClick()
+                  Assert.Equal("10|2", Lire("SELECT SUM(NbTbrTotal) || '|' || SUM(NbOblitere) FROM Timbres WHERE Pays = 'France'"))
+                  Assert.Contains("Nb de timbres possédés : 10 dont 8 N** et 2 Obl.", Fiche.TextBox_Résultat.Text)
+              End Sub)
+    End Sub
+
 End Class
