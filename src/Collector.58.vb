@@ -284,6 +284,8 @@ Partial Public Class Collector
 
         ' Zp keeps the folder with its trailing "\". Zc is the bare file name cleaned below, e.g.
         ' "Tous Pays-2.txt" becomes "Tous_Pays_2".
+        ' Sous Mono, le chemin rendu par la boîte de dialogue est séparé par des « / ».
+        SaveFileDialog1.FileName = SaveFileDialog1.FileName.Replace("/", "\")
         Zp = Microsoft.VisualBasic.Mid(SaveFileDialog1.FileName, 1, InStrRev(SaveFileDialog1.FileName, "\"))
         Zc = Microsoft.VisualBasic.Mid(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName, "\") + 1, Len(SaveFileDialog1.FileName))
         Zc = Zc.Replace(".txt", "")

@@ -70,7 +70,11 @@ Public Module Programme
             SyncLock Réponses
                 If Réponses.Count > 0 Then Réponse = Réponses.Dequeue()
             End SyncLock
-            If TypeOf Réponse Is String Then
+            If TypeOf Réponse Is String AndAlso Not Tous(f).OfType(Of TextBox).Any Then
+                ' Boîte de fichier de Mono : le chemin dans la zone du nom, puis son bouton Enregistrer ou Ouvrir.
+                Tous(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Réponse
+                CType(f.AcceptButton, Button).PerformClick()
+            ElseIf TypeOf Réponse Is String Then
                 Dim Saisie = Tous(f).OfType(Of TextBox).First
                 Saisie.Text = Réponse
                 f.DialogResult = DialogResult.OK

@@ -164,4 +164,18 @@ Public Class RecherchesTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Le_résultat_s_exporte_en_texte()
+        Dim Fiche = Démarrer()
+        SurUI(Sub()
+                  Chercher(Fiche, "France", 0, 14)
+                  Répondre(Path.Combine(Dossier, "Archives", "Export.txt"))
+                  Fiche.Bouton_Exportcsv.PerformClick()
+              End Sub)
+        Dim Lignes = File.ReadAllLines(Path.Combine(Dossier, "Archives", "Export.txt"))
+        Assert.Equal("France / Toutes / Timbres de la Collection", Lignes(0))
+        Assert.Contains("Pays§Thématique§Numéro§Année§Valeur / Coul.§", Lignes.First(Function(l) l.StartsWith("Pays§")))
+        Assert.Equal({"France§§1§2000§3,00 F rouge", "France§§3§2001§0,46 € vert"}, Lignes.Where(Function(l) l.StartsWith("France§")).Select(Function(l) String.Join("§", l.Split("§"c).Take(5))))
+    End Sub
+
 End Class
