@@ -250,7 +250,7 @@ Partial Public Class Collector
                         ' The same temporary file is overwritten for every row. AddPicture with
                         ' LinkToFile False and SaveWithDocument True embeds a copy, so reusing the
                         ' file does not change earlier pictures.
-                        imgTemp.Save(TEMP_Img, ImageFormat.Jpeg)
+                        imgTemp.Save(TEMP_Img.Replace("\", "/"), ImageFormat.Jpeg)
                         'IMPORTER IMAGE DANS ONGLET
                         Classeur.ActiveSheet.Shapes.AddPicture(TEMP_Img, False, True, 2, 69 + (Index_ligne - 4) * Taille_Row, w, h)
                         imgTemp.Dispose()

@@ -178,4 +178,27 @@ Public Class RecherchesTests
         Assert.Equal({"France§§1§2000§3,00 F rouge", "France§§3§2001§0,46 € vert"}, Lignes.Where(Function(l) l.StartsWith("France§")).Select(Function(l) String.Join("§", l.Split("§"c).Take(5))))
     End Sub
 
+    <Fact>
+    Public Sub Le_résultat_s_exporte_vers_Excel_avec_les_images()
+        Dim Fiche = Démarrer()
+        Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France"))
+        File.Copy(Path.Combine(Dossier, "Photos", "MANQUANT.JPG"), Path.Combine(Dossier, "Photos", "France", "N1.jpg"), True)
+        Dim Excel = Global.Microsoft.Office.Interop.Excel.Application.Ouvertes
+        Dim Avant = Excel.Count
+        SurUI(Sub()
+                  Chercher(Fiche, "France", 0, 14)
+                  Répondre(MsgBoxResult.Yes)
+                  Fiche.Bouton_Exportxls.PerformClick()
+              End Sub)
+        Assert.Equal(Avant + 1, Excel.Count)
+        Dim Feuille = Excel.Last.Workbooks(0).Sheets(1)
+        Assert.Equal("FRANCE", Feuille.Name)
+        Assert.Equal(New Object() {"France", "1", "France", "3"}, {Feuille.Valeurs("B4"), Feuille.Valeurs("C4"), Feuille.Valeurs("B5"), Feuille.Valeurs("C5")})
+        Assert.Equal("=G:G*M:M+H:H*N:N", Feuille.Valeurs("O4"))
+        ' Le logo, puis la vignette de la ligne 4 tirée de sa photo.
+        Assert.Equal(2, Feuille.Shapes.Images.Count)
+        Assert.True(File.Exists(Path.Combine(Dossier, "Photos", "TEMP.JPG")))
+        Assert.Equal("AUCUNE IMAGE", Feuille.Valeurs("A5"))
+    End Sub
+
 End Class
