@@ -222,6 +222,8 @@ Partial Public Class Collector
                     ' ---------------------------------------------------------------------------------------------------------------------------
                     ' Sauvegarde la base de données evec le nom proposé par l'utilisateur
                     ' ---------------------------------------------------------------------------------------------------------------------------
+                    ' Sous Mono, le chemin rendu par la boîte de dialogue est séparé par des « / ».
+                    SaveFileDialog1.FileName = SaveFileDialog1.FileName.Replace("/", "\")
                     Dim Dossier As Object = Mid$(SaveFileDialog1.FileName, 1, InStrRev(SaveFileDialog1.FileName, "\"))
                     ' Example: "...\France 1872-1926.mdb" gives Nom_Fichier "France1872_1926.mdb"
                     ' and table "France1872_1926". Spaces are removed before "-" turns into "_".

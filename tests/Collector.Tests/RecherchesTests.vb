@@ -201,4 +201,26 @@ Public Class RecherchesTests
         Assert.Equal("AUCUNE IMAGE", Feuille.Valeurs("A5"))
     End Sub
 
+    <Fact>
+    Public Sub Le_résultat_s_exporte_dans_une_base_des_seuls_timbres_trouvés()
+        Dim Fiche = Démarrer()
+        SurUI(Sub()
+                  Chercher(Fiche, "France", 0, 14)
+                  ' Ni les données personnelles ni celles de l'album.
+                  Répondre(Path.Combine(Dossier, "Archives", "Recherche.mdb"), MsgBoxResult.No, MsgBoxResult.No)
+                  Fiche.Bouton_Exportmdb.PerformClick()
+              End Sub)
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(Dossier, "Archives", "Recherche.mdb")), Cde = New SqliteCommand("SELECT group_concat(name) FROM sqlite_master WHERE type = 'table' AND name <> 'sqlite_sequence'", c)
+            c.Open()
+            Assert.Equal("Recherche", Cde.ExecuteScalar())
+            Cde.CommandText = "SELECT group_concat(Numero || ':' || NbTbrTotal || ':' || IFNULL(Observation, '-') || ':' || IFNULL(Page, '-')) FROM Recherche"
+            Assert.Equal("1:0:-:-,3:0:-:-", Cde.ExecuteScalar())
+        End Using
+        ' Le programme a rouvert sa base.
+        SurUI(Sub()
+                  Chercher(Fiche, "Monaco", 0, 14)
+                  Assert.Equal("10", Numéros(Fiche))
+              End Sub)
+    End Sub
+
 End Class
