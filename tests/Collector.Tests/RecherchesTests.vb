@@ -223,4 +223,20 @@ Public Class RecherchesTests
               End Sub)
     End Sub
 
+    <Fact>
+    Public Sub La_liste_à_imprimer_reprend_les_lignes_affichées()
+        Dim Fiche = Démarrer()
+        SurUI(Sub()
+                  Chercher(Fiche, "France", 0, 39)
+                  Fiche.ComboBox_Filtrer_Recherche.SelectedIndex = 7
+                  Fiche.Bouton_ImpRecherche.PerformClick()
+                  Assert.Equal(4, Fiche.Onglets.SelectedIndex)
+              End Sub)
+        Dim Html = File.ReadAllText(Path.Combine(Dossier, "Liste.html"))
+        Assert.Contains("<b>France / Toutes les années / Tous les timbres<br>Au moins un neuf.</b>", Html)
+        Assert.Contains("3,00 F rouge", Html)
+        Assert.Contains("0,46 € vert", Html)
+        Assert.DoesNotContain("Marianne", Html)
+    End Sub
+
 End Class
