@@ -239,4 +239,26 @@ Public Class RecherchesTests
         Assert.DoesNotContain("Marianne", Html)
     End Sub
 
+    <Fact>
+    Public Sub La_grille_réévalue_montre_la_vignette_et_mène_à_la_fiche()
+        Dim Fiche = Démarrer()
+        Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France"))
+        File.Copy(Path.Combine(Dossier, "Photos", "MANQUANT.JPG"), Path.Combine(Dossier, "Photos", "France", "N1.jpg"), True)
+        SurUI(Sub()
+                  Chercher(Fiche, "France", 0, 14)
+                  ' À 50 % de la cote : 1 N à 1,5 et 1 Obl. à 0,5, puis 3 N à 1.
+                  Fiche.ToolStripComboBox1.SelectedIndex = 5
+                  Fiche.ConfirmerToolStripMenuItem9.PerformClick()
+                  Assert.Equal("1.0|1.5", Lire("SELECT group_concat(Valeur, '|') FROM Timbres WHERE Clef IN (1, 3)"))
+                  Assert.Contains("Montant total des achats : 2,50", Fiche.TextBox_Résultat.Text)
+                  Fiche.DataGrid_Listes.CurrentCell = Fiche.DataGrid_Listes.Item(1, 0)
+                  Fiche.GetType.GetMethod("DataGrid_Listes_MouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Fiche, {Fiche.DataGrid_Listes, New MouseEventArgs(MouseButtons.Left, 1, 40, 50, 0)})
+                  Assert.True(Fiche.PictureBox_Vignette.Visible)
+                  Fiche.DataGrid_Listes.CurrentCell = Fiche.DataGrid_Listes.Item(1, 1)
+                  Fiche.ToolStripGrille_Afficher.PerformClick()
+                  Assert.Equal(1, Fiche.Onglets.SelectedIndex)
+                  Assert.Equal(3L, CLng(Fiche.ListBox_Clés_Timbres.Items(Fiche.Liste_Timbres.SelectedIndex)))
+              End Sub)
+    End Sub
+
 End Class
