@@ -167,6 +167,7 @@ Public Class RecherchesTests
     <Fact>
     Public Sub Le_résultat_s_exporte_en_texte()
         Dim Fiche = Démarrer()
+        File.Delete(Path.Combine(Dossier, "Archives", "Export.txt"))
         SurUI(Sub()
                   Chercher(Fiche, "France", 0, 14)
                   Répondre(Path.Combine(Dossier, "Archives", "Export.txt"))
