@@ -3507,7 +3507,7 @@ Partial Class Collector
         '
         'ListBox_Recherches
         '
-        Me.ListBox_Recherches.Items.AddRange(New Object() {"00 - Timbres manquants", "01 - Manquants en neuf", "02 - Manquants en oblitéré", "03 - Manquants numéros A (sauf AD)", "04 - Manquants numéros B (sauf BC)", "05 - Manquants numéros C", "06 - Manquants numéros P", "07 - Manquants numéros S", "08 - Manquants numéros T", "09 - Timbres de la DISPOLISTE", "10 - Timbres de la MANCOLISTE", "11 - Timbres en double", "12 - Timbres possédés en neuf", "13 - Timbres possédés en oblitéré", "14 - Timbres de la Collection", "15 - Timbres classés dans l'album", "16 - Numéros AD", "17 - Impression contenant le texte", "18 - Numéro commençant par", "19 - Page de classement", "20 - Cote inférieure à", "21 - Cote supérieure à", "22 - Valeur supérieure à", "23 - Description contenant le texte", "24 - Valeur / couleur contenant le texte", "25 - Graveur contenant le texte", "26 - Dessinateur contenant le texte", "27 - Observations contenant le texte", "28 - Dentelure contenant le texte", "29 - Date d'émission (jj/mm/aaaa)", "30 - Date de retrait (jj/mm/aaaa)", "31 - Numéros « A »", "32 - Numéros B (sauf BC et BS)", "33 - Numéros C (sauf CP)", "34 - Numéros P (sauf PAP)", "35 - Numéros S", "36 - Numéros T", "37 - Timbres avec image", "38 - Timbres sans image", "39 - Tous les timbres"})
+        Me.ListBox_Recherches.Items.AddRange(New Object() {"00 - Timbres manquants", "01 - Manquants en neuf", "02 - Manquants en oblitéré", "03 - Manquants numéros A (sauf AD)", "04 - Manquants numéros B (sauf BC)", "05 - Manquants numéros C", "06 - Manquants numéros P", "07 - Manquants numéros S", "08 - Manquants numéros T", "09 - Timbres de la DISPOLISTE", "10 - Timbres de la MANCOLISTE", "11 - Timbres en double", "12 - Timbres possédés en neuf", "13 - Timbres possédés en oblitéré", "14 - Timbres de la Collection", "15 - Timbres classés dans l'album", "16 - Numéros AD", "17 - Impression contenant ...", "18 - Numéro commençant par ...", "19 - Page de classement ...", "20 - Cote inférieure à ...", "21 - Cote supérieure à ...", "22 - Valeur supérieure à ...", "23 - Description contenant ...", "24 - Valeur / couleur contenant ...", "25 - Graveur contenant ...", "26 - Dessinateur contenant ...", "27 - Observations contenant ...", "28 - Dentelure contenant ...", "29 - Date d'émission (jj/mm/aaaa) : ...", "30 - Date de retrait (jj/mm/aaaa) : ...", "31 - Numéros « A »", "32 - Numéros B (sauf BC et BS)", "33 - Numéros C (sauf CP)", "34 - Numéros P (sauf PAP)", "35 - Numéros S", "36 - Numéros T", "37 - Timbres avec image", "38 - Timbres sans image", "39 - Tous les timbres"})
         Me.ListBox_Recherches.Location = New System.Drawing.Point(284, 24)
         Me.ListBox_Recherches.Name = "ListBox_Recherches"
         Me.ListBox_Recherches.Size = New System.Drawing.Size(300, 186)
@@ -3653,6 +3653,7 @@ Partial Class Collector
         '
         Me.Clef.HeaderText = "Clef"
         Me.Clef.Name = "Clef"
+        Me.Clef.ReadOnly = True
         Me.Clef.Width = 50
         Me.Clef.Visible = False
         '
@@ -3660,12 +3661,14 @@ Partial Class Collector
         '
         Me.Numero_Timbre.HeaderText = "Numéro"
         Me.Numero_Timbre.Name = "Numero_Timbre"
+        Me.Numero_Timbre.ReadOnly = True
         Me.Numero_Timbre.Width = 60
         '
         'Année
         '
         Me.Année.HeaderText = "Année"
         Me.Année.Name = "Année"
+        Me.Année.ReadOnly = True
         Me.Année.Width = 50
         '
         'ValeurCouleur
@@ -3732,6 +3735,7 @@ Partial Class Collector
         '
         Me.Valeur.HeaderText = "Valeur"
         Me.Valeur.Name = "Valeur"
+        Me.Valeur.ReadOnly = True
         Me.Valeur.Width = 60
         '
         'Série
@@ -3744,6 +3748,7 @@ Partial Class Collector
         '
         Me.Achat.HeaderText = "Achat"
         Me.Achat.Name = "Achat"
+        Me.Achat.ReadOnly = True
         Me.Achat.Width = 40
         '
         'Vente
@@ -3756,6 +3761,7 @@ Partial Class Collector
         '
         Me.Pays.HeaderText = "Pays"
         Me.Pays.Name = "Pays"
+        Me.Pays.ReadOnly = True
         Me.Pays.Width = 80
         '
         'OBS
@@ -3768,12 +3774,14 @@ Partial Class Collector
         '
         Me.Photo_Rechercher.HeaderText = "Photo"
         Me.Photo_Rechercher.Name = "Photo_Rechercher"
+        Me.Photo_Rechercher.ReadOnly = True
         Me.Photo_Rechercher.Width = 100
         '
         'Lot
         '
         Me.Lot.HeaderText = "Thématique"
         Me.Lot.Name = "Lot"
+        Me.Lot.ReadOnly = True
         Me.Lot.Width = 80
         '
         'DataGrid_Activités
