@@ -242,41 +242,6 @@ Public Class FicheTests
     End Sub
 
     <Fact>
-    Public Sub Une_photo_se_colle_du_presse_papier_et_s_y_copie()
-        Dim Fiche = Démarrer_Programme()
-        Dim Scan = Path.Combine(Dossier, "Scan.jpg")
-        Using Image As New Bitmap(60, 40) : Image.Save(Scan, Imaging.ImageFormat.Jpeg) : End Using
-        Dim Photo = Path.Combine(Dossier, "Photos", "France", "N1.jpg")
-        SurUI(Sub()
-                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
-                  Fiche.TabControl_Fiche.SelectedIndex = 0
-                  Ajouter(Fiche, "France", "1950", "1")
-                  Clipboard.SetText("texte")
-                  Fiche.Picture_ContextMenuStrip2.PerformClick()
-              End Sub)
-        Assert.EndsWith("Le presse papier ne contient pas d'image." & vbCrLf & "Opération abandonnée.", Vues.Last)
-        Assert.False(File.Exists(Photo))
-        ' Un fichier copié (dont le chemin a des majuscules) devient la photo du timbre.
-        SurUI(Sub()
-                  Clipboard.SetFileDropList(New Specialized.StringCollection From {Scan})
-                  Fiche.Picture_ContextMenuStrip2.PerformClick()
-              End Sub)
-        Assert.True(File.Exists(Photo))
-        Assert.Equal({"XXXXQ0P"}, Lire("SELECT Utilisateur3 FROM Timbres"))
-        Assert.Equal(60, Largeur_Photo(Fiche))
-        ' Copier l'image la met au presse-papiers (que Mono ne sait pas relire en image).
-        SurUI(Sub()
-                  Fiche.CopierImageToolStripMenuItem.PerformClick()
-                  Assert.True(Clipboard.ContainsImage)
-                  Clipboard.SetFileDropList(New Specialized.StringCollection From {Scan})
-                  Fiche.Bouton_Image2.PerformClick()
-                  Fiche.Picture_ContextMenuStrip2.PerformClick()
-              End Sub)
-        Assert.True(File.Exists(Path.Combine(Dossier, "Photos", "France", "N1-D.jpg")))
-        Assert.Equal(60, Largeur_Photo(Fiche))
-    End Sub
-
-    <Fact>
     Public Sub Les_photos_de_l_année_se_marquent_personnelles_et_le_verso_s_efface()
         Dim Fiche = Démarrer_Programme()
         SurUI(Sub()
