@@ -21,10 +21,6 @@ Public Class AlbumsTests
     End Function
 
     ' Clic sur une image (PictureBox n'a pas de PerformClick).
-    Private Shared Sub Cliquer(Image As PictureBox)
-        Image.GetType.GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Image, {EventArgs.Empty})
-    End Sub
-
     ' L'onglet Albums, la France et sa première page, comme un utilisateur les choisit.
     Private Shared Function Ouvrir_Page(Optional Autres As String = "") As Global.Collector.Collector
         Dim Fiche = Démarrer_Programme(Timbres & Autres)

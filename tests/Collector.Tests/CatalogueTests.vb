@@ -52,11 +52,6 @@ Public Class CatalogueTests
         Lever(Liste, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
     End Sub
 
-    ''' <summary>Lève un évènement du contrôle (OnMouseUp, OnMouseEnter...) comme le ferait la souris.</summary>
-    Private Shared Sub Lever(Contrôle As Control, Méthode As String, Args As EventArgs)
-        GetType(Control).GetMethod(Méthode, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Contrôle, {Args})
-    End Sub
-
     Private Shared Sub Saisir(Fiche As Global.Collector.Collector, Pays As String, Lot As String, Année As String, Numéro As String)
         Fiche.ComboBox_Pays.Text = Pays
         Fiche.ComboBox_Lots.Text = Lot

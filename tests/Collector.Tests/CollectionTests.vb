@@ -116,11 +116,6 @@ Public Class CollectionTests
         Assert.Equal("1|1|XXXXQ5X;1|1|XXXXQ5X;1|1|XXXXQ5X;1|1|XXXXQ5X", Base("SELECT NbTbrTotal, NbOblitere, Utilisateur3 FROM Timbres WHERE Lot IS NULL ORDER BY Clef"))
     End Sub
 
-    ''' <summary>Appelle le gestionnaire privé Nom du formulaire, comme son événement le ferait.</summary>
-    Private Sub Appeler(Fiche As Object, Nom As String, Optional Émetteur As Object = Nothing)
-        Fiche.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Fiche, {Émetteur, EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub M4_Enregistrer_une_possession()
         Dim Fiche = Préparer()
@@ -128,7 +123,7 @@ Public Class CollectionTests
                   ' Collection : n° 3 (1 neuf, 1 oblitéré, cotes 10 et 5) payé 12 €.
                   Fiche.Liste_Timbres.SelectedIndex = 2
                   Fiche.TextBox_Valeur.Text = "12"
-                  Appeler(Fiche, "TextBox_Valeur_Leave", Fiche.TextBox_Valeur)
+                  Appeler(Fiche, "TextBox_Valeur_Leave", Fiche.TextBox_Valeur, EventArgs.Empty)
                   Assert.Equal("(80 % de la cote)", Fiche.Label_Pourcent_Collection.Text)
                   Fiche.ComboBox_Qualité.SelectedIndex = 3
                   Fiche.CheckBox_Série.Checked = True

@@ -17,11 +17,6 @@ Public Class FicheTests
         Fiche.Bouton_Ajouter.PerformClick()
     End Sub
 
-    ''' <summary>Appelle une procédure privée du formulaire (un gestionnaire d'événement).</summary>
-    Private Shared Sub Appeler(Fiche As Object, Nom As String, ParamArray Arguments() As Object)
-        Fiche.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(Fiche, If(Arguments.Length = 0, New Object() {Nothing, EventArgs.Empty}, Arguments))
-    End Sub
-
     ''' <summary>Largeur de l'image de la fiche, une fois son chargement (asynchrone sous Mono) fini.</summary>
     Private Shared Function Largeur_Photo(Fiche As Global.Collector.Collector) As Integer
         For i = 1 To 50
@@ -29,18 +24,6 @@ Public Class FicheTests
             Threading.Thread.Sleep(100)
         Next
         Return SurUI(Function() Fiche.PictureBox_Timbre.Image.Width)
-    End Function
-
-    ''' <summary>Première colonne des lignes de Timbres.mdb rendues par la requête.</summary>
-    Private Shared Function Lire(Requête As String) As List(Of String)
-        Dim Valeurs As New List(Of String)
-        Using Connexion As New SqliteConnection("Data Source=" & Path.Combine(Dossier, "Timbres.mdb"))
-            Connexion.Open()
-            Using Commande As New SqliteCommand(Requête, Connexion), Lecteur = Commande.ExecuteReader
-                While Lecteur.Read : Valeurs.Add(Lecteur.GetValue(0).ToString) : End While
-            End Using
-        End Using
-        Return Valeurs
     End Function
 
     <Fact>
@@ -151,7 +134,7 @@ Public Class FicheTests
                   Fiche.TextBox_Description.Text = "Marianne"
                   Fiche.ComboBox_ContextMenuStrip2.PerformClick()
               End Sub)
-        Assert.Equal({"Marianne", "Marianne"}, Lire("SELECT Description FROM Timbres ORDER BY Numero"))
+        Assert.Equal({"Marianne", "Marianne"}, Lignes("SELECT Description FROM Timbres ORDER BY Numero"))
         SurUI(Sub()
                   Fiche.Liste_Timbres.ClearSelected()
                   Appeler(Fiche, "Listes_MouseUp", Fiche.Liste_Années, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
@@ -161,8 +144,8 @@ Public Class FicheTests
                   Fiche.ComboBox_Lots.Text = "Fleurs"
                   Fiche.ComboBox_ContextMenuStrip2.PerformClick()
               End Sub)
-        Assert.Equal({"1", "2"}, Lire("SELECT Numero FROM Timbres WHERE Lot = 'Fleurs' AND Pays = 'France' AND NbTbrTotal = 0 ORDER BY Numero"))
-        Assert.Equal(2, Lire("SELECT Clef FROM Timbres WHERE Lot IS NULL").Count)
+        Assert.Equal({"1", "2"}, Lignes("SELECT Numero FROM Timbres WHERE Lot = 'Fleurs' AND Pays = 'France' AND NbTbrTotal = 0 ORDER BY Numero"))
+        Assert.Equal(2, Lignes("SELECT Clef FROM Timbres WHERE Lot IS NULL").Count)
     End Sub
 
     <Fact>
@@ -181,7 +164,7 @@ Public Class FicheTests
                   Fiche.Bouton_Statistiques.PerformClick()
                   Assert.Equal("Sélectionner un pays ou une thématique avant d'exécuter le calcul.", Fiche.Label_Photo.Text)
               End Sub)
-        Lire("UPDATE Timbres SET NbTbrTotal = 3, NbOblitere = 1, CoteOblitere = 0.5, Valeur = 4 WHERE Pays = 'France' AND Numero = '1'")
+        Lignes("UPDATE Timbres SET NbTbrTotal = 3, NbOblitere = 1, CoteOblitere = 0.5, Valeur = 4 WHERE Pays = 'France' AND Numero = '1'")
         SurUI(Sub()
                   Fiche.Liste_Pays.SelectedItem = "France"
                   Assert.True(Fiche.PictureBox_Drapeau1.Visible)
@@ -214,7 +197,7 @@ Public Class FicheTests
         Répondre(Scan)
         SurUI(Sub() Fiche.Bouton_Chemin_Image.PerformClick())
         Assert.True(File.Exists(Photo))
-        Assert.Equal({"XXXXQ0P"}, Lire("SELECT Utilisateur3 FROM Timbres"))
+        Assert.Equal({"XXXXQ0P"}, Lignes("SELECT Utilisateur3 FROM Timbres"))
         Assert.Equal(60, Largeur_Photo(Fiche))
         SurUI(Sub() Fiche.Bouton_Image2.PerformClick())
         Assert.EndsWith("N1-D.jpg manquante.", SurUI(Function() Fiche.Label_Photo.Text))
@@ -238,7 +221,7 @@ Public Class FicheTests
                   Fiche.ToolStripMenuItem39.PerformClick()
               End Sub)
         Assert.False(File.Exists(Photo))
-        Assert.Equal({"XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres"))
+        Assert.Equal({"XXXXQ0X"}, Lignes("SELECT Utilisateur3 FROM Timbres"))
     End Sub
 
     <Fact>
@@ -253,12 +236,12 @@ Public Class FicheTests
         For Each Nom In {"N1.jpg", "N1-D.jpg", "N2-D.jpg", "N3.jpg"}
             Using Image As New Bitmap(60, 40) : Image.Save(Path.Combine(Photos, Nom), Imaging.ImageFormat.Jpeg) : End Using
         Next
-        Lire("UPDATE Timbres SET NbTbrTotal = 1 WHERE Numero <> '3'")
+        Lignes("UPDATE Timbres SET NbTbrTotal = 1 WHERE Numero <> '3'")
         SurUI(Sub()
                   Fiche.Liste_Années.SelectedItem = 1950.0
                   Fiche.MarquerLesImagesCommepersonnellesToolStripMenuItem.PerformClick()
               End Sub)
-        Assert.Equal({"XXXXQ0P", "XXXXQ0P", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
+        Assert.Equal({"XXXXQ0P", "XXXXQ0P", "XXXXQ0X"}, Lignes("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
         ' Le verso effacé, le timbre reste personnel tant que son recto existe.
         SurUI(Sub()
                   Fiche.Liste_Timbres.SelectedIndex = 0
@@ -270,7 +253,7 @@ Public Class FicheTests
                   Fiche.ToolStripMenuItem42.PerformClick()
               End Sub)
         Assert.Equal({"N1.jpg", "N3.jpg"}, Directory.GetFiles(Photos).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
-        Assert.Equal({"XXXXQ0P", "XXXXQ0X", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
+        Assert.Equal({"XXXXQ0P", "XXXXQ0X", "XXXXQ0X"}, Lignes("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
         ' Recto et verso supprimés ensemble.
         File.Copy(Path.Combine(Photos, "N1.jpg"), Path.Combine(Photos, "N1-D.jpg"))
         SurUI(Sub()
@@ -279,7 +262,7 @@ Public Class FicheTests
                   Fiche.ConfirmerToolStripMenuItem8.PerformClick()
               End Sub)
         Assert.Equal({"N3.jpg"}, Directory.GetFiles(Photos).Select(Function(f) Path.GetFileName(f)))
-        Assert.Equal({"XXXXQ0X", "XXXXQ0X", "XXXXQ0X"}, Lire("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
+        Assert.Equal({"XXXXQ0X", "XXXXQ0X", "XXXXQ0X"}, Lignes("SELECT Utilisateur3 FROM Timbres ORDER BY Numero"))
     End Sub
 
     <Fact>

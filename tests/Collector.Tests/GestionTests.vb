@@ -2,20 +2,6 @@ Imports Mono.Data.Sqlite
 
 Public Class GestionTests
 
-    ''' <summary>Lignes d'une requête sur Timbres.mdb (ou une autre base), champs séparés par "|".</summary>
-    Private Shared Function Lignes(Sql As String, Optional Base As String = "Timbres.mdb") As List(Of String)
-        Dim Résultat As New List(Of String)
-        Using Cnx As New SqliteConnection("Data Source=" & Path.Combine(Dossier, Base))
-            Cnx.Open()
-            Using Cmd As New SqliteCommand(Sql, Cnx), Lecteur = Cmd.ExecuteReader()
-                While Lecteur.Read()
-                    Résultat.Add(String.Join("|", Enumerable.Range(0, Lecteur.FieldCount).Select(Function(i) Convert.ToString(Lecteur.GetValue(i)))))
-                End While
-            End Using
-        End Using
-        Return Résultat
-    End Function
-
     ''' <summary>Saisit une activité dans l'onglet Budget et clique Ajouter.</summary>
     Private Shared Sub Ajouter_Activité(Fiche As Global.Collector.Collector, Activité As String, Produit As String, Prix As String, Cote As String, Obs As String, Jour As Date)
         Fiche.ComboBox_Activités.Text = Activité
@@ -34,10 +20,6 @@ Public Class GestionTests
         Appeler(Fiche, "DataGrid_Activités_CellBeginEdit", Grille, Nothing)
         Grille.CurrentCell.Value = Valeur
         Appeler(Fiche, "DataGrid_Activités_CellEndEdit", Grille, Nothing)
-    End Sub
-
-    Private Shared Sub Appeler(Objet As Object, Nom As String, ParamArray Arguments() As Object)
-        Objet.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Objet, Arguments)
     End Sub
 
     ''' <summary>Ferme le programme (réponse donnée à l'archive proposée) puis le démarre de nouveau, sans rien remettre à neuf.</summary>

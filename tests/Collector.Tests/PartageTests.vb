@@ -97,26 +97,8 @@ Public Class PartageTests
         End Try
     End Function
 
-    ''' <summary>Lève un événement d'un contrôle comme le ferait l'utilisateur (OnClick, OnMouseEnter...).</summary>
-    Private Shared Sub Lever(Contrôle As Control, Méthode As String, Argument As EventArgs)
-        Contrôle.GetType.GetMethod(Méthode, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Contrôle, {Argument})
-    End Sub
-
     Private Shared Function Articles(Fiche As Global.Collector.Collector, Optional Visibles As Boolean = False) As String()
         Return Fiche.DataGridView_BddImages.Rows.Cast(Of DataGridViewRow).Where(Function(r) r.Visible OrElse Not Visibles).Select(Function(r) Trim(r.Cells(1).Value)).ToArray
-    End Function
-
-    Private Shared Function Lignes(Requête As String) As List(Of String)
-        Dim Résultat As New List(Of String)
-        Using Base As New SqliteConnection("Data Source=" & Path.Combine(Dossier, "Timbres.mdb"))
-            Base.Open()
-            Using Commande As New SqliteCommand(Requête, Base), Lecteur = Commande.ExecuteReader
-                While Lecteur.Read
-                    Résultat.Add(String.Join("|", Enumerable.Range(0, Lecteur.FieldCount).Select(Function(i) Lecteur.GetValue(i).ToString)))
-                End While
-            End Using
-        End Using
-        Return Résultat
     End Function
 
     <Fact>

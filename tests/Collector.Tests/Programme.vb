@@ -90,8 +90,32 @@ Public Module Programme
 
     ''' <summary>Clic sur un contrôle qui n'a pas de PerformClick : son événement Click, joint par le programme.</summary>
     Public Sub Cliquer(Contrôle As Control)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Contrôle, {EventArgs.Empty})
+        Lever(Contrôle, "OnClick", EventArgs.Empty)
     End Sub
+
+    ''' <summary>Lève un événement d'un contrôle par sa méthode On... (OnMouseUp, OnClick...), comme un geste de l'utilisateur.</summary>
+    Public Sub Lever(Contrôle As Control, Méthode As String, Argument As EventArgs)
+        Contrôle.GetType.GetMethod(Méthode, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Contrôle, {Argument})
+    End Sub
+
+    ''' <summary>Appelle une méthode privée du programme ; sans arguments, un gestionnaire reçoit (Nothing, EventArgs.Empty).</summary>
+    Public Sub Appeler(Objet As Object, Nom As String, ParamArray Arguments() As Object)
+        Objet.GetType.GetMethod(Nom, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(Objet, If(Arguments.Length = 0, New Object() {Nothing, EventArgs.Empty}, Arguments))
+    End Sub
+
+    ''' <summary>Lignes rendues par Sql sur une base du dossier d'installation, les colonnes jointes par « | ».</summary>
+    Public Function Lignes(Sql As String, Optional Base As String = "Timbres.mdb") As List(Of String)
+        Dim Résultat As New List(Of String)
+        Using Connexion As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Dossier, Base))
+            Connexion.Open()
+            Using Commande As New Mono.Data.Sqlite.SqliteCommand(Sql, Connexion), Lecteur = Commande.ExecuteReader()
+                While Lecteur.Read()
+                    Résultat.Add(String.Join("|", Enumerable.Range(0, Lecteur.FieldCount).Select(Function(i) Convert.ToString(Lecteur.GetValue(i)))))
+                End While
+            End Using
+        End Using
+        Return Résultat
+    End Function
 
     ''' <summary>Sur le fil d'interface : laisse passer les messages jusqu'à ce que Condition soit vraie (10 s au plus).</summary>
     Public Function Attendre(Condition As Func(Of Boolean)) As Boolean

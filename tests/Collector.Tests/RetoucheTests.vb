@@ -51,13 +51,13 @@ Public Class RetoucheTests
                   ' Rotation de 10° : le coin du bleu passe dans le noir, la taille reste.
                   Assert.True(Image().GetPixel(15, 15).B > 100)
                   Fiche.tbRotation.Value = 100
-                  Déclencher(Fiche.tbRotation, "OnScroll", EventArgs.Empty)
-                  Déclencher(Fiche.tbRotation, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+                  Lever(Fiche.tbRotation, "OnScroll", EventArgs.Empty)
+                  Lever(Fiche.tbRotation, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
                   Assert.Equal(New Size(H + 20, L + 20), Image().Size)
                   Assert.True(Image().GetPixel(15, 15).GetBrightness < 0.1)
                   ' Redimensionner, les côtés tenus entre 100 et 4096 px.
                   Fiche.TextBox_Largeur.Text = "50"
-                  Déclencher(Fiche.TextBox_Largeur, "OnLeave", EventArgs.Empty)
+                  Lever(Fiche.TextBox_Largeur, "OnLeave", EventArgs.Empty)
                   Assert.Equal("100", Fiche.TextBox_Largeur.Text)
                   Fiche.TextBox_Largeur.Text = "200" : Fiche.TextBox_Hauteur.Text = "300"
                   Fiche.bRedimensionner.PerformClick()
@@ -66,13 +66,13 @@ Public Class RetoucheTests
                   Dim Avant = Image().GetPixel(100, 150)
                   Fiche.ComboBoxRet.Text = "Couleur"
                   Fiche.Réglages_ImageRet.Value = -33
-                  Déclencher(Fiche.Réglages_ImageRet, "OnScroll", EventArgs.Empty)
+                  Lever(Fiche.Réglages_ImageRet, "OnScroll", EventArgs.Empty)
                   Dim Après = Image().GetPixel(100, 150)
                   Assert.InRange(CInt(Après.B), (CInt(Avant.R) + Avant.G) \ 2 - 3, (CInt(Avant.R) + Avant.G) \ 2 + 3)
                   ' Luminosité à 50 : un quart de l'échelle (64) ajouté à chaque canal.
                   Fiche.ComboBoxRet.Text = "Luminosité"
                   Fiche.Réglages_ImageRet.Value = 50
-                  Déclencher(Fiche.Réglages_ImageRet, "OnScroll", EventArgs.Empty)
+                  Lever(Fiche.Réglages_ImageRet, "OnScroll", EventArgs.Empty)
                   Assert.InRange(CInt(Image().GetPixel(100, 150).R) - Après.R, 60, 67)
               End Sub)
     End Sub
@@ -96,10 +96,10 @@ Public Class RetoucheTests
 
                   ' Aperçu : la qualité JPEG et la résolution choisies donnent le poids et les mm.
                   Dim Temp = Path.Combine(Dossier, "Photos", "TEMP.JPG")
-                  Déclencher(Fiche.tbCompression, "OnScroll", EventArgs.Empty)
+                  Lever(Fiche.tbCompression, "OnScroll", EventArgs.Empty)
                   Dim Poids90 = New FileInfo(Temp).Length
                   Fiche.tbCompression.Value = 10
-                  Déclencher(Fiche.tbCompression, "OnScroll", EventArgs.Empty)
+                  Lever(Fiche.tbCompression, "OnScroll", EventArgs.Empty)
                   Assert.True(New FileInfo(Temp).Length < Poids90)
                   Fiche.ComboBox_DPI.SelectedIndex = 6
                   Assert.StartsWith("600 DPI, 10%,", Fiche.Label_Poids.Text)
@@ -198,10 +198,10 @@ Public Class RetoucheTests
         Dim Boîte = Fiche.pbImage, Image = Fiche.pbImage.Image
         Dim Zoom = Math.Min(Boîte.Width / Image.Width, Boîte.Height / Image.Height)
         Dim Gauche = (Boîte.Width - Image.Width * Zoom) / 2, Haut = (Boîte.Height - Image.Height * Zoom) / 2
-        Déclencher(Boîte, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(Gauche), CInt(Haut), 0))
+        Lever(Boîte, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(Gauche), CInt(Haut), 0))
         Dim Fin = New MouseEventArgs(MouseButtons.Left, 1, CInt(Gauche + X * Zoom), CInt(Haut + Y * Zoom), 0)
-        Déclencher(Boîte, "OnMouseMove", Fin)
-        Déclencher(Boîte, "OnMouseUp", Fin)
+        Lever(Boîte, "OnMouseMove", Fin)
+        Lever(Boîte, "OnMouseUp", Fin)
     End Sub
 
     ''' <summary>Bouton de souris enfoncé sur pbNewImage au point (X, Y) de l'image, tel que le programme le lit.</summary>
@@ -213,12 +213,8 @@ Public Class RetoucheTests
         ' Le programme lit le bouton tenu (Control.MouseButtons), que Mono tient dans XplatUIX11.MouseState.
         Dim État = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("MouseState", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
         État.SetValue(Nothing, Bouton)
-        Déclencher(Boîte, "OnMouseDown", New MouseEventArgs(Bouton, 1, CInt(Px), CInt(Py), 0))
+        Lever(Boîte, "OnMouseDown", New MouseEventArgs(Bouton, 1, CInt(Px), CInt(Py), 0))
         État.SetValue(Nothing, MouseButtons.None)
-    End Sub
-
-    Private Shared Sub Déclencher(Contrôle As Control, Méthode As String, Arguments As EventArgs)
-        Contrôle.GetType.GetMethod(Méthode, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Contrôle, {Arguments})
     End Sub
 
 End Class
