@@ -188,7 +188,7 @@ Partial Public Class Collector
             End If
             ' An empty previous reference means there was no earlier photo name to rename.
             If Choix_Référence <> Référence And Choix_Référence <> "" Then
-                Dim NouvelleAdresse As Object = Fichier_Photo.Replace(Choix_Référence, Référence)
+                Dim NouvelleAdresse As Object = Fichier_Photo.Replace("\N" & Choix_Référence & ".", "\N" & Référence & ".")
                 Dim NouvelleAdresseDos As Object
                 If IO.File.Exists(Fichier_Photo) Then
                     ' When the new path differs only by letter case, the file system sees the same
@@ -207,7 +207,7 @@ Partial Public Class Collector
                     End If
                 End If
 
-                NouvelleAdresseDos = Fichier_PhotoDos.Replace(Choix_Référence, Référence)
+                NouvelleAdresseDos = Fichier_PhotoDos.Replace("\N" & Choix_Référence & "-", "\N" & Référence & "-")
                 If IO.File.Exists(Fichier_PhotoDos) Then
                     If NouvelleAdresseDos.ToString.ToLower = Fichier_PhotoDos.ToString.ToLower Then
                         Dim NomFichierDos As String = Mid(NouvelleAdresseDos, InStrRev(NouvelleAdresse, "\") + 1)
