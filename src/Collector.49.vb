@@ -311,9 +311,9 @@ Partial Public Class Collector
                 If sender.name = "Bouton_Image2" Then
                     ' The back photo falls back to MANQUANT-D.JPG, and the front to MANQUANT.JPG,
                     ' when the file is absent.
-                    If File.Exists(Fichier_PhotoDos) Then PictureBox_Timbre.ImageLocation = Fichier_PhotoDos Else PictureBox_Timbre.ImageLocation = Dossier_Appli & "\Photos\MANQUANT-D.JPG"
+                    If File.Exists(Fichier_PhotoDos) Then PictureBox_Timbre.ImageLocation = Fichier_PhotoDos.Replace("\", "/") Else PictureBox_Timbre.ImageLocation = Dossier_Appli.Replace("\", "/") & "/Photos/MANQUANT-D.JPG"
                 ElseIf sender.name = "Bouton_Image1" Then
-                    If File.Exists(Fichier_Photo) Then PictureBox_Timbre.ImageLocation = Fichier_Photo Else PictureBox_Timbre.ImageLocation = Dossier_Appli & "\Photos\MANQUANT.JPG"
+                    If File.Exists(Fichier_Photo) Then PictureBox_Timbre.ImageLocation = Fichier_Photo.Replace("\", "/") Else PictureBox_Timbre.ImageLocation = Dossier_Appli.Replace("\", "/") & "/Photos/MANQUANT.JPG"
                 ElseIf sender.name = "TextBox_Description" Then
                     If InStr(TextBox_Description.Text, vbCr) Or (TextBox_Description.Text.Length > 150) Then
                         ' The number of CR characters counts line breaks. The box grows by 50 px

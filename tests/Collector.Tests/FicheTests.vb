@@ -217,7 +217,9 @@ Public Class FicheTests
                   Assert.Equal(Taille, Fiche.PictureBox_Timbre.Width)
                   Fiche.Bouton_Loupe.PerformClick()
                   Assert.False(Fiche.CheckBox_Loupe.Checked Or Fiche.Panel_Zoom.Visible)
-
+                  ' Survoler le bouton du verso montre son image, ici celle qui manque.
+                  Appeler(Fiche, "AfficherToolTip_MouseEnter", Fiche.Bouton_Image2, EventArgs.Empty)
+                  Assert.EndsWith("/Photos/MANQUANT-D.JPG", Fiche.PictureBox_Timbre.ImageLocation)
                   Fiche.ToolStripMenuItem39.PerformClick()
               End Sub)
         Assert.False(File.Exists(Photo))

@@ -170,6 +170,9 @@ Public Module Programme
                          Dim Fiche = Global.Collector.My.MyProject.Forms.Collector
                          Fiche.Show()
                          Fiche.Activate()
+                         ' Le pointeur de Xvfb, au centre de l'écran, passerait sur les boutons et leurs info-bulles :
+                         ' il va juste hors de la fenêtre, que Mono place en cascade à partir de (22, 22).
+                         Cursor.Position = New Point(Fiche.Left - 1, Fiche.Top - 1)
                          Return Fiche
                      End Function)
     End Function
