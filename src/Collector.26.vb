@@ -115,7 +115,7 @@ Partial Public Class Collector
                             ' --- On vérifie que l'enregistrement n'existe pas déjà
                             If Liste_Pays.SelectedIndex <> -1 Then
 
-                                RequeteBddTimbres.CommandText = "SELECT Clef FROM Timbres WHERE (Pays = " & Champ(11) & ") AND (Lot = " & Champ(20) & ") AND (Annee = " & Champ(2) & ") AND (Numero = '" & Champ(1) & "')"
+                                RequeteBddTimbres.CommandText = "SELECT Clef FROM Timbres WHERE (Pays = " & Champ(11) & ") AND (Lot " & If(Champ(20) = "NULL", "IS NULL", "= " & Champ(20)) & ") AND (Annee = " & Champ(2) & ") AND (Numero = '" & Champ(1) & "')"
                                 Dim RSTSearch As OleDbDataReader = RequeteBddTimbres.ExecuteReader()
                                 RSTSearch.Read() ' dès qu'il y a une ligne, on récupère le numéro de timbre
                                 If Not RSTSearch.HasRows Then

@@ -310,7 +310,7 @@ Partial Public Class Collector
                             ' 'DISPOLISTE', the counts are this handler's, Valeur is 0, and
                             ' Numero2, Page and Utilisateur2 are NULL. Single quotes in the
                             ' condition code are doubled for the SQL literal.
-                            RequeteBddTimbres.CommandText = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3) Select Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, " & NbNeuf & ", " & NbOblite & ", 0, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, NULL, Numero3, 'DISPOLISTE', NULL, Utilisateur1, NULL, '" & Qualité.Replace("'", "''") & "' FROM Timbres WHERE Clef = " & ObjetTrié(J)
+                            RequeteBddTimbres.CommandText = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3) Select Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, " & NbNeuf + NbOblite & ", " & NbOblite & ", 0, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, NULL, Numero3, 'DISPOLISTE', NULL, Utilisateur1, NULL, '" & Qualité.Replace("'", "''") & "' FROM Timbres WHERE Clef = " & ObjetTrié(J)
                             RequeteBddTimbres.ExecuteNonQuery()
                             NbDispo += 1
 
@@ -378,7 +378,7 @@ Partial Public Class Collector
 
     ''' <summary>
     ''' Same as the mint-copy handler, but with NbNeuf 0 and NbOblite 1. A new row is written with
-    ''' NbTbrTotal 0 and NbOblitere 1, and an existing row gains one in both counts.
+    ''' NbTbrTotal 1 and NbOblitere 1, and an existing row gains one in both counts.
     ''' </summary>
     Private Sub ToolStripMenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem28.Click
 
@@ -438,7 +438,7 @@ Partial Public Class Collector
 
                             ReadQualite.Close()
 
-                            RequeteBddTimbres.CommandText = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3) SELECT Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, " & NbNeuf & ", " & NbOblite & ", 0, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, NULL, Numero3, 'DISPOLISTE', NULL, Utilisateur1, NULL, '" & Qualité.Replace("'", "''") & "' FROM Timbres WHERE Clef = " & ObjetTrié(J)
+                            RequeteBddTimbres.CommandText = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3) SELECT Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, " & NbNeuf + NbOblite & ", " & NbOblite & ", 0, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, NULL, Numero3, 'DISPOLISTE', NULL, Utilisateur1, NULL, '" & Qualité.Replace("'", "''") & "' FROM Timbres WHERE Clef = " & ObjetTrié(J)
                             RequeteBddTimbres.ExecuteNonQuery()
                             NbDispo += 1
 

@@ -106,7 +106,7 @@ Partial Public Class Collector
                             LireRecord.Close()
 
                             ' Mise à jour le champ Utilisateur3 de la table 
-                            RequeteBddTimbres.CommandText = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3) " & "SELECT Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, " & NbTbrTotal & ", " & NbOblitere & ", 0, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, NULL, Numero3, 'MANCOLISTE', NULL, Utilisateur1, NULL, " & "'" & Replace(Utilisateur3, "'", "''") & "'" & " FROM Timbres WHERE Clef = " & Clef1(NumMnq)
+                            RequeteBddTimbres.CommandText = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3) " & "SELECT Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, " & NbTbrTotal + NbOblitere & ", " & NbOblitere & ", 0, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, NULL, Numero3, 'MANCOLISTE', NULL, Utilisateur1, NULL, " & "'" & Replace(Utilisateur3, "'", "''") & "'" & " FROM Timbres WHERE Clef = " & Clef1(NumMnq)
                             RequeteBddTimbres.ExecuteNonQuery()
 
                         Else

@@ -22,6 +22,20 @@ Partial Public Class Collector
         Clef_Select_Dispoliste = If(Index_Dispo = -1, 0, ListBox_Clés_Dispoliste.Items(Index_Dispo))
         Choix_Référence = Liste_Timbres.SelectedItem
 
+        ' Choix fait dans le catalogue : les mêmes timbres sont sélectionnés dans la collection
+        ' (Liste_Timbres2), comme Liste_Timbres2_SelectedIndexChanged le fait en sens inverse.
+        If sender IsNot Nothing Then
+            SelMultiple = True
+            Liste_Timbres2.ClearSelected()
+            For Each i As Integer In Liste_Timbres.SelectedIndices
+                Dim Index_Collection As Integer = ListBox_Clés_Collection.Items.IndexOf(ListBox_Clés_Timbres.Items(i))
+                If Index_Collection <> -1 Then Liste_Timbres2.SetSelected(Index_Collection, True)
+            Next
+            SelMultiple = False
+            ' En vue collection, la couleur suit cette sélection comme dans Afficher_Listes_Timbres("C").
+            If Catal_Collec = 1 And Liste_Sélectionnée = "C" Then Liste_Timbres.BackColor = If(Liste_Timbres2.SelectedIndex = -1, Color_Catalogue, Color_Catalogue_Exit)
+        End If
+
         Dim Catalogue() As String = Lire_Fiche(Clef_Select_Catalogue)
         Dim Mancoliste() As String = Lire_Fiche(Clef_Select_Mancoliste)
         Dim Dispoliste() As String = Lire_Fiche(Clef_Select_Dispoliste)

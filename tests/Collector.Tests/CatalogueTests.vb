@@ -71,6 +71,9 @@ Public Class CatalogueTests
                   Saisir(Fiche, "France", "", "1950", "2")
                   Fiche.TextBox_ValeurCouleur.Text = "20c bleu"
                   Fiche.Bouton_Ajouter.PerformClick()
+                  ' Le même numéro, la même année et le même pays, sans lot : pas de seconde ligne.
+                  Saisir(Fiche, "France", "", "1950", "1")
+                  Fiche.Bouton_Ajouter.PerformClick()
 
                   Assert.Equal({"France"}, Textes(Fiche.Liste_Pays))
                   Assert.Equal({"1950"}, Textes(Fiche.Liste_Années))
@@ -202,7 +205,8 @@ Public Class CatalogueTests
 
     <Fact>
     Public Sub Modifier_une_fiche_son_numéro_et_sa_photo_puis_proposer_d_enregistrer()
-        Dim Fiche = Démarrer_Avec({1, "1", 1950.0, "France", Nothing, 0}, {2, "2", 1950.0, "France", Nothing, 0})
+        ' Le n° 1, en collection, est choisi dans la liste du catalogue.
+        Dim Fiche = Démarrer_Avec({1, "1", 1950.0, "France", Nothing, 1}, {2, "2", 1950.0, "France", Nothing, 0})
         Dim Photos = Path.Combine(Dossier, "Photos", "France")
         If Directory.Exists(Photos) Then Directory.Delete(Photos, True)
         Directory.CreateDirectory(Photos)

@@ -169,6 +169,9 @@ Public Class CollectionTests
                   Assert.Equal({"1", "2"}, Fiche.ListBox_Mancoliste.Items.Cast(Of String))
               End Sub)
         Assert.Equal("4|2|1|XXXXQ5X;7|2|1|XXXXQ5X", Base("SELECT Clef, NbTbrTotal, NbOblitere, Utilisateur3 FROM Timbres WHERE Lot = 'MANCOLISTE' ORDER BY Clef"))
+        ' + 1 oblitéré à toute l'année : le n° 3, nouveau dans la mancoliste, y a 1 exemplaire, oblitéré.
+        SurUI(Sub() Fiche.ToolStripMenuItem33.PerformClick())
+        Assert.Equal("4|3|2;7|3|2;8|1|1", Base("SELECT Clef, NbTbrTotal, NbOblitere FROM Timbres WHERE Lot = 'MANCOLISTE' ORDER BY Clef"))
     End Sub
 
     <Fact>
@@ -189,6 +192,9 @@ Public Class CollectionTests
               End Sub)
         Assert.Equal("2|1", Base("SELECT NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = 3"))
         Assert.Equal("4|1", Base("SELECT NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = 5"))
+        ' + 1 oblitéré à toute l'année : les n° 1 et 2, nouveaux dans la dispoliste, y ont 1 exemplaire, oblitéré.
+        SurUI(Sub() Fiche.ToolStripMenuItem28.PerformClick())
+        Assert.Equal("1|1|1;2|1|1;3|5|2", Base("SELECT Numero, NbTbrTotal, NbOblitere FROM Timbres WHERE Lot = 'DISPOLISTE' ORDER BY Numero"))
     End Sub
 
     <Fact>

@@ -269,12 +269,9 @@ Public Class FicheTests
 
     <Fact>
     Public Sub L_administrateur_écarte_les_photos_sans_timbre()
-        Dim Fiche = Démarrer_Programme()
-        SurUI(Sub()
-                  Fiche.Onglets.SelectedTab = Fiche.TabPageCatalogue
-                  Fiche.TabControl_Fiche.SelectedIndex = 0
-                  For Each Numéro In {"1", "2", "2"} : Ajouter(Fiche, "France", "1950", Numéro) : Next
-              End Sub)
+        ' Le n° 2 en double, saisi deux fois dans le catalogue.
+        Dim Fiche = Démarrer_Programme("INSERT INTO Timbres (Numero, Annee, Pays, NbTbrTotal, NbOblitere, Utilisateur3) VALUES " &
+                                       "('1', 1950, 'France', 0, 0, 'XXXXQ0X'), ('2', 1950, 'France', 0, 0, 'XXXXQ0X'), ('2', 1950, 'France', 0, 0, 'XXXXQ0X')")
         Dim Photos = Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France")).FullName
         For Each Nom In {"N1.jpg", "N1-D.jpg", "N7.jpg", "N7-D.jpg"}
             File.WriteAllText(Path.Combine(Photos, Nom), "")
