@@ -24,6 +24,15 @@ Partial Public Class Collector
 
 #End Region
 #Region "ONGLET RECHERCHES"
+    ' Vrai de l'entrée dans l'onglet Recherches jusqu'à sa sortie : sous Mono, Enter revient à chaque
+    ' changement de focus dans l'onglet (fin de saisie d'une cellule comprise), et la recherche n'y
+    ' est pas refaite au milieu d'un clic dans la grille.
+    Private Recherches_Entrée As Boolean
+
+    Private Sub TabPageRecherches_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPageRecherches.Leave
+        Recherches_Entrée = False
+    End Sub
+
     Private Sub TabPageRecherches_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPageRecherches.Enter
 
 
@@ -35,10 +44,14 @@ Partial Public Class Collector
 
         '========SI AUCUN PAYS OU LOT N'EST COCHÉ=============================================================================
         Me.Cursor = Cursors.Default
-        ' With nothing checked, the tab selection is moved away and back.
-        If Liste_Pays.Items.Count = 0 And Liste_Lots_Thèmes.Items.Count = 0 Then
+        ' With nothing checked, the tab selection is moved away and back, once per entry: under
+        ' Mono the move back raises this Enter again, inside this one.
+        Static Retour_Onglet As Boolean
+        If Liste_Pays.Items.Count = 0 And Liste_Lots_Thèmes.Items.Count = 0 And Not Retour_Onglet Then
+            Retour_Onglet = True
             Onglets.SelectedIndex = 1 'AFIN D'EFFACER LES LISTES
             Onglets.SelectedIndex = 2
+            Retour_Onglet = False
         End If
 
         '========SI UN PAYS OU UN LOT A ÉTÉ COCHÉ OU DÉCOCHÉ=================================================================
@@ -71,6 +84,8 @@ Partial Public Class Collector
             Exportation = False
             Exit Sub
         End If
+        If Recherches_Entrée Then Exit Sub
+        Recherches_Entrée = True
 
         If GridMofif = True Then
             EntréeRecherche = True 'LA MÉTHODE DE RECHERCHE SERA CELLE QUI DÉBUTE PAR LA SÉLECTION DE L'ANNÉE
@@ -516,6 +531,14 @@ Partial Public Class Collector
 #End Region
 
 #Region "BUDGET"
+    ' Vrai de l'entrée dans l'onglet Budget jusqu'à sa sortie : sous Mono, Enter revient à chaque
+    ' changement de focus dans l'onglet, et la liste comme les champs ne s'y rechargent pas.
+    Private Budget_Chargé As Boolean
+
+    Private Sub TabPageBudget_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPageBudget.Leave
+        Budget_Chargé = False
+    End Sub
+
     Private Sub TabPageBudget_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabPageBudget.Enter
 
         Dim LC13 As OleDb.OleDbCommand
@@ -531,6 +554,8 @@ Partial Public Class Collector
             Onglets.SelectedIndex = 2
             Exit Sub
         End If
+        If Budget_Chargé Then Exit Sub
+        Budget_Chargé = True
 
         LC13 = BddTimbres.CreateCommand
         ' Activities come from ValeurCouleur of rows with Clef above 0 and Annee equal to 1002;

@@ -34,6 +34,15 @@ Partial Public Class Collector
         Clef_Lue = DataGrid_Listes.Item(0, DataGrid_Listes.CurrentCell.RowIndex).Value
         CptChamp = DataGrid_Listes.CurrentCell.ColumnIndex
     End Sub
+    ''' <summary>
+    ''' Sous Mono, le texte tapé est converti dans le type de la valeur de la cellule (Double ou
+    ''' Decimal pour les cotes et les nombres) : « 2.75 » ou « abc » y est refusé avant CellEndEdit.
+    ''' Comme sous .NET, où une colonne texte sans type prend le texte tel quel, la valeur passe en
+    ''' texte au début de la saisie ; CellEndEdit la convertit.
+    ''' </summary>
+    Private Sub DataGrid_Listes_Début_Saisie(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles DataGrid_Listes.CellBeginEdit
+        If IsNumeric(DataGrid_Listes.CurrentCell.Value) Then DataGrid_Listes.CurrentCell.Value = CStr(DataGrid_Listes.CurrentCell.Value)
+    End Sub
     Private Sub DataGrid_Listes_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGrid_Listes.CellEndEdit
         Dim Requete As OleDb.OleDbCommand = BddTimbres.CreateCommand
         ' Prices in columns 5 and 6 are read before the edit is handled, so the value for a

@@ -345,6 +345,7 @@ Partial Public Class Collector
         Revenus_Totaux = 0
         Dépenses_Totales = 0
         Cote_Achats = 0
+        Cote_Ventes = 0
 
         DataGrid_Activités.ColumnCount = 7
         Do While ResultCommandeL.Read()

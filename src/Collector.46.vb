@@ -337,13 +337,13 @@ Partial Public Class Collector
 
 
         If Me.Size.Width > 1240 Then
+            DataGrid_Listes.Size = New Size(Me.Size.Width - 34, DataGrid_Listes.Height)
             DataGrid_Listes.Columns(4).Visible = True
             ' The grid width beyond 1210 is split between columns 4 and 18. For example, a width
             ' of 1410 gives 100 + 100 = 200 and 120 + 100 = 220.
             DataGrid_Listes.Columns(4).Width = 100 + (DataGrid_Listes.Width - 1210) / 2
             DataGrid_Listes.Columns(18).Visible = True
             DataGrid_Listes.Columns(18).Width = 120 + (DataGrid_Listes.Width - 1210) / 2
-            DataGrid_Listes.Size = New Size(Me.Size.Width - 34, DataGrid_Listes.Height)
             DataGrid_Listes.Location = New Point(Onglets.Location.X + 12, DataGrid_Listes.Location.Y)
             TabPageRecherches.Refresh()
 

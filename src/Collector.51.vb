@@ -322,8 +322,9 @@ Partial Public Class Collector
     Private Sub Bouton_Info_Timbres_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bouton_Info_Timbres.Click
         Bouton_Effacer.Enabled = False : Bouton_Enregistrer.Enabled = False
         ' The notes are saved before the info page is shown, so edits are kept. Effacer and
-        ' Enregistrer are disabled because they act on the notes.
-        RichTextBox.SaveFile(Dossier_Appli & "\Aide\Notes.rtf", RichTextBoxStreamType.RichText)
+        ' Enregistrer are disabled because they act on the notes. Catalogue_Load calls this with
+        ' Nothing before the notes are read from Notes.rtf: the still-empty box is not saved then.
+        If sender IsNot Nothing Then RichTextBox.SaveFile(Dossier_Appli & "\Aide\Notes.rtf", RichTextBoxStreamType.RichText)
         WebCDCollector.BringToFront()
         WebCDCollector.Navigate(New Uri(Fichier_InfoGénérales))
     End Sub
@@ -529,14 +530,13 @@ Partial Public Class Collector
     Private Sub TabPageRecherches_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabPageRecherches.SizeChanged
         ' rend la colonne 4 visible si l'utilisateur désire redimensionner son écran de recherches
         If Me.Size.Width > 1240 Then
+            ' The grid follows the form width minus 34. For example, a form 1500 wide gives a grid
+            ' 1466 wide. The column widths are taken from that new width.
+            Me.DataGrid_Listes.Size = New Size(Me.Size.Width - 34, Me.DataGrid_Listes.Height)
             Me.DataGrid_Listes.Columns(4).Visible = True
-            ' The width is taken from the grid before it is resized two lines below.
             Me.DataGrid_Listes.Columns(4).Width = CInt(100 + (DataGrid_Listes.Width - 1210) / 2)
             Me.DataGrid_Listes.Columns(18).Visible = True
             Me.DataGrid_Listes.Columns(18).Width = CInt(100 + (DataGrid_Listes.Width - 1210) / 2)
-            ' The grid follows the form width minus 34. For example, a form 1500 wide gives a grid
-            ' 1466 wide.
-            Me.DataGrid_Listes.Size = New Size(Me.Size.Width - 34, Me.DataGrid_Listes.Height)
             Me.DataGrid_Listes.Location = New Point(Me.Onglets.Location.X + 12, Me.DataGrid_Listes.Location.Y)
         End If
     End Sub

@@ -3524,6 +3524,7 @@ Partial Class Collector
         '
         'ComboBox_Texte_Saisi
         '
+        Me.ComboBox_Texte_Saisi.Items.AddRange(New Object() {"", "Animaux", "Architecture", "Art", "Aviation", "Europa", "Fleurs", "Histoire", "Marine", "Musique", "Personnages célèbres", "Philatélie", "Sports", "Transports"})
         Me.ComboBox_Texte_Saisi.Location = New System.Drawing.Point(592, 24)
         Me.ComboBox_Texte_Saisi.Name = "ComboBox_Texte_Saisi"
         Me.ComboBox_Texte_Saisi.Size = New System.Drawing.Size(260, 21)

@@ -18,6 +18,10 @@ Public Class AccueilTests
                   Fiche.Size = New Size(1200, 800)
                   Assert.False(Fiche.DataGrid_Listes.Columns(4).Visible)
                   Assert.Equal(988, Fiche.DataGrid_Listes.Width)
+                  ' Élargie ensuite : les colonnes 4 et 18 se calculent sur la nouvelle largeur de la grille.
+                  Fiche.Size = New Size(1400, 800)
+                  Assert.Equal(1400 - 34, Fiche.DataGrid_Listes.Width)
+                  Assert.True(Fiche.DataGrid_Listes.Columns(4).Width > 100)
               End Sub)
     End Sub
 

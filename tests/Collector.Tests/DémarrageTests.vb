@@ -9,6 +9,9 @@ Public Class DémarrageTests
                   Assert.Equal("PHILA-Collector v21.11.26.0", Fiche.Label_Logiciel.Text)
                   Assert.Equal(1, Champ(Fiche, "Start"))
                   Assert.Equal(" PHILA-Collector - Collection 1 / Utilisateur 1", Fiche.Text)
+                  ' La base neuve n'a ni pays ni lot : l'onglet Recherches s'ouvre quand même.
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageRecherches
+                  Assert.Same(Fiche.TabPageRecherches, Fiche.Onglets.SelectedTab)
               End Sub)
     End Sub
 

@@ -2,24 +2,24 @@ Imports Mono.Data.Sqlite
 
 Public Class GestionTests
 
-    ''' <summary>Saisit une activité dans l'onglet Budget et clique Ajouter.</summary>
+    ''' <summary>Saisit une activité dans l'onglet Budget, champ après champ, et clique Ajouter.</summary>
     Private Shared Sub Ajouter_Activité(Fiche As Global.Collector.Collector, Activité As String, Produit As String, Prix As String, Cote As String, Obs As String, Jour As Date)
-        Fiche.ComboBox_Activités.Text = Activité
-        Fiche.ComboBox_Produits.Text = Produit
-        Fiche.TextBox_Prix.Text = Prix
-        Fiche.TextBox_CoteActivité.Text = Cote
-        Fiche.TextBox_ObsActivité.Text = Obs
+        For Each Saisie In {(CType(Fiche.ComboBox_Activités, Control), Activité), (Fiche.ComboBox_Produits, Produit), (Fiche.TextBox_Prix, Prix),
+                            (Fiche.TextBox_CoteActivité, Cote), (Fiche.TextBox_ObsActivité, Obs)}
+            Saisie.Item1.Focus()
+            Saisie.Item1.Text = Saisie.Item2
+        Next
         Fiche.Calendrier.SetDate(Jour)
         Fiche.Bouton_AjoutActivité.PerformClick()
     End Sub
 
-    ''' <summary>Édite une cellule de la première ligne de la grille du budget par ses gestionnaires (début et fin d'édition).</summary>
+    ''' <summary>Édite une cellule de la première ligne de la grille du budget, comme au clavier.</summary>
     Private Shared Sub Éditer(Fiche As Global.Collector.Collector, Colonne As Integer, Valeur As String)
         Dim Grille = Fiche.DataGrid_Activités
         Grille.CurrentCell = Grille.Item(Colonne, 0)
-        Appeler(Fiche, "DataGrid_Activités_CellBeginEdit", Grille, Nothing)
-        Grille.CurrentCell.Value = Valeur
-        Appeler(Fiche, "DataGrid_Activités_CellEndEdit", Grille, Nothing)
+        Grille.BeginEdit(True)
+        Grille.EditingControl.Text = Valeur
+        Grille.EndEdit()
     End Sub
 
     ''' <summary>Ferme le programme (réponse donnée à l'archive proposée) puis le démarre de nouveau, sans rien remettre à neuf.</summary>
@@ -68,10 +68,12 @@ Public Class GestionTests
         SurUI(Sub()
                   Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
                   Ajouter_Activité(Fiche, "Dépense", "Carnet", "10", "0", "bourse de Lyon", #3/2/2024#)
-                  Ajouter_Activité(Fiche, "Revenu", "Bloc", "30", "0", "vente", #3/5/2024#)
+                  Ajouter_Activité(Fiche, "Revenu", "Bloc", "30", "5", "vente", #3/5/2024#)
                   Fiche.TextBox_SaisieRechActiv.Text = "lyon"
                   Fiche.Bouton_RechActiv.PerformClick()
                   Assert.Equal(1, Fiche.DataGrid_Activités.RowCount)
+                  ' Le bilan est celui de la seule dépense trouvée : aucune vente.
+                  Assert.Contains("Cote totale représentée par mes ventes : 0,00 €", Fiche.TextBox_Aide_Activités.Text)
                   Assert.Equal("Carnet", Fiche.DataGrid_Activités.Item(3, 0).Value)
                   ' Modifier la ligne choisie depuis les champs de saisie.
                   Fiche.ComboBox_Produits.Text = "Carnet Croix-Rouge"
@@ -92,7 +94,7 @@ Public Class GestionTests
                   Fiche.ConfirmerToolStripMenuItem2.PerformClick()
                   Assert.Equal(1, Fiche.DataGrid_Activités.RowCount)
               End Sub)
-        Assert.Equal({"Revenu|Bloc|30|0|vente"}, Lignes(Requête))
+        Assert.Equal({"Revenu|Bloc|30|5|vente"}, Lignes(Requête))
     End Sub
 
     <Fact>
@@ -133,9 +135,12 @@ Public Class GestionTests
                   Assert.Equal("", Fiche.RichTextBox.Text)
                   Appeler(Fiche, "Bouton_Notes_Perso_Click", Nothing, Nothing)
                   Assert.Equal("Penser à la bourse de mars", Fiche.RichTextBox.Text.TrimEnd())
-                  Appeler(Fiche, "Bouton_Info_Timbres_Click", Nothing, Nothing)
+                  Fiche.Bouton_Info_Timbres.PerformClick()
                   Assert.EndsWith("Aide\Infos.html", CStr(Champ(Fiche, "Fichier_InfoGénérales")))
               End Sub)
+        ' Les notes restent au démarrage suivant.
+        Fiche = Relancer(Fiche, MsgBoxResult.No)
+        SurUI(Sub() Assert.Equal("Penser à la bourse de mars", Fiche.RichTextBox.Text.TrimEnd()))
     End Sub
 
     <Fact>

@@ -28,6 +28,8 @@ Public Class LicenceTests
                       Assert.Equal(0, Champ(Fiche, "Start"))
                       Fiche.Onglets.SelectedIndex = 1
                       Assert.Equal(0, Fiche.Onglets.SelectedIndex)
+                      Fiche.Onglets.SelectedTab = Fiche.TabPageRecherches
+                      Assert.Equal(0, Fiche.Onglets.SelectedIndex)
                   End Sub)
         Finally
             If DateInstall Is Nothing Then DateInstall = Now.ToString

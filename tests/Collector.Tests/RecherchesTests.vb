@@ -88,7 +88,16 @@ Public Class RecherchesTests
     <Fact>
     Public Sub La_recherche_de_texte_ignore_les_accents_sauf_en_texte_exact()
         Dim Fiche = Démarrer()
+        Lire("UPDATE Timbres SET Observation = 'Thèmes et Mots-Clés : Fleurs.' WHERE Clef = 3")
         SurUI(Sub()
+                  ' Un mot-clé choisi cherche les observations (27) ; la première ligne, vide, revient à la saisie d'un numéro (18).
+                  Chercher(Fiche, "France", 0, 23)
+                  Fiche.ComboBox_Texte_Saisi.SelectedItem = "Fleurs"
+                  Assert.Equal(27, Fiche.ListBox_Recherches.SelectedIndex)
+                  Assert.Equal("3", Numéros(Fiche))
+                  Fiche.ComboBox_Texte_Saisi.SelectedIndex = 0
+                  Assert.Equal(18, Fiche.ListBox_Recherches.SelectedIndex)
+                  Assert.Equal("", Numéros(Fiche))
                   Chercher(Fiche, "France", 0, 23)
                   Assert.True(Fiche.Bouton_Rechercher.Enabled)
                   Fiche.ComboBox_Texte_Saisi.Text = "etoile"
@@ -108,7 +117,16 @@ Public Class RecherchesTests
                       Fiche.Bouton_Rechercher.PerformClick()
                       Assert.True(Cas.Item3 = Numéros(Fiche), $"{Cas.Item1} : {Numéros(Fiche)}")
                   Next
+                  ' Une saisie validée par un clic sur la ligne suivante : la recherche n'est pas refaite au milieu du clic.
+                  Fiche.DataGrid_Listes.CurrentCell = Fiche.DataGrid_Listes.Item(8, 0)
+                  Fiche.DataGrid_Listes.BeginEdit(True)
+                  Fiche.DataGrid_Listes.EditingControl.Text = "14"
+                  Dim Case_Suivante = Fiche.DataGrid_Listes.GetCellDisplayRectangle(8, 1, False)
+                  Lever(Fiche.DataGrid_Listes, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, Case_Suivante.X + 5, Case_Suivante.Y + 5, 0))
+                  Assert.Equal("1 2", Numéros(Fiche))
+                  Assert.Equal(1, Fiche.DataGrid_Listes.CurrentCell.RowIndex)
               End Sub)
+        Assert.Equal("14", Lire("SELECT Page FROM Timbres WHERE Clef = 1"))
     End Sub
 
     <Fact>
@@ -129,11 +147,12 @@ Public Class RecherchesTests
               End Sub)
     End Sub
 
-    ''' <summary>Saisie dans une cellule : l'entrée dans la cellule, la valeur tapée, puis la fin de saisie de la grille.</summary>
+    ''' <summary>Saisie dans une cellule, comme au clavier : l'entrée dans la cellule, le texte tapé dans son éditeur, puis la fin de saisie.</summary>
     Private Shared Sub Saisir(Fiche As Global.Collector.Collector, Colonne As Integer, Ligne As Integer, Texte As String)
         Fiche.DataGrid_Listes.CurrentCell = Fiche.DataGrid_Listes.Item(Colonne, Ligne)
-        Fiche.DataGrid_Listes.CurrentCell.Value = Texte
-        Fiche.GetType.GetMethod("DataGrid_Listes_CellEndEdit", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Fiche, {Fiche.DataGrid_Listes, New DataGridViewCellEventArgs(Colonne, Ligne)})
+        Fiche.DataGrid_Listes.BeginEdit(True)
+        Fiche.DataGrid_Listes.EditingControl.Text = Texte
+        Fiche.DataGrid_Listes.EndEdit()
     End Sub
 
     <Fact>
@@ -142,10 +161,11 @@ Public Class RecherchesTests
         SurUI(Sub()
                   Chercher(Fiche, "France", 0, 39)
                   Saisir(Fiche, 5, 0, "2.5")
+                  Saisir(Fiche, 6, 0, "abc")
                   Saisir(Fiche, 9, 0, "24.7x30")
                   Saisir(Fiche, 18, 0, "coin 13")
                   Saisir(Fiche, 11, 1, "3")
-                  Assert.Equal("2,5|24x30|coin 13", Lire("SELECT CoteNeuf || '|' || IFNULL(Numero2,'?') || '|' || IFNULL(Observation,'?') FROM Timbres WHERE Clef = 1").ToString.Replace(".", ","))
+                  Assert.Equal("2,5|0,0|24x30|coin 13", Lire("SELECT CoteNeuf || '|' || CoteOblitere || '|' || IFNULL(Numero2,'?') || '|' || IFNULL(Observation,'?') FROM Timbres WHERE Clef = 1").ToString.Replace(".", ","))
                   Assert.Equal("3|0", Lire("SELECT NbTbrTotal || '|' || NbOblitere FROM Timbres WHERE Clef = 2"))
                   Assert.Equal(6D, Fiche.DataGrid_Listes.Item(13, 1).Value)
                   ' Le numéro et l'année ne s'écrivent pas depuis la grille.
