@@ -398,9 +398,10 @@ Partial Public Class Collector
             Exit Sub
         Else
 
-            ' While AlbumsModif2 is set, year selections do nothing. The photo branch below sets
-            ' it.
-            If AlbumsModif2 Then Exit Sub
+            ' While AlbumsModif2 is set, picking the year already shown does nothing. The photo
+            ' branch below sets it; another year is drawn, as Mono raises Click, which clears the
+            ' flag, only after this change.
+            If AlbumsModif2 And ListBox_AnnéesAlbum.SelectedIndex = Ancien_Index_Année_Album Then Exit Sub
 
             If ListBox_AnnéesAlbum.Items.Count = 0 Then
                 Exit Sub
@@ -426,7 +427,7 @@ Partial Public Class Collector
                 AfficheHTMLPhotos()
                 Ancien_Index_Année_Album = ListBox_AnnéesAlbum.SelectedIndex
                 TabControl_Albums.SelectedIndex = 1
-                ' After this, later year selections exit at the AlbumsModif2 check.
+                ' After this, picking the same year again exits at the AlbumsModif2 check.
                 AlbumsModif2 = True
                 Cursor = Cursors.Default
                 ListBox_AnnéesAlbum.Enabled = True

@@ -383,9 +383,9 @@ Partial Public Class Collector
 
             sFondPage = "FILIGRANE"
 
-            bTrouveJPG = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sFondPage & ".jpg")
-            bTrouveGIF = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sFondPage & ".gif")
-            bTrouvePNG = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sFondPage & ".png")
+            bTrouveJPG = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sFondPage & ".JPG")
+            bTrouveGIF = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sFondPage & ".GIF")
+            bTrouvePNG = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sFondPage & ".PNG")
 
             If bTrouveJPG = False And bTrouveGIF = False And bTrouvePNG = False Then
                 If o = 1 Then
@@ -422,9 +422,9 @@ Partial Public Class Collector
 
             sPerforations = "PERFORATIONS"
 
-            bTrouveJPG = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sPerforations & ".jpg")
-            bTrouveGIF = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sPerforations & ".gif")
-            bTrouvePNG = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sPerforations & ".png")
+            bTrouveJPG = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sPerforations & ".JPG")
+            bTrouveGIF = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sPerforations & ".GIF")
+            bTrouvePNG = System.IO.File.Exists(Dossier_Appli & "\Photos\" & sPerforations & ".PNG")
 
             If bTrouveJPG = False And bTrouveGIF = False And bTrouvePNG = False Then
                 If o = 1 Then

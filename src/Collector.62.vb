@@ -331,8 +331,9 @@ Partial Public Class Collector
 
         DataGridView_BddImages.ClearSelection()
 
-        ' The success message shows only when PingBeltebex is set and offline mode is unchecked.
-        If PingBeltebex = True And CheckBox_Hors_Connexion.Checked = False Then
+        ' The success message shows only when the server check (RecupAccesSite) set PingPhila and
+        ' offline mode is unchecked.
+        If PingPhila = True And CheckBox_Hors_Connexion.Checked = False Then
             TextBox_InfoPartage.Text = "La liste des fichiers téléchargeables a été mise à jour avec succès."
         Else
             TextBox_InfoPartage.Text = ""

@@ -505,7 +505,7 @@ Suite:
         Try
             If File.Exists(Dossier_Appli & "\Photos\PERFORATIONS.JPG") = False Then
                 Dim Image As Bitmap = My.Resources.perforations
-                Image.Save(Dossier_Appli & "\Photos\PERFORATIONS.JPG", Imaging.ImageFormat.Jpeg)
+                Image.Save(Dossier_Appli.Replace("\", "/") & "/Photos/PERFORATIONS.JPG", Imaging.ImageFormat.Jpeg)
             End If
 
             If File.Exists(Fichier_Bdd) Then

@@ -52,14 +52,18 @@ Partial Public Class MiseEnPage
                 Liste_Textes.ClearSelected()
                 Liste_Textes.SelectedIndex = IdxTimbre(J)
 
-                ' Format is size, "-", the flags G, I, S in that order, then the colour code.
-                ' Example: size 12 with bold and underline gives "12-GS" followed by the colour.
-                ' The insert branch builds the same string and must stay identical.
+                ' Format is size, "-", the flags G, I, S in that order, the colour code, "-", then
+                ' the alignment L, C or R, as adding a text writes it. Example: size 12 with bold
+                ' and underline, centred, gives "12-GS", the colour, then "-C". The insert branch
+                ' builds the same string and must stay identical.
                 Dim ValeurCouleur As String = ComboBox_Taille.SelectedItem + "-"
                 If cbGras.Checked = True Then ValeurCouleur += "G"
                 If cbItalique.Checked = True Then ValeurCouleur += "I"
                 If cbSouligné.Checked = True Then ValeurCouleur += "S"
-                ValeurCouleur += Collector.WriteCouleur(ListBox_Couleur.SelectedItem)
+                ValeurCouleur += Collector.WriteCouleur(ListBox_Couleur.SelectedItem) + "-"
+                If cbGauche.Checked = True Then ValeurCouleur += "L"
+                If cbCentre.Checked = True Then ValeurCouleur += "C"
+                If cbDroite.Checked = True Then ValeurCouleur += "R"
 
                 ' End Using disposes the shared BddTimbres connection, so a fresh one has to be
                 ' opened before the next text is handled.
@@ -111,7 +115,10 @@ Partial Public Class MiseEnPage
                 If cbGras.Checked = True Then ValeurCouleur += "G"
                 If cbItalique.Checked = True Then ValeurCouleur += "I"
                 If cbSouligné.Checked = True Then ValeurCouleur += "S"
-                ValeurCouleur += Collector.WriteCouleur(ListBox_Couleur.SelectedItem)
+                ValeurCouleur += Collector.WriteCouleur(ListBox_Couleur.SelectedItem) + "-"
+                If cbGauche.Checked = True Then ValeurCouleur += "L"
+                If cbCentre.Checked = True Then ValeurCouleur += "C"
+                If cbDroite.Checked = True Then ValeurCouleur += "R"
                 Collector.Champ(3) = Collector.GetStringSQL(ValeurCouleur)
 
                 Collector.Champ(4) = Collector.GetStringSQL(TextBox_Texte.Text)

@@ -50,9 +50,18 @@ Public Class AlbumsTests
 
     <Fact>
     Public Sub A2_L_année_en_photos_et_en_bandes()
-        Dim Fiche = Ouvrir_Page()
+        Dim Fiche = Ouvrir_Page(", ('3', 1951, '30c vert', NULL, 1, 1, 0, 0, 'France', NULL, NULL, NULL, NULL, 'XXXXQ0X'), ('7', 1960, '1F gris', NULL, 1, 1, 0, 0, 'Monaco', NULL, NULL, NULL, NULL, 'XXXXQ0X')")
         SurUI(Sub()
                   Fiche.TabControl_Albums.SelectedIndex = 1
+                  ' Sous Mono, le Click de la liste vient après son changement de sélection.
+                  Fiche.ListBox_AnnéesAlbum.SelectedItem = 1951.0
+                  Cliquer(Fiche.ListBox_AnnéesAlbum)
+                  Assert.Contains("<b>FRANCE - 1951 - 1 timbre", Fichier("Annee.html"))
+                  Fiche.ListBox_PaysAlbum.SelectedItem = "Monaco"
+                  Fiche.ListBox_AnnéesAlbum.SelectedItem = 1960.0
+                  Cliquer(Fiche.ListBox_AnnéesAlbum)
+                  Assert.Contains("<b>MONACO - 1960 - 1 timbre", Fichier("Annee.html"))
+                  Fiche.ListBox_PaysAlbum.SelectedItem = "France"
                   Fiche.ListBox_AnnéesAlbum.SelectedItem = 1950.0
                   Assert.Contains("<b>FRANCE - 1950 - 2 timbres - </b>", Fichier("Annee.html"))
                   Assert.Contains("n° 2 - 20c bleu<br>Cérès", Fichier("Annee.html"))
@@ -140,11 +149,15 @@ Public Class AlbumsTests
         Dim MEP = SurUI(Function() Global.Collector.My.MyProject.Forms.MiseEnPage)
         SurUI(Sub()
                   Fiche.Bouton_Texte.PerformClick()
+                  MEP.cbCentre.Checked = True
                   MEP.Bouton_AjoutTexte.PerformClick()
                   MEP.Liste_Textes.SelectedItem = "TEXTE-01"
                   MEP.Bouton_CopieTexte.PerformClick()
               End Sub)
         Assert.Equal("Mon nouveau texte est ici", Lire("SELECT Observation FROM Timbres WHERE Numero = 'TEXTE-01' AND Page = '02'"))
+        ' La copie garde le style du texte, centrage compris.
+        Assert.EndsWith("-C", Lire("SELECT ValeurCouleur FROM Timbres WHERE Numero = 'TEXTE-01' AND Page = '01'"))
+        Assert.Equal(Lire("SELECT ValeurCouleur FROM Timbres WHERE Numero = 'TEXTE-01' AND Page = '01'"), Lire("SELECT ValeurCouleur FROM Timbres WHERE Numero = 'TEXTE-01' AND Page = '02'"))
         ' Un timbre centré verticalement dans le cadre de 260 : (297 - 260 - 24) / 2 + 284 / 2 - 40 / 2.
         SurUI(Sub()
                   Fiche.ListBox_PagesAlbum.SelectedIndex = 0
@@ -153,7 +166,7 @@ Public Class AlbumsTests
               End Sub)
         Assert.Equal("50x128", Lire("SELECT Numero2 FROM Timbres WHERE Numero = '1'"))
         SurUI(Sub() Fiche.Bouton_Préface.PerformClick())
-        Assert.Equal("Rédiger la page de garde de l'Album virtuel.|12px-GS#000000-L", Lire("SELECT Observation || '|' || ValeurCouleur FROM Timbres WHERE Page = '-PRÉFACE-'"))
+        Assert.Equal("Rédiger la page de garde de l'Album virtuel.|12px-GS#000000-C", Lire("SELECT Observation || '|' || ValeurCouleur FROM Timbres WHERE Page = '-PRÉFACE-'"))
         SurUI(Sub() Assert.Equal("-PRÉFACE-", Fiche.ListBox_PagesAlbum.SelectedItem))
     End Sub
 
@@ -183,6 +196,19 @@ Public Class AlbumsTests
                   Assert.Contains("<font face=""Georgia""", Fichier("Album.html"))
                   Fiche.ComboBox_Cadre.SelectedItem = "200x280"
                   Assert.Contains("Width=760px; height=2px;", Fichier("Album.html"))
+                  ' Le filigrane choisi (panneau des options, bouton actif sur l'onglet des pages) est copié en
+                  ' Photos/FILIGRANE.JPG, que la page affiche ; les perforations, écrites au démarrage, de même.
+                  Fiche.TabControl_Albums.SelectedIndex = 1
+                  Fiche.TabControl_Albums.SelectedIndex = 0
+                  Fiche.Bouton_Retouche.PerformClick()
+                  Using Image As New Bitmap(20, 20) : Image.Save(Path.Combine(Dossier, "fond.jpg"), Imaging.ImageFormat.Jpeg) : End Using
+                  Répondre(Path.Combine(Dossier, "fond.jpg"))
+                  Fiche.Bouton_Choix_Philigrane.PerformClick()
+                  Fiche.cbPhiligrane.Checked = True
+                  Assert.Contains("url('./Photos/FILIGRANE.JPG')", Fichier("Album.html"))
+                  Fiche.cbPhiligrane.Checked = False
+                  Fiche.cbPerforations.Checked = True
+                  Assert.Contains("url('./Photos/PERFORATIONS.JPG')", Fichier("Album.html"))
                   ' L'aperçu avant impression du WebBrowser n'existe pas sous Mono : seuls les réglages de page écrits avant se vérifient.
                   Assert.Throws(Of NotImplementedException)(Sub() Fiche.Bouton_ImpPage.PerformClick())
               End Sub)

@@ -130,6 +130,7 @@ Public Class PartageTests
                       Assert.Equal(0, Fiche.CheckedList_Collections.SelectedIndex)
                       Fiche.Onglets.SelectedIndex = 7
                       Fiche.Bouton_Actualiser2.PerformClick()
+                      Assert.Equal("La liste des fichiers téléchargeables a été mise à jour avec succès.", Fiche.TextBox_InfoPartage.Text)
                       Assert.Equal({"Images FRANCE", "INFOS GUIDE", "ALBUM FRANCE", "CATALOGUE MONACO"}, Articles(Fiche))
                       Assert.Equal("A jour", Fiche.DataGridView_BddImages.Item(10, 2).Value)
                       Assert.Equal("A mettre à jour", Fiche.DataGridView_BddImages.Item(10, 3).Value)
