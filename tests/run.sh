@@ -4,4 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")/Collector.Tests/bin/Debug/net48"
 export HOME="$(mktemp -d)" LANG=fr_FR.UTF-8 MONO_IOMAP=all
-exec timeout -k 10 1800 xvfb-run -a -s "-screen 0 1600x1000x24" mono Collector.Tests.exe -parallelMode none "$@"
+# Mono ne se connecte à l'écran qu'une fois celui-ci joignable : sans cela, une fois sur quelques
+# dizaines, il ne l'ouvrait pas (« Could not open display ») et tout l'essai s'arrêtait.
+exec timeout -k 10 1800 xvfb-run -a -s "-screen 0 1600x1000x24 -noreset" \
+    sh -c 'until xdpyinfo >/dev/null 2>&1; do sleep 0.2; done; exec mono Collector.Tests.exe -parallelMode none "$@"' sh "$@"
