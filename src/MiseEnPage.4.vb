@@ -26,20 +26,7 @@ Partial Public Class MiseEnPage
             Numero_Base = Collector.Textes(Liste_Textes.SelectedIndex + 1, 0)
 
             Lot = Collector.ComboBox_Pays.Text
-            ' Style code layout is size, "-", then G/I/S for bold, italic and underline, the
-            ' colour code from WriteCouleur, "-", then L/C/R for alignment. For size 12, bold,
-            ' italic and left, this gives "12-GI", then the colour code, then "-L".
-            Grp = ComboBox_Taille.SelectedItem + "-"
-            If cbGras.Checked = True Then Grp = Grp & "G"
-            If cbItalique.Checked = True Then Grp = Grp & "I"
-            If cbSouligné.Checked = True Then Grp = Grp & "S"
-
-            Grp = Grp + Collector.WriteCouleur(ListBox_Couleur.SelectedItem)
-            Grp = Grp & "-"
-
-            If cbGauche.Checked = True Then Grp = Grp & "L"
-            If cbCentre.Checked = True Then Grp = Grp & "C"
-            If cbDroite.Checked = True Then Grp = Grp & "R"
+            Grp = Style_Texte()
 
             ' Leaving this Using block disposes the shared Collector.BddTimbres connection, so it
             ' is recreated and reopened below before anything else uses it.

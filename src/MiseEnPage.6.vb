@@ -166,15 +166,7 @@ Partial Public Class MiseEnPage
         If Collector.ListBox_PaysAlbum.SelectedItem = "MANCOLISTE" Or Collector.ListBox_PaysAlbum.SelectedItem = "DISPOLISTE" Then
             Collector.Champ(2) = "1001"
         End If
-        Dim Ecriture As String = ComboBox_Taille.SelectedItem + "-"
-        If cbGras.Checked Then Ecriture = Ecriture + "G"
-        If cbItalique.Checked Then Ecriture = Ecriture + "I"
-        If cbSouligné.Checked Then Ecriture = Ecriture + "S"
-        Ecriture = Ecriture + Collector.WriteCouleur(ListBox_Couleur.SelectedItem)
-        Ecriture = Ecriture + "-"
-        If cbGauche.Checked Then Ecriture = Ecriture + "L"
-        If cbCentre.Checked Then Ecriture = Ecriture + "C"
-        If cbDroite.Checked Then Ecriture = Ecriture + "R"
+        Dim Ecriture As String = Style_Texte()
         Collector.Champ(3) = Collector.GetStringSQL(Ecriture)
         Collector.Champ(4) = Collector.GetStringSQL(TextBox_Texte.Text)
         Dim ObservationTexte As String = TextBox_Texte.Text

@@ -52,18 +52,8 @@ Partial Public Class MiseEnPage
                 Liste_Textes.ClearSelected()
                 Liste_Textes.SelectedIndex = IdxTimbre(J)
 
-                ' Format is size, "-", the flags G, I, S in that order, the colour code, "-", then
-                ' the alignment L, C or R, as adding a text writes it. Example: size 12 with bold
-                ' and underline, centred, gives "12-GS", the colour, then "-C". The insert branch
-                ' builds the same string and must stay identical.
-                Dim ValeurCouleur As String = ComboBox_Taille.SelectedItem + "-"
-                If cbGras.Checked = True Then ValeurCouleur += "G"
-                If cbItalique.Checked = True Then ValeurCouleur += "I"
-                If cbSouligné.Checked = True Then ValeurCouleur += "S"
-                ValeurCouleur += Collector.WriteCouleur(ListBox_Couleur.SelectedItem) + "-"
-                If cbGauche.Checked = True Then ValeurCouleur += "L"
-                If cbCentre.Checked = True Then ValeurCouleur += "C"
-                If cbDroite.Checked = True Then ValeurCouleur += "R"
+                ' The style of the text just selected, as adding and modifying a text write it.
+                Dim ValeurCouleur As String = Style_Texte()
 
                 ' End Using disposes the shared BddTimbres connection, so a fresh one has to be
                 ' opened before the next text is handled.
@@ -111,14 +101,7 @@ Partial Public Class MiseEnPage
                     Collector.Champ(2) = "1001"
                 End If
 
-                Dim ValeurCouleur As String = ComboBox_Taille.SelectedItem + "-"
-                If cbGras.Checked = True Then ValeurCouleur += "G"
-                If cbItalique.Checked = True Then ValeurCouleur += "I"
-                If cbSouligné.Checked = True Then ValeurCouleur += "S"
-                ValeurCouleur += Collector.WriteCouleur(ListBox_Couleur.SelectedItem) + "-"
-                If cbGauche.Checked = True Then ValeurCouleur += "L"
-                If cbCentre.Checked = True Then ValeurCouleur += "C"
-                If cbDroite.Checked = True Then ValeurCouleur += "R"
+                Dim ValeurCouleur As String = Style_Texte()
                 Collector.Champ(3) = Collector.GetStringSQL(ValeurCouleur)
 
                 Collector.Champ(4) = Collector.GetStringSQL(TextBox_Texte.Text)
@@ -301,5 +284,22 @@ Partial Public Class MiseEnPage
     Private Sub MiseEnPage_Activated(sender As Object, e As EventArgs) Handles Me.Activated
         Label_ErreurTexte.Text = Collector.TexteAlbum_Temp
     End Sub
+
+    ''' <summary>
+    ''' Code de style d'un texte, tel que l'écrivent l'ajout, la modification et la copie : la taille,
+    ''' « - », G, I, S pour gras, italique et souligné, le code de WriteCouleur, « - », puis L, C ou R
+    ''' pour l'alignement. Taille 12, gras, italique, à gauche : « 12-GI », la couleur, puis « -L ».
+    ''' </summary>
+    Private Function Style_Texte() As String
+        Dim Style As String = ComboBox_Taille.SelectedItem + "-"
+        If cbGras.Checked Then Style += "G"
+        If cbItalique.Checked Then Style += "I"
+        If cbSouligné.Checked Then Style += "S"
+        Style += Collector.WriteCouleur(ListBox_Couleur.SelectedItem) + "-"
+        If cbGauche.Checked Then Style += "L"
+        If cbCentre.Checked Then Style += "C"
+        If cbDroite.Checked Then Style += "R"
+        Return Style
+    End Function
 
 End Class
