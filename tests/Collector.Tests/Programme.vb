@@ -8,6 +8,7 @@ Imports System.Threading
 Public Module Programme
     Public ReadOnly Dossier As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c)
     Private Pilote As Control
+    Private Fil As Thread
     Private ReadOnly Réponses As New Queue(Of Object)
     ''' <summary>Textes des boîtes de message et de saisie vues, dans l'ordre.</summary>
     Public ReadOnly Vues As New List(Of String)
@@ -17,19 +18,35 @@ Public Module Programme
     Private Sub Démarrer()
         If Pilote IsNot Nothing Then Return
         Dim Prêt As New ManualResetEvent(False)
-        Dim Fil As New Thread(Sub()
-                                  Pilote = New Control
-                                  Pilote.CreateControl()
-                                  Dim Veille As New Windows.Forms.Timer With {.Interval = 100}
-                                  AddHandler Veille.Tick, AddressOf Répondre
-                                  Veille.Start()
-                                  Prêt.Set()
-                                  Application.Run()
-                              End Sub)
+        Fil = New Thread(Sub()
+                              Pilote = New Control
+                              Pilote.CreateControl()
+                              Dim Veille As New Windows.Forms.Timer With {.Interval = 100}
+                              AddHandler Veille.Tick, AddressOf Répondre
+                              Veille.Start()
+                              Prêt.Set()
+                              Application.Run()
+                          End Sub)
         Fil.SetApartmentState(ApartmentState.STA)
         Fil.IsBackground = True
         Fil.Start()
         Prêt.WaitOne()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf Arrêter
+    End Sub
+
+    ''' <summary>
+    ''' À la fin des tests, le fil d'interface ferme ses fenêtres et sort de sa boucle : sinon Mono,
+    ''' en quittant, l'interrompt parfois au milieu d'un dessin, et le Graphics resté à moitié fait
+    ''' fait tomber le processus quand il est finalisé.
+    ''' </summary>
+    Private Sub Arrêter(sender As Object, e As EventArgs)
+        Pilote.BeginInvoke(Sub()
+                               For Each f In Application.OpenForms.Cast(Of Form).ToList
+                                   f.Dispose()
+                               Next
+                               Application.ExitThread()
+                           End Sub)
+        Fil.Join(10000)
     End Sub
 
     ''' <summary>Exécute Action sur le fil d'interface et relance son exception éventuelle.</summary>
