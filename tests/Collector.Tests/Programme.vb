@@ -41,12 +41,17 @@ Public Module Programme
     ''' </summary>
     Private Sub Arrêter(sender As Object, e As EventArgs)
         Pilote.BeginInvoke(Sub()
-                               For Each f In Application.OpenForms.Cast(Of Form).ToList
-                                   f.Dispose()
-                               Next
+                               Fermer_Fenêtres()
                                Application.ExitThread()
                            End Sub)
         Fil.Join(10000)
+    End Sub
+
+    ''' <summary>Sur le fil d'interface : les fenêtres ouvertes par le programme sont détruites.</summary>
+    Private Sub Fermer_Fenêtres()
+        For Each f In Application.OpenForms.Cast(Of Form).ToList
+            If f IsNot Pilote Then f.Dispose()
+        Next
     End Sub
 
     ''' <summary>Exécute Action sur le fil d'interface et relance son exception éventuelle.</summary>
@@ -154,11 +159,7 @@ Public Module Programme
     ''' Sql, s'il est donné, est exécuté sur la base neuve avant le démarrage (des timbres déjà saisis).
     ''' </summary>
     Public Function Démarrer_Programme(Optional Sql As String = Nothing) As Global.Collector.Collector
-        SurUI(Sub()
-                  For Each f In Application.OpenForms.Cast(Of Form).ToList
-                      If f IsNot Pilote Then f.Dispose()
-                  Next
-              End Sub)
+        SurUI(AddressOf Fermer_Fenêtres)
         File.Copy(Path.Combine(Dossier, "Archives", "Vide.mdb"), Path.Combine(Dossier, "Timbres.mdb"), True)
         If Sql IsNot Nothing Then
             Using Base As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Dossier, "Timbres.mdb"))
