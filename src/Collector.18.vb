@@ -82,7 +82,7 @@ Partial Public Class Collector
             ' rows keep a height of 64.
             If SelectedYear = 0 Or CheckBox_Rech_Photos.CheckState = CheckState.Unchecked Or ListBox_Années.SelectedItems.Count > 1 Then 'Aucune année sélectionnée ou nbre d'années sélectionnées > 1
                 DataGrid_Listes.Columns(19).Visible = False
-                DataGrid_Listes.RowTemplate.Height = 16
+                DataGrid_Listes.RowTemplate.Height = 18
             End If
         End If
 
