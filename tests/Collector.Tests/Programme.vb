@@ -17,6 +17,7 @@ Public Module Programme
 
     Private Sub Démarrer()
         If Pilote IsNot Nothing Then Return
+        AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf Arrêter
         Dim Prêt As New ManualResetEvent(False)
         Fil = New Thread(Sub()
                               Pilote = New Control
@@ -31,13 +32,14 @@ Public Module Programme
         Fil.IsBackground = True
         Fil.Start()
         Prêt.WaitOne()
-        AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf Arrêter
     End Sub
 
     ''' <summary>
     ''' À la fin des tests, le fil d'interface ferme ses fenêtres et sort de sa boucle : sinon Mono,
     ''' en quittant, l'interrompt parfois au milieu d'un dessin, et le Graphics resté à moitié fait
-    ''' fait tomber le processus quand il est finalisé.
+    ''' fait tomber le processus quand il est finalisé. Inscrit avant le premier usage de System.Drawing,
+    ''' il passe avant le GC.Collect de sortie de celui-ci, qui sinon finalisait des polices pendant que
+    ''' le fil dessinait encore (double libération dans fontconfig, une fois sur sept).
     ''' </summary>
     Private Sub Arrêter(sender As Object, e As EventArgs)
         Pilote.BeginInvoke(Sub()
