@@ -36,6 +36,7 @@ Partial Public Class Collector
                 ' Str puts a leading space before non-negative numbers and Trim removes it. For
                 ' example, Ancien_Bdd = 3 gives "...\Archives\Timbres3.mdb".
                 Dim Sauvegarde_Existe As String = Dossier_Appli & "\Archives\Timbres" & Trim(Str(Ancien_Bdd)) & ".mdb"
+                Dim Sauvegarde_Lisible As Boolean = False
 
                 If File.Exists(Sauvegarde_Existe) Then
                     Try
@@ -45,6 +46,7 @@ Partial Public Class Collector
                         ' falls through to the manual backup.
                         BddTimbres.Open()
                         BddTimbres.Close()
+                        Sauvegarde_Lisible = True
                         File.Copy(Sauvegarde_Existe, Dossier_Appli & "\Timbres.mdb", True)
                         MsgBox("Connexion à la sauvegarde Timbres" & Trim(Str(Ancien_Bdd)) & ".mdb " & vbCrLf & "du " & FormatDateTime(File.GetLastWriteTime(Dossier_Appli & "\Archives\Timbres" & Trim(Str(Ancien_Bdd)) & ".mdb"), DateFormat.LongDate) & " à " & FormatDateTime(File.GetLastWriteTime(Dossier_Appli & "\Archives\Timbres" & Trim(Str(Ancien_Bdd)) & ".mdb"), DateFormat.ShortTime) & " réussie." & vbCrLf & "Relancez PHILA-Collector pour la récupérer.", MsgBoxStyle.Exclamation, "RESTAURATION DE LA SAUVEGARDE AUTOMATIQUE")
                         ' Skips compaction and every preference write, so the restored Timbres.mdb
@@ -58,22 +60,25 @@ Partial Public Class Collector
                 ' file, GetLastWriteTime returns a fixed placeholder time instead of throwing.
                 MsgBox("La connexion à la sauvegarde Timbres" & Trim(Str(Ancien_Bdd)) & ".mdb " & vbCrLf & "du " & FormatDateTime(File.GetLastWriteTime(Dossier_Appli & "\Archives\Timbres" & Trim(Str(Ancien_Bdd)) & ".mdb"), DateFormat.LongDate) & " à " & FormatDateTime(File.GetLastWriteTime(Dossier_Appli & "\Archives\Timbres" & Trim(Str(Ancien_Bdd)) & ".mdb"), DateFormat.ShortTime) & " a échoué." & vbCrLf & "PHILA-Collector va récupérer une sauvegarde manuelle.", MsgBoxStyle.Exclamation, "RESTAURATION DE LA SAUVEGARDE AUTOMATIQUE")
 
-                ' After this, only the Exporter copy or Vide.mdb can replace Timbres.mdb.
-                If File.Exists(Sauvegarde_Existe) Then File.Delete(Sauvegarde_Existe)
+                ' After this, only the Exporter copy or Vide.mdb can replace Timbres.mdb. An archive
+                ' that could be opened is kept.
+                If File.Exists(Sauvegarde_Existe) And Not Sauvegarde_Lisible Then File.Delete(Sauvegarde_Existe)
 
                 Dim Fichier_Sauvegarde As String
                 Fichier_Sauvegarde = Dossier_Appli & "\Archives\Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb"
+                Dim Exporter_Lisible As Boolean = False
 
                 Try
                     'On ne peut pas utiliser le mot de passe dans File.Copy.... pour tester si la sauvegarde est OK, on ouvre la base
                     BddTimbres = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Archives\Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb")
                     BddTimbres.Open()
                     BddTimbres.Close()
+                    Exporter_Lisible = True
                     File.Copy(Fichier_Sauvegarde, Dossier_Appli & "\Timbres.mdb", True)
                     MsgBox("Connexion à la sauvegarde Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb " & vbCrLf & "du " & FormatDateTime(File.GetLastWriteTime(Dossier_Appli & "\Archives\Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb"), DateFormat.LongDate) & " à " & FormatDateTime(File.GetLastWriteTime(Dossier_Appli & "\Archives\Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb"), DateFormat.ShortTime) & " réussie." & vbCrLf & "Relancez PHILA-Collector pour la récupérer.", MsgBoxStyle.Exclamation, "RESTAURATION DE LA SAUVEGARDE MANUELLE")
                 Catch ex As Exception
                     MsgBox("Aucune sauvegarde manuelle conforme" & vbCrLf & "Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb n'a été trouvée." & vbCrLf & "PHILA-Collector redémarrera avec une base vide.", MsgBoxStyle.Exclamation, "RESTAURATION IMPOSSIBLE")
-                    If File.Exists(Fichier_Sauvegarde) Then File.Delete(Fichier_Sauvegarde)
+                    If File.Exists(Fichier_Sauvegarde) And Not Exporter_Lisible Then File.Delete(Fichier_Sauvegarde)
                     If File.Exists(Dossier_Appli & "\Archives\Vide.mdb") Then
                         ' If Vide.mdb is also absent, Timbres.mdb is left as it was.
                         File.Copy(Dossier_Appli & "\Archives\Vide.mdb", Dossier_Appli & "\Timbres.mdb", True)
@@ -236,6 +241,7 @@ Partial Public Class Collector
                 File.Copy(Dossier_Appli & "\Aide\Notes.rtf", Dossier_Appli & "\Archives\Copie Notes.rtf", True)
             End If
         Catch ex As Exception
+            MsgBox("Les paramètres et les collections n'ont pas pu être entièrement enregistrés." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "FERMETURE DE PHILA-Collector")
         End Try
 
     End Sub
