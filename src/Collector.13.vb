@@ -16,7 +16,7 @@ Partial Public Class Collector
         Label_Photo.Text = ToolTip_Aide.GetToolTip(Liste_Timbres).Replace(vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.", "")
         ' Multi-line help is cut at its first line break, and the selection count is then
         ' appended.
-        If InStr(Label_Photo.Text, vbCrLf) > 0 Then Label_Photo.Text = Label_Photo.Text.Substring(0, Label_Photo.Text.IndexOf(vbCrLf) - 1)
+        If InStr(Label_Photo.Text, vbCrLf) > 0 Then Label_Photo.Text = Label_Photo.Text.Substring(0, Label_Photo.Text.IndexOf(vbCrLf))
         Label_Photo.Text &= vbCrLf & Liste_Timbres.SelectedIndices.Count.ToString & " référence(s) sélectionnée(s)"
         ' Entering a list while any of the four stamp lists has a selection gives the chance to
         ' save before that selection is replaced.
@@ -33,6 +33,7 @@ Partial Public Class Collector
         ' Start = 0 means the form is not ready yet, so text set while loading is not treated as
         ' an edit.
         If Start = 0 Then Exit Sub
+        Dim Modifié As Boolean = AModifier
         AModifier = True
         ' NbModification = 1 means the next change event is swallowed and does not count as an
         ' edit. EnregistrerOuiNon sets it after its prompt, so refilling the fields after the
@@ -41,9 +42,9 @@ Partial Public Class Collector
         NbModification = 0
         If sender.name = "ComboBox_Pays" Then Call Drapeau1()
         ' A quote counts as an edit only if its euro value differs from the stored reference text.
-        ' If a reformatted but equal amount is typed, the record is marked unmodified again.
-        If sender.name = "TextBox_CoteNeuf" Then If GetEuro(TextBox_CoteNeuf.Text) = GetEuro(Text_TextBox_CoteNeuf) Then AModifier = False : NbModification = 0 : Exit Sub
-        If sender.name = ("TextBox_CoteOblitere") Then If GetEuro(TextBox_CoteOblitere.Text) = GetEuro(Text_TextBox_CoteOblitere) Then AModifier = False : NbModification = 0 : Exit Sub
+        ' If a reformatted but equal amount is typed, the record keeps the state it had before.
+        If sender.name = "TextBox_CoteNeuf" Then If GetEuro(TextBox_CoteNeuf.Text) = GetEuro(Text_TextBox_CoteNeuf) Then AModifier = Modifié : NbModification = 0 : Exit Sub
+        If sender.name = ("TextBox_CoteOblitere") Then If GetEuro(TextBox_CoteOblitere.Text) = GetEuro(Text_TextBox_CoteOblitere) Then AModifier = Modifié : NbModification = 0 : Exit Sub
         If sender.name = ("ComboBox_Lots") Then
             ' Records in MANCOLISTE or DISPOLISTE keep their lot, country, year and number. Those
             ' fields are locked and greyed, and any other lot unlocks them again.
@@ -112,7 +113,7 @@ Partial Public Class Collector
         Dim Liste As Object = sender
         Liste_Pays.Width = 155 : Liste_Lots_Thèmes.Width = 155
         Label_Photo.Text = ToolTip_Aide.GetToolTip(Liste).Replace(vbCrLf & "Désactivez les info-bulles dans l'onglet Configurer.", "")
-        If InStr(Label_Photo.Text, vbCrLf) > 0 Then Label_Photo.Text = Label_Photo.Text.Substring(0, Label_Photo.Text.IndexOf(vbCrLf) - 1)
+        If InStr(Label_Photo.Text, vbCrLf) > 0 Then Label_Photo.Text = Label_Photo.Text.Substring(0, Label_Photo.Text.IndexOf(vbCrLf))
         Label_Photo.Text &= vbCrLf & Liste.SelectedIndices.Count.ToString & " référence(s) sélectionnée(s)"
         If Liste_Timbres.SelectedItems.Count <> 0 Or Liste_Timbres2.SelectedItems.Count <> 0 Or ListBox_Mancoliste.SelectedItems.Count <> 0 _
             Or ListBox_Dispoliste.SelectedItems.Count <> 0 Then EnregistrerOuiNon()
