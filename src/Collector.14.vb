@@ -90,12 +90,11 @@ Partial Public Class Collector
             Else
                 If ListBox_Années.Items.Count > Sauve Then
                     ' Index 1 is the first real year, not "Toutes".
-                    If Sauve = -1 Then Sauve = 1
+                    If Sauve = -1 Then Sauve = Math.Min(1, ListBox_Années.Items.Count - 1)
                     ListBox_Années.SelectedIndex = Sauve
                 Else
-                    ' If only "Toutes" was loaded, index 1 throws and the empty Catch silently
-                    ' skips the column setup below.
-                    ListBox_Années.SelectedIndex = 1
+                    ' If only "Toutes" was loaded, index 0 is selected instead of index 1.
+                    ListBox_Années.SelectedIndex = Math.Min(1, ListBox_Années.Items.Count - 1)
                     ' This restores the search entry captured before ClearSelected removed it.
                     ListBox_Recherches.SelectedIndex = IndexLots
                 End If
