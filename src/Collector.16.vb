@@ -237,10 +237,9 @@ Partial Public Class Collector
                 ' committing.
                 Requete.ExecuteNonQuery()
 
-                ' When the selected list item contains "DISPO", every edit except Valeur also
-                ' writes the computed Valeur in the same transaction. Valeur stays 0 unless a
-                ' quantity column was edited.
-                If InStr(ListBox_Pays_Lots.SelectedItem, "DISPO") And CptChamp <> 7 Then 'c'est pour les dispo on fait le second enregistrement: la valeur
+                ' When the selected list item contains "DISPO", an edit of a quantity column also
+                ' writes the computed Valeur in the same transaction.
+                If InStr(ListBox_Pays_Lots.SelectedItem, "DISPO") And (CptChamp = 11 Or CptChamp = 12) Then 'c'est pour les dispo on fait le second enregistrement: la valeur
                     Requete.CommandText = "UPDATE Timbres SET Valeur = " + GetDoubleSQL(CStr(Valeur)) + " WHERE Clef = " + Str(Clef_Lue)
                     Requete.ExecuteNonQuery()
                     DataGrid_Listes.Item(7, DataGrid_Listes.CurrentCell.RowIndex).Value = CDec(Valeur)
