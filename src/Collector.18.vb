@@ -103,6 +103,7 @@ Partial Public Class Collector
 
         'Concaténation des lignes des caractéristiques dans la DataGrid_Listes 
 
+        Try
         Do While TbrPhila2.Read()
 
             ' Set on each row and restored only at the end, so with no rows the cursor never
@@ -208,8 +209,15 @@ Partial Public Class Collector
                 If File.Exists(FichierPhoto_Coll_Pers_Mini) Then 'Si image non présente alors affichage de l'image "phila no image"
                     Dim FichierImageMini As FileStream 'Recherche de l'image miniature
                     FichierImageMini = New FileStream(FichierPhoto_Coll_Pers_Mini, IO.FileMode.Open)
-                    ImageReduite = Image.FromStream(FichierImageMini)
-                    FichierImageMini.Close()
+                    Try
+                        Using ImageLue As Image = Image.FromStream(FichierImageMini)
+                            ImageReduite = New Bitmap(ImageLue)
+                        End Using
+                    Catch
+                        ImageReduite = My.Resources.phila_no_picture
+                    Finally
+                        FichierImageMini.Close()
+                    End Try
                     Résultat_Ratio = ImageReduite.Width / ImageReduite.Height
                     ' Thumbnails fit a 100 × 64 box. Below a ratio of 1.56 the height is fixed at
                     ' 64 and the width is ratio × 64 (1.2 gives 77 × 64). Otherwise the width is
@@ -227,7 +235,9 @@ Partial Public Class Collector
                         Dim FichierImage As FileStream 'Recherche de l'image
                         FichierImage = New FileStream(FichierPhoto_Coll_Pers, IO.FileMode.Open)
                         Try
-                            ImageReduite = Image.FromStream(FichierImage)
+                            Using ImageLue As Image = Image.FromStream(FichierImage)
+                                ImageReduite = New Bitmap(ImageLue)
+                            End Using
                             FichierImage.Close()
                             Résultat_Ratio = ImageReduite.Width / ImageReduite.Height
                             ' Same sizing rule as for the miniature.
@@ -247,6 +257,7 @@ Partial Public Class Collector
 
                 ' The scaled copy goes into picture column 19.
                 DataGrid_Listes.Item(19, i).Value = ImageReduite.GetThumbnailImage(Largeur, Hauteur, Nothing, System.IntPtr.Zero) 'Magnification de l'image
+                ImageReduite.Dispose()
 
             End If
 
@@ -286,7 +297,21 @@ Partial Public Class Collector
                 End If
             End If
         Loop
-        TbrPhila2.Close()
+        Catch
+            ListBox_Pays_Lots.Enabled = True
+            ListBox_Années.Enabled = True
+            ListBox_Recherches.Enabled = True
+            Bouton_ImpRecherche.Enabled = True
+            CheckBox_Rechercher.Enabled = True
+            If ComboBox_Texte_Saisi.Enabled Then Bouton_Rechercher.Enabled = True
+            DataGrid_Listes.Visible = True
+            Label_ExportMC.Visible = False
+            DataGrid_Listes.Enabled = True
+            Cursor = Cursors.Default
+            Throw
+        Finally
+            TbrPhila2.Close()
+        End Try
 
         'Calcul de la hauteur des boutons "Modif." et "Suppr." (affichage de la barre de défilement ou non)
         Dim Barrevisible As Boolean
