@@ -72,6 +72,7 @@ Partial Public Class Collector
         ' On vérifie que « PAYS » ne correspond pas déjà à un catalogue existant
         '*************************************
         If Clef = 0 Then
+            If Liste_Pays.SelectedItem Is Nothing Then Exit Sub
             ' Any name already in the list is refused, including the unchanged current name.
             If Liste_Pays.Items.IndexOf(Pays) <> -1 Then
 
@@ -104,6 +105,9 @@ Partial Public Class Collector
 
                     Catch ex As Exception
                         BddTimbres.Close()
+                        Erreur = 1
+                        MsgBox("Le pays « " & Ancien_Pays & " » n'a pas pu être renommé vers « " & Pays & " »." & vbNewLine &
+                               ex.Message, MsgBoxStyle.Critical, "Renommer un Catalogue de timbres")
                     End Try
                 End Using
                 ' The Using block disposes the shared connection, so a new one is opened here for
@@ -111,6 +115,7 @@ Partial Public Class Collector
                 BddTimbres = New OleDb.OleDbConnection _
                     ("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
                 BddTimbres.Open()
+                If Erreur = 1 Then Exit Sub
             End If
 
             AModifier = False
