@@ -62,11 +62,14 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch ex As Exception
                 BddTimbres.Close()
+                Label_Photo.Text = "Modification non enregistrée : " & ex.Message
+                Erreur = 1
             End Try
         End Using
 
         BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
         BddTimbres.Open()
+        If Erreur = 1 Then Exit Sub
         Modifier_Recherche(Clef_Select, RequeteBddTimbres.CommandText, "", 0, 0)
         AModifier = False
 
