@@ -330,6 +330,7 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch ex As Exception
                 BddTimbres.Close()
+                MsgBox("La suppression n'a pas pu être effectuée : " & ex.Message, MsgBoxStyle.Exclamation, "Supprimer des timbres")
             End Try
         End Using
         BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
@@ -364,6 +365,7 @@ Partial Public Class Collector
                 BddTest.Close()
             End If
         Catch ex As Exception
+            TextBox_Sauve.Text = "La sauvegarde de la Base " & Fichier_Bdd & " a échoué : " & ex.Message
         End Try
 
         ' The connection is reopened whether or not the backup succeeded.
