@@ -50,7 +50,9 @@ Partial Public Class Collector
                     MyDb.Execute("ALTER TABLE Timbres ALTER COLUMN Description MEMO")
                 End If
                 MyDb.Close()
-            Catch ex As Exception : MyDb.Close()
+            Catch ex As Exception
+                TextBox_Sauve.Text = Fichier_Bdd + " a été restaurée, mais la mise à jour des tailles de champs a échoué : " + ex.Message
+                MyDb.Close()
             End Try
 
             BddTimbres = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
