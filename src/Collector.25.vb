@@ -59,11 +59,10 @@ Partial Public Class Collector
                 Dim RequeteComptMC As OleDb.OleDbCommand = BddImport.CreateCommand()
                 Dim Requete1 As OleDb.OleDbCommand = BddImport.CreateCommand()
                 Dim RequeteActiv As OleDb.OleDbCommand = BddImport.CreateCommand()
-                RequeteComptMC.CommandText = "Select COUNT(Clef) FROM " & Table_Access.Replace(".mdb", "")
-                RequeteImportMC.CommandText = "Select Clef, Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3 FROM " & Table_Access.Replace(".mdb", "")
+                RequeteComptMC.CommandText = "Select COUNT(Clef) FROM [" & Strings.Replace(Table_Access, ".mdb", "", 1, -1, CompareMethod.Text) & "]"
+                RequeteImportMC.CommandText = "Select Clef, Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3 FROM [" & Strings.Replace(Table_Access, ".mdb", "", 1, -1, CompareMethod.Text) & "]"
                 Dim ReaderImportMC As OleDb.OleDbDataReader = RequeteImportMC.ExecuteReader()
-                ReaderImportMC.Read()
-                If Not IsDBNull(ReaderImportMC.GetValue(0)) Then
+                If ReaderImportMC.Read() AndAlso Not IsDBNull(ReaderImportMC.GetValue(0)) Then
                     Type_Catalogue_Télécharge = Mid(ReaderImportMC.GetValue(1), 1, 5)
                 End If
                 ReaderImportMC.Close()
@@ -76,6 +75,7 @@ Partial Public Class Collector
                 If ProgressBar_Import.Maximum = 0 Then
                     TextBox_Sauve.Text = "La base de données Timbres.mdb est VIDE. Import abandonné."
                     ProgressBar_Import.Maximum = 1
+                    Importer.Close() : BddImport.Close()
                     GoTo Test
                 End If
                 ProgressBar_Import.Step = 1
@@ -156,8 +156,11 @@ Partial Public Class Collector
                             TextBox_Erreur.Text = "1"
                             MsgBox("Import annulé, une base hors standard, vide ou une sauvegarde ExporterX.mdb / TimbresX.mdb ne peut pas être importée.", MsgBoxStyle.Exclamation + vbOKOnly, "Importer une base de données téléchargée ou locale")
                             TextBox_Sauve.Text = "Import annulé, une base hors standard, vide ou une sauvegarde ExporterX.mdb / TimbresX.mdb ne peut pas être importée."
+                            BddTimbres.Close()
                             Importer.Close()
                             BddImport.Close()
+                            BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
+                            BddTimbres.Open()
                             GoTo Test
                         End If
                     End If
@@ -247,7 +250,7 @@ Partial Public Class Collector
                             If Not TimbreTrouvé Then Champ(24) = "'XXXXQ0P'"
                             If Action_Catalogue Then
                                 If Action_Album Then
-                                    Dim VCN As String = CDbl(Champ(5).Replace("'", "")).ToString("F4").Replace(",", "."), VCO As String = CDbl(Champ(6).Replace("'", "")).ToString("F4").Replace(",", "."), V As String = CDbl(Champ(9).Replace("'", "")).ToString("F4").Replace(",", ".")
+                                    Dim VCN As String = If(Champ(5) = "NULL", "0", CDbl(Champ(5).Replace("'", "")).ToString("F4").Replace(",", ".")), VCO As String = If(Champ(6) = "NULL", "0", CDbl(Champ(6).Replace("'", "")).ToString("F4").Replace(",", ".")), V As String = If(Champ(9) = "NULL", "NULL", CDbl(Champ(9).Replace("'", "")).ToString("F4").Replace(",", "."))
                                     RequeteBddTimbres.CommandText = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Numero2, Numero3, Lot, Page, Utilisateur1, Utilisateur2, Utilisateur3) VALUES (" & Champ(1) & "," & Champ(2) & "," & Champ(3) & "," & Champ(4) & "," & VCN & "," & VCO & "," & Champ(7) & "," & Champ(8) & "," & V & "," & Champ(10) & "," & Champ(11) & "," & Champ(12) & "," & Champ(13) & "," & Champ(14) & "," & Champ(15) & "," & Champ(16) & "," & Champ(17) & "," & Champ(18) & "," & Champ(19) & "," & Champ(20) & "," & Champ(21) & "," & Champ(22) & "," & Champ(23) & "," & Champ(24) & ")"
                                     RequeteBddTimbres.ExecuteNonQuery()
                                     If Type_Catalogue_Télécharge <> "TEXTE" Then
@@ -257,7 +260,7 @@ Partial Public Class Collector
                                     End If
                                 Else
                                     If Type_Catalogue_Télécharge <> "TEXTE" Then
-                                        Dim VCN As String = CDbl(Champ(5).Replace("'", "")).ToString("F4").Replace(",", "."), VCO As String = CDbl(Champ(6).Replace("'", "")).ToString("F4").Replace(",", "."), V As String = CDbl(Champ(9).Replace("'", "")).ToString("F4").Replace(",", ".")
+                                        Dim VCN As String = If(Champ(5) = "NULL", "0", CDbl(Champ(5).Replace("'", "")).ToString("F4").Replace(",", ".")), VCO As String = If(Champ(6) = "NULL", "0", CDbl(Champ(6).Replace("'", "")).ToString("F4").Replace(",", ".")), V As String = If(Champ(9) = "NULL", "NULL", CDbl(Champ(9).Replace("'", "")).ToString("F4").Replace(",", "."))
                                         RequeteBddTimbres.CommandText = "INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere, Valeur, Observation, Pays, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Lot, Utilisateur1, Utilisateur3) VALUES (" + Champ(1) + "," + Champ(2) + "," + Champ(3) + "," + Champ(4) + "," + GetDoubleSQL(Champ(5).Replace("'", "")) + "," + GetDoubleSQL(Champ(6).Replace("'", "")) + "," + Champ(7) + "," + Champ(8) + "," + V + "," + Champ(10) + "," + Champ(11) + "," + Champ(12) + "," + Champ(13) + "," + Champ(14) + "," + Champ(15) + "," + Champ(16) + "," + Champ(17) + "," + Champ(20) + "," + Champ(22) + "," + Champ(24) + ")"
                                         RequeteBddTimbres.ExecuteNonQuery()
                                         Importés += 1
@@ -357,6 +360,10 @@ Tb_Suivant:
             End If
             GoTo Test
         Catch ex As System.Exception
+            BddTimbres.Close()
+            BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
+            BddTimbres.Open()
+            If BddImport IsNot Nothing Then BddImport.Close()
             MsgBox("Import arrêté, une erreur est intervenue pendant le traitement de la base MS Access sélectionnée.", MsgBoxStyle.Exclamation + vbOKOnly, "Importer une base au format PHILA-Collector")
         End Try
 
