@@ -123,9 +123,10 @@ Partial Public Class Collector
             Catch ex As Exception
                 ' Closing without Commit rolls back the pending transaction, so one failing key
                 ' leaves none of the selected stamps changed. A key with no row makes GetValue
-                ' throw and also ends here. The exception is not reported and callers still
+                ' throw and also ends here. The exception message is shown and callers still
                 ' refresh their lists.
                 Me.BddTimbres.Close()
+                MsgBox("Les timbres sélectionnés n'ont pas été modifiés." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Timbres neufs")
             End Try
         End Using
         ' A fresh connection must be created and opened here because the Using block disposed the
@@ -234,6 +235,7 @@ Partial Public Class Collector
                 Me.BddTimbres.Close()
             Catch ex As Exception
                 Me.BddTimbres.Close()
+                MsgBox("Les timbres sélectionnés n'ont pas été modifiés." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Timbres oblitérés")
             End Try
         End Using
         Me.BddTimbres = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
@@ -468,6 +470,7 @@ Partial Public Class Collector
                     Me.BddTimbres.Close()
                 Catch ex As Exception
                     Me.BddTimbres.Close()
+                    MsgBox("Année " & Sélect_Années(i).ToString & " : les timbres n'ont pas été modifiés." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Timbres neufs par année")
                 End Try
             End Using
             ' Recreated inside the loop because the next year's Using needs an open connection.
