@@ -325,6 +325,8 @@ Partial Public Class Collector
         ValPrix_Pièce = DataGrid_Listes.Item(12, DataGrid_Listes.CurrentCell.RowIndex).Value
         Dim MySqlCmd As OleDbCommand = BddTimbres.CreateCommand
 
+        Dim Ancien_Nb As Object = DataGrid_Listes.Item(11, DataGrid_Listes.CurrentCell.RowIndex).Value
+        Dim Ancienne_Valeur As Object = DataGrid_Listes.Item(7, DataGrid_Listes.CurrentCell.RowIndex).Value
         GridMofif = False
         ' Using disposes the shared connection; it is reopened after End Using so later queries
         ' still work.
@@ -366,9 +368,12 @@ Partial Public Class Collector
                 ConnectBddTimbres.Commit()
                 BddTimbres.Close()
             Catch objErr
-                ' Closing with a pending transaction rolls back the count and Valeur updates, but
-                ' the grid cell written above keeps its new value.
+                ' Closing with a pending transaction rolls back the count and Valeur updates, and
+                ' the grid cells written above get their previous values back.
                 BddTimbres.Close()
+                DataGrid_Listes.Item(11, DataGrid_Listes.CurrentCell.RowIndex).Value = Ancien_Nb
+                DataGrid_Listes.Item(7, DataGrid_Listes.CurrentCell.RowIndex).Value = Ancienne_Valeur
+                MsgBox("L'ajout n'a pas été enregistré." & vbCrLf & objErr.Message, MsgBoxStyle.Exclamation, "Ajouter un timbre neuf N**")
             End Try
         End Using
         ' Réouverture de la connection avec la Base de données BdT :
@@ -513,6 +518,7 @@ Partial Public Class Collector
             ConnectBddTimbres = BddTimbres.BeginTransaction
             MySqlCmd.Connection = BddTimbres ' On y met le chemin de la connexion
             MySqlCmd.Transaction = ConnectBddTimbres
+            Try
             For L = 0 To MaxItems
                 ' Hidden rows are skipped, so only stamps shown in the grid get a copy.
                 If DataGrid_Listes.Rows(L).Visible = True Then
@@ -548,6 +554,18 @@ Partial Public Class Collector
             Next L
             ConnectBddTimbres.Commit()
             BddTimbres.Close()
+            Catch objErr As Exception
+                ' Closing with a pending transaction rolls back every row, so the grid rows
+                ' already incremented get their previous counts back.
+                BddTimbres.Close()
+                For C As Integer = 0 To Min(L, MaxItems)
+                    If DataGrid_Listes.Rows(C).Visible = True Then
+                        DataGrid_Listes.Item(11, C).Value -= 1
+                        DataGrid_Listes.Item(13, C).Value = DataGrid_Listes.Item(5, C).Value * DataGrid_Listes.Item(11, C).Value + DataGrid_Listes.Item(6, C).Value * DataGrid_Listes.Item(12, C).Value
+                    End If
+                Next C
+                MsgBox("Aucun ajout n'a été enregistré." & vbCrLf & objErr.Message, MsgBoxStyle.Exclamation, "Ajouter un timbre neuf N**")
+            End Try
         End Using
         ' Réouverture de la connection avec la Base de données BdT :
         BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
