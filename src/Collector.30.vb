@@ -20,6 +20,7 @@ Partial Public Class Collector
 
         ' End Using disposes the shared connection, so it is recreated and reopened after the
         ' block. The field must hold an open connection before BeginTransaction.
+        Try
         Using BddTimbres
             ConnectBddTimbres = BddTimbres.BeginTransaction
             CommandeSql.Connection = BddTimbres
@@ -65,6 +66,7 @@ Partial Public Class Collector
             ConnectBddTimbres.Commit()
             BddTimbres.Close()
         End Using
+        Finally
 
         ' Replaces the connection disposed by End Using, so later handlers find it open.
         BddTimbres = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
@@ -74,6 +76,7 @@ Partial Public Class Collector
         Label_ExportMC.Visible = False
         Cursor = Cursors.Default
         Onglets.Enabled = True
+        End Try
     End Sub
 
     Private Sub ToolStripGrille_SoustraireNeufTous_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripGrille_SoustraireNeufTous.Click
@@ -213,6 +216,8 @@ Partial Public Class Collector
         Dim PrixViergeDoub As Object = Val(GetDoubleSQL(DataGrid_Listes.Item(5, DataGrid_Listes.CurrentCell.RowIndex).Value))
         Dim PrixOblitDoub As Object = Val(GetDoubleSQL(DataGrid_Listes.Item(6, DataGrid_Listes.CurrentCell.RowIndex).Value))
         Dim MaxiTbrTotgrid As Object = DataGrid_Listes.Item(11, DataGrid_Listes.CurrentCell.RowIndex).Value
+        Dim NbOblitGrid As Object = DataGrid_Listes.Item(12, DataGrid_Listes.CurrentCell.RowIndex).Value
+        Dim ValeurGrid As Object = DataGrid_Listes.Item(7, DataGrid_Listes.CurrentCell.RowIndex).Value
 
         Dim CommandeSql As OleDbCommand = BddTimbres.CreateCommand
         GridMofif = False
@@ -245,6 +250,9 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch ex As Exception
                 BddTimbres.Close()
+                DataGrid_Listes.Item(12, DataGrid_Listes.CurrentCell.RowIndex).Value = NbOblitGrid
+                DataGrid_Listes.Item(7, DataGrid_Listes.CurrentCell.RowIndex).Value = ValeurGrid
+                MsgBox("L'ajout n'a pas été enregistré." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Ajouter un timbre oblitéré")
             End Try
         End Using
 
@@ -395,6 +403,8 @@ Partial Public Class Collector
         Dim h As Graphics = Graphics.FromImage(f)
         h.FillRectangle(System.Drawing.Brushes.Black, 0, 0, g.Width + LZoneCopie, g.Height + HZoneCopie)
         h.DrawImage(g, Decal, Dec, g.Width, g.Height)
+        h.Dispose()
+        g.Dispose()
 
         Return f
     End Function
