@@ -26,7 +26,7 @@ Partial Public Class Collector
                 Dim Dim_Y_proposé = 4 + Math.Round(HauteurImage * 25.4 / Reso)
 
                 ' Fichier JPG maquette.
-                Fichier = New FileStream(PictureBox_Timbre.ImageLocation, FileMode.Open)
+                Fichier = New FileStream(PictureBox_Timbre.ImageLocation, FileMode.Open, FileAccess.Read)
                 ' The file is opened only to read its size and is closed at once. If opening
                 ' fails, Fichier is still Nothing and the Catch skips the Close.
                 Dim Octets As Long = Fichier.Length
@@ -419,7 +419,7 @@ Partial Public Class Collector
             sTmp = Replace(sTmp, ",", ".")
             If IsNumeric(sTmp) Then
                 Dim CoteNumeric As Double = Math.Abs(CDbl(sTmp))
-                R = Replace(CStr(CoteNumeric), ".", ",")
+                R = Replace(CStr(CoteNumeric), ",", ".")
             End If
         End If
         GetDoubleSQL = R
