@@ -99,6 +99,8 @@ Partial Public Class Collector
                 End If
             End If
         Catch ex As Exception
+            SelMultiplePages = False
+            If Not Feuilleté Then MsgBox("Une erreur est intervenue lors de l'affichage de la page de l'Album virtuel." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Album virtuel")
         End Try
     End Sub
 
