@@ -375,7 +375,7 @@ Partial Public Class Collector
         ' it.
         If NumeroPage = 0 Then p = p & "<body bgcolor=white "
 
-        If bPhiligrane And NumeroPage = 0 Then
+        If bPhiligrane And bPerforations = False And NumeroPage = 0 Then
             Dim sFondPage
             Dim bTrouveJPG
             Dim bTrouveGIF
@@ -566,6 +566,7 @@ Partial Public Class Collector
 
         n.WriteLine(p)
 
+        Try
         'Ecrire les objets faisant appel aux autres fichiers (timbres.htm)
         For i = 0 To NbTimbresTotal - 1
 
@@ -623,9 +624,11 @@ Partial Public Class Collector
 
         '    Fermer
         If NumeroPage = ListBox_PagesAlbum.SelectedItems.Count - 1 Then n.WriteLine("</body></HTML>")
+        Finally
         ' The writer is closed on every call so the text is flushed before the next page reopens
         ' the file in append mode.
         n.Close()
+        End Try
 
         ' The path of Album.html is returned.
         GenerateHtmlPage = m
