@@ -170,8 +170,9 @@ Partial Public Class Collector
             End Using
             ' The file is overwritten on each call and written as UTF-8.
             NomFichier = Dossier_Appli & "\Annee.html"
+            Dim Writer As StreamWriter = Nothing
             Try
-                Dim Writer As New StreamWriter(NomFichier, False, System.Text.Encoding.UTF8)
+                Writer = New StreamWriter(NomFichier, False, System.Text.Encoding.UTF8)
                 Dim sHtml As String = ""
                 Writer.WriteLine("<HTML>")
                 Dim iGauche As Integer = 13
@@ -295,10 +296,10 @@ Partial Public Class Collector
                         ' dCoeff1. With dCoeff1 = 1, the second page gives CInt(305.35) - 6 = 299
                         ' px, and left is 13 - 18 = -5 px. For the first page, sHtml still holds
                         ' the head and script, so they are written just before this heading.
-                        sHtml = sHtml + (("<div id=""image"" style=""position:absolute; left:" & CInt(iGauche * dCoeff1 - 18) & "px; top:" & (CInt((iHaut + 295.35 * NumPage) * dCoeff1) - CInt(6 * dCoeff1)) & "px; z-index:1; Width= 720 px; ""><left><table><tr><td bgcolor='white' style=""padding-left: 10px; padding-right: 10px""><font face=""") + sPoliceTextes + Chr(34) + "STYLE=" + Chr(34) + "font-size=" + CStr(CInt(5 * dCoeff1)) + "px" + Chr(34) + " color=black><b>" + sPays)
+                        sHtml = sHtml + (("<div id=""image"" style=""position:absolute; left:" & CInt(iGauche * dCoeff1 - 18) & "px; top:" & (CInt((iHaut + 295.35 * NumPage) * dCoeff1) - CInt(6 * dCoeff1)) & "px; z-index:1; Width= 720 px; ""><left><table><tr><td bgcolor='white' style=""padding-left: 10px; padding-right: 10px""><font face=""") + sPoliceTextes + Chr(34) + "STYLE=" + Chr(34) + "font-size:" + CStr(CInt(5 * dCoeff1)) + "px" + Chr(34) + " color=black><b>" + sPays)
                         If NbPages <> 0 Then
                             sHtml = sHtml + (" - </b></font><font face=""" + sPoliceTextes + Chr(34) + "STYLE=" + Chr(34))
-                            sHtml = sHtml & "font-size=" & CInt(4 * dCoeff1) & "px""> (Page " & (NumPage + 1) & " /" & CStr(NbPages) & ")</font>"
+                            sHtml = sHtml & "font-size:" & CInt(4 * dCoeff1) & "px""> (Page " & (NumPage + 1) & " /" & CStr(NbPages) & ")</font>"
                         Else
                             sHtml &= "</b></font>"
                         End If
@@ -323,8 +324,11 @@ Partial Public Class Collector
                 Writer.Close()
                 Label_ExportMC.Visible = False
             Catch ex As Exception
+                Return ""
+            Finally
+                If Writer IsNot Nothing Then Writer.Dispose()
             End Try
-            ' The path is returned even if writing failed, because the Catch above is empty.
+            ' The path is returned once the file has been written.
             Return NomFichier
         End If
     End Function
