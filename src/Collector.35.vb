@@ -16,7 +16,8 @@ Partial Public Class Collector
 #Region " Code généré par le Concepteur Windows Form "
 
     Function GenerateHtmlApercu(ByVal sAnneeNumber As Int32, ByVal sPays As String, ByVal bNumerotation As Boolean, ByVal bCadre As Boolean, ByVal bEnCollection As Boolean, ByVal bEnNoirEtBlanc As Boolean)
-        ' An empty string is returned when nothing is selected or the form is not ready. Callers
+        ' An empty string is returned when nothing is selected, the form is not ready or the
+        ' stamp list cannot be read. Callers
         ' get no HTML file in that case.
         If Len(sAnneeNumber) = 0 Or sPays = Nothing Then Return ""
         If Start = 0 Then Return ""
@@ -31,6 +32,7 @@ Partial Public Class Collector
 
         Dim NumHtml As Int32
         Dim sPays2 As String
+        Dim sErreurLecture As String = ""
 
         iNbTimbres = 0
         sNomPays = sPays
@@ -104,7 +106,7 @@ Partial Public Class Collector
 
                     ' The stream stays open until after the image is disposed, because the image
                     ' reads from it.
-                    Dim ImageStream As New FileStream(sFichierPhoto, FileMode.Open)
+                    Dim ImageStream As New FileStream(sFichierPhoto, FileMode.Open, FileAccess.Read)
                     Dim sngRatioPhotoSize As Decimal
                     Dim sngRatio As Decimal
                     Dim sngRatioHauteur As Decimal
@@ -196,6 +198,7 @@ Partial Public Class Collector
                 LectureTable_Timbres.Close()
 
             Catch exc As Exception
+                sErreurLecture = exc.Message
                 BddTimbres.Close()
             End Try
 
@@ -206,6 +209,10 @@ Partial Public Class Collector
         End Using
 
         Label_ExportMC.Visible = False
+        If sErreurLecture <> "" Then
+            MsgBox("Une erreur est intervenue lors de la lecture des timbres de l'année " & sAnneeNumber.ToString & "." & vbCrLf & sErreurLecture, MsgBoxStyle.Exclamation, "Afficher la liste des timbres par année")
+            Return ""
+        End If
 
         NumHtml = iNbTimbres
         Dim sNomFichierHtml
