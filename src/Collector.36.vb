@@ -142,7 +142,7 @@ Partial Public Class Collector
                 ' character.
                 sHtmlTimbre += "left:" + CInt((0.52 * sWidth - sNumero.Length) * dCoeff).ToString + "px; "
                 sHtmlTimbre += "top:" + (CInt(sHeight * dCoeff) + 3).ToString + "px; "
-                sHtmlTimbre += "font-size=" + CInt(2.5 * dCoeff).ToString + "px"" color=black>"
+                sHtmlTimbre += "font-size:" + CInt(2.5 * dCoeff).ToString + "px"" color=black>"
                 sHtmlTimbre += WebUtility.HtmlEncode(sNumero)
                 sHtmlTimbre += "</font>"
             End If
@@ -161,7 +161,7 @@ Partial Public Class Collector
                     ' size CInt(dCoeff).
                     sHtmlTimbre += "left:" + CInt(sWidth * dCoeff / 2 - TailleTitre.Width).ToString + "px; "
                     sHtmlTimbre += "top: -" + CInt(5.5 * dCoeff).ToString + "px; "
-                    sHtmlTimbre += "font-size=" + CInt(3 * dCoeff).ToString + "px"" color=black>"
+                    sHtmlTimbre += "font-size:" + CInt(3 * dCoeff).ToString + "px"" color=black>"
                     sHtmlTimbre += WebUtility.HtmlEncode(sCouleur)
                     sHtmlTimbre += "</font>"
                 Else
@@ -176,7 +176,7 @@ Partial Public Class Collector
                     ' colour label 3 units lower to clear the number. Example: height 30 with
                     ' numbering gives (30 + 1.5 + 3) * dCoeff.
                     sHtmlTimbre += "top: +" + CInt((sHeight + 1.5 - (3 * bNumerotation)) * dCoeff).ToString + "px; "
-                    sHtmlTimbre += "font-size=" + CInt(3 * dCoeff).ToString + "px"" color=black>"
+                    sHtmlTimbre += "font-size:" + CInt(3 * dCoeff).ToString + "px"" color=black>"
                     sHtmlTimbre += WebUtility.HtmlEncode(sCouleur)
                     sHtmlTimbre += "</font>"
                 End If
@@ -232,7 +232,7 @@ Partial Public Class Collector
                 sHtmlTimbre += " face=""" + sPoliceTextes + """"
                 sHtmlTimbre += " color=""" + WebUtility.HtmlEncode(CoulTexte) + """"
                 sHtmlTimbre += " style="""
-                sHtmlTimbre += "font-size=" + CInt(TailleTexte * dCoeff).ToString + "px;"
+                sHtmlTimbre += "font-size:" + CInt(TailleTexte * dCoeff).ToString + "px;"
                 If InStr(1, sCouleur, "G") Then
                     sHtmlTimbre += "font-weight:bold;"
                 Else
@@ -274,6 +274,7 @@ Partial Public Class Collector
         Dim textSize As SizeF = g.MeasureString(TexteAMesurer, mFont)
         g.Dispose()
         bmp.Dispose()
+        mFont.Dispose()
 
         Return textSize
 
