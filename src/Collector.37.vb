@@ -36,7 +36,7 @@ Partial Public Class Collector
         End If
 
         ' lit la photo pour en déterminer la taille
-        Dim fs As New System.IO.FileStream(sCheminComplet, IO.FileMode.Open)
+        Dim fs As New System.IO.FileStream(sCheminComplet, IO.FileMode.Open, IO.FileAccess.Read)
         Dim nLargeur As Integer
         Dim nHauteur As Integer
         Dim bPhotoOK As Boolean
@@ -47,7 +47,9 @@ Partial Public Class Collector
                 ' photo changes. Sizes below then come from the full photo, and only its aspect
                 ' ratio matters.
                 If Not System.IO.File.Exists(sCheminCompletMiniature & "/" & sNumeroPhoto) Then   ' ne crée la miniature que si elle n'existe pas
-                    ImportImage = RedimImage(ImportImage, 320, 320)
+                    Dim imgOriginale As System.Drawing.Image = ImportImage
+                    ImportImage = RedimImage(imgOriginale, 320, 320)
+                    If ImportImage IsNot imgOriginale Then imgOriginale.Dispose()
                     ImportImage.Save(sCheminCompletMiniature & "/" & sNumeroPhoto, System.Drawing.Imaging.ImageFormat.Jpeg)
                 End If
                 sNomPays = "Miniatures/" & sPays & "/" & sNumeroPhoto
