@@ -64,8 +64,8 @@ Partial Public Class Collector
                 file.WriteLine("<font face=arial,helvetica size=2 color=black>")
                 Dim Temp As String = dgv.Columns(j).HeaderText         'Lecture du titre : Activités philatéliques
                 file.WriteLine(Temp)
-                file.WriteLine("</font></b></TD>")
-                If j >= 5 Then file.WriteLine("<p align=right>")
+                file.WriteLine("</font></b>")
+                If j >= 5 Then file.WriteLine("</p>")
                 file.WriteLine("</TD>")
             End If
         Next
