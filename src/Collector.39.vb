@@ -280,6 +280,7 @@ Partial Public Class Collector
 
     Private Sub Bouton_AjoutActivité_Click(sender As Object, e As EventArgs) Handles Bouton_AjoutActivité.Click
         Dim Req As OleDbCommand, Lecteur As OleDbDataReader
+        Dim Ajout_OK As Boolean = False
 
         ' Champ(1) is placed between quotes in the statement. Slots 7 to 9 are not filled because
         ' those three columns are written as constant zeros.
@@ -309,8 +310,8 @@ Partial Public Class Collector
         Lecteur.Close()
 
         ' Ending this block disposes the shared connection whether the insert succeeds or fails.
-        ' On failure the exception is dropped, nothing is committed, and the refresh below still
-        ' runs.
+        ' On failure the error is shown, nothing is committed, and the refresh below is
+        ' skipped.
         Using BddTimbres
             Try
                 ConnectBddTimbres = BddTimbres.BeginTransaction()
@@ -333,9 +334,11 @@ Partial Public Class Collector
                       & "NULL,0,NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL)"
                 RequeteBddTimbres.ExecuteNonQuery()
                 ConnectBddTimbres.Commit()
+                Ajout_OK = True
                 BddTimbres.Close()
             Catch ex As Exception
                 BddTimbres.Close()
+                MsgBox("L'activité n'a pas pu être enregistrée." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Erreur d'enregistrement")
             End Try
         End Using
 
@@ -343,6 +346,7 @@ Partial Public Class Collector
         ' opened here before the refresh routines below query it.
         BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
         BddTimbres.Open()
+        If Not Ajout_OK Then Exit Sub
         Maj_ListeActivités()
         Maj_BilanActivité()
         Maj_Activité()
