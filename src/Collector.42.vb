@@ -432,6 +432,7 @@ Partial Public Class Collector
 
             Catch ex As Exception
                 BddTimbres.Close()
+                MsgBox("L'ajout à la Dispoliste n'a pas pu être enregistré." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Erreur d'enregistrement")
             End Try
         End Using
 
