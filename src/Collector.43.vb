@@ -21,6 +21,7 @@ Partial Public Class Collector
         Dim SelectIndex As Integer = Liste_Timbres.SelectedIndex
         Dim TimbreCléTemp As Object
         Dim PageTemp As String
+        Dim Echec As Boolean = False
 
         ' Nothing is written without a selection in Liste_Timbres, even when the key is later
         ' taken from the mancoliste or dispoliste list.
@@ -61,6 +62,7 @@ Partial Public Class Collector
                     ConnectBddTimbres.Commit()
                     BddTimbres.Close()
                 Catch ex As Exception
+                    Echec = True
                     BddTimbres.Close()
                 End Try
             End Using
@@ -69,6 +71,10 @@ Partial Public Class Collector
             BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
             BddTimbres.Open()
             '---------------------------------------------------------------------------------------------------
+            If Echec Then
+                MsgBox("La mise à jour de l'Album n'a pas pu être enregistrée.", MsgBoxStyle.Exclamation, "Erreur d'enregistrement")
+                Exit Sub
+            End If
             ' Si Album incomplet alors on le rafraichit !
             If ListBox_PaysAlbum.SelectedItem = Liste_Pays.SelectedItem Or _
                ListBox_PaysAlbum.SelectedItem = Liste_Lots_Thèmes.SelectedItem Then
@@ -168,7 +174,7 @@ Partial Public Class Collector
         If DataGrid_Listes.SelectedCells.Count = 0 Then Exit Sub
         ' Selects column index 7 of the current row. F2 then opens the cell for editing and Ctrl+A
         ' selects its text. SendKeys goes to the focused control, so the grid must have focus.
-        DataGrid_Listes.Item(7, DataGrid_Listes.CurrentCell.RowIndex).Selected = True
+        DataGrid_Listes.CurrentCell = DataGrid_Listes.Item(7, DataGrid_Listes.CurrentCell.RowIndex)
         System.Windows.Forms.SendKeys.Send("{F2}")
         System.Windows.Forms.SendKeys.Send("^A")
     End Sub
@@ -206,10 +212,10 @@ Partial Public Class Collector
             If SaveFileDialog1.FileName = "" Then
                 Me.Refresh()
             Else
-                ' For a name without the .mdb extension, every dot is removed before ".mdb" is
-                ' appended.
+                ' For a name without the .mdb extension, every dot in the file name is removed
+                ' before ".mdb" is appended.
                 If Microsoft.VisualBasic.Right(SaveFileDialog1.FileName, 4).ToUpper() <> ".MDB" Then
-                    SaveFileDialog1.FileName = SaveFileDialog1.FileName.ToString.Replace(".", "")
+                    SaveFileDialog1.FileName = Path.Combine(Path.GetDirectoryName(SaveFileDialog1.FileName), Path.GetFileName(SaveFileDialog1.FileName).Replace(".", ""))
                     SaveFileDialog1.FileName += ".mdb"
                 End If
 
@@ -344,6 +350,7 @@ Partial Public Class Collector
                     If System.IO.File.Exists(Dossier_Appli & "\Archives\Compact.mdb") Then System.IO.File.Delete(Dossier_Appli & "\Archives\Compact.mdb")
 
                 Catch ex As Exception
+                    If Not IsNothing(BddExport) Then BddExport.Close()
                     ' Any failure from the copy onward ends up here with this one general message.
                     MsgBox("Une erreur est intervenue pendant le processus d'enregistrement de la recherche." + Chr(13) + Chr(10) + "Caractères spéciaux incompatibles avec Microsoft MS Access." + Chr(13) + Chr(10) + "Accès impossible à l'emplacement d'enregistrement." + Chr(13) + Chr(10) + "Autres ... contactez le support. Merci.", MsgBoxStyle.Exclamation, "Erreur d'enregistrement de la recheche")
                 End Try
