@@ -82,7 +82,7 @@ Partial Public Class Collector
                         ReDim Pays_Lots(1, 0)
                         If System.IO.File.Exists(NomFichier) = False Then
                             '*****-Importer un Pays, TELECHARGEMENT-x est créé (le pointeur d'écriture est en mode ajouter (True (écriture à la suite des données existantes dans le fichier))
-                            Dim Écrire As New StreamWriter(NomFichier, True, System.Text.Encoding.UTF8)
+                            Using Écrire As New StreamWriter(NomFichier, True, System.Text.Encoding.UTF8)
 
                             Dim Nb_Pays = CInt(TextBox_Nb_Pays.Text)
                             If Nb_Pays > 0 Then
@@ -107,8 +107,8 @@ Partial Public Class Collector
                                 Next
                             End If
 
-                            Écrire.Close()
                             Total = Nb_Pays + Nb_Lots
+                            End Using
                         Else
                             '*****-Importer un Pays, TELECHARGEMENT-x est mis à jour.
                             IniReader = File.OpenText(NomFichier)
@@ -261,7 +261,7 @@ Partial Public Class Collector
                         If InStr(DataGridView_BddImages.Item(7, DataGridView_BddImages.CurrentCell.RowIndex).Value, "exe") <> 0 Then
                             Dim nomfichier
                             nomfichier = Dossier_Appli + "\Archives\" + DataGridView_BddImages.Item(7, DataGridView_BddImages.CurrentCell.RowIndex).Value
-                            If System.IO.File.Exists(nomfichier) = False Then Exit Sub
+                            If System.IO.File.Exists(nomfichier) = False Then GoTo L2
                             Onglets.Enabled = True
                             Application.DoEvents()
                             Process.Start(nomfichier)
@@ -323,6 +323,8 @@ L2:
             DataGridView_BddImages.Visible = True
             Label_ExportMC.Visible = False
             Bdd_Access = ""
+            Me.Cursor = Cursors.Default
+            MsgBox("L'import n'a pas pu être terminé." & vbCrLf & ex.Message, vbExclamation, "Erreur pendant l'import")
         End Try
 
     End Sub
