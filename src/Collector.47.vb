@@ -40,7 +40,7 @@ Partial Public Class Collector
         ' Enregistrement et classement
         '—————————————————————————————
 
-        Dim i, j, k, l As Integer
+        Dim i, j, k, l, m As Integer
 
         For i = 0 To iNbLignes - 1
             For j = 0 To 11
@@ -72,6 +72,7 @@ Partial Public Class Collector
             ' DateTime using the current culture.
             If DataGridView_BddImages.Rows(i).Visible And DataGridView_BddImages.Item(6, i).Value <> "" Then
                 ValDate(i) = DataGridView_BddImages.Item(6, i).Value
+                m = m + 1
                 For j = 0 To iNbLignes - 1
                     If ValDate2(j) < ValDate(i) Then
                         ' Insertion step: find the first slot holding an earlier date, shift the
@@ -93,6 +94,14 @@ Partial Public Class Collector
                         j = iNbLignes - 1
                     End If
                 Next j
+            End If
+        Next i
+
+        ' Undated rows take the remaining slots after the m ranked rows, in grid order.
+        For i = 0 To iNbLignes - 1
+            If Not (DataGridView_BddImages.Rows(i).Visible And DataGridView_BddImages.Item(6, i).Value <> "") Then
+                Classement(m, 1) = i
+                m = m + 1
             End If
         Next i
 
@@ -174,9 +183,8 @@ Partial Public Class Collector
         Dim lig As Integer
 
         Try
-            ' Rows are processed only when DerLign > 0. A grid with a single row keeps its current
-            ' icons.
-            If DerLign > 0 Then
+            ' Rows are processed only when DerLign >= 0, so an empty grid is skipped.
+            If DerLign >= 0 Then
                 For lig = DerLign To 0 Step -1
                     ' Every row is reset to transparent first, so a row that matches no rule loses
                     ' its previous icon.
@@ -187,12 +195,16 @@ Partial Public Class Collector
                     If InStr(DataGridView_BddImages.Item(7, lig).Value, ".mdb") And DataGridView_BddImages.Rows(lig).Visible Then
                         File_Bmp_Thumbnail = Répertoire & DataGridView_BddImages.Item(9, lig).Value & ".bmp"
                         If IO.File.Exists(File_Bmp_Thumbnail) Then
-                            Dim Stream As New FileStream(File_Bmp_Thumbnail, FileMode.Open)
-                            ' Flag bitmaps are drawn at 20 x 14, so the thumbnail keeps their
-                            ' size.
-                            Image_Bmp_GAB = Image.FromStream(Stream)      ' Image_Bmp_GAB à été élaboré à 20 x 14
-                            Stream.Close()
-                            DataGridView_BddImages.Item(3, lig).Value = Image_Bmp_GAB.GetThumbnailImage(20, 14, Nothing, New System.IntPtr)
+                            Using Stream As New FileStream(File_Bmp_Thumbnail, FileMode.Open)
+                                ' Flag bitmaps are drawn at 20 x 14, so the thumbnail keeps their
+                                ' size.
+                                Image_Bmp_GAB = Image.FromStream(Stream)      ' Image_Bmp_GAB à été élaboré à 20 x 14
+                                Try
+                                    DataGridView_BddImages.Item(3, lig).Value = Image_Bmp_GAB.GetThumbnailImage(20, 14, Nothing, New System.IntPtr)
+                                Finally
+                                    Image_Bmp_GAB.Dispose()
+                                End Try
+                            End Using
                         Else
                             If InStr(DataGridView_BddImages.Item(1, lig).Value, "ALBUM") Then
                                 DataGridView_BddImages.Item(3, lig).Value = My.Resources.folder2.GetThumbnailImage(16, 16, Nothing, New System.IntPtr)
@@ -365,9 +377,15 @@ Partial Public Class Collector
                 If IO.File.Exists(Dossier_Appli & "\Archives\Vide.mdb") Then
                     System.IO.File.Copy(Dossier_Appli & "\Archives\Vide.mdb", Dossier_Appli & "\Timbres.mdb", True)
                 Else
-                    ' When neither the archive nor Vide.mdb exists, Timbres.mdb keeps the previous
-                    ' collection's content while the rest of the load goes on under the new index.
+                    ' When neither the archive nor Vide.mdb exists, the switch stops and the
+                    ' previous collection stays loaded.
                     TextBox_Sauve.Text = "La base de données Vide.mdb est absente. Création de cette base abandonnée."
+                    BddTimbres.Open()
+                    Label_Patienter2.Visible = False
+                    CheckedList_Collections.Enabled = True
+                    CheckedList_Collections.SelectedIndex = Ancien_Bdd
+                    Me.Cursor = Cursors.Default
+                    Exit Sub
                 End If
             End If
 
@@ -573,8 +591,8 @@ Partial Public Class Collector
         Dim Index As Integer = CheckedList_Utilisateurs.SelectedIndex
         Dim Trouvé As Boolean
 
-        ' sUtilisateur is assigned before validation. After a rejection it holds the refused name,
-        ' or "Pseudo à renseigner", while the list keeps the old one.
+        ' sUtilisateur is assigned before validation. After a rejection it is set back to the name
+        ' kept in the list.
         sUtilisateur = Trim(TextBox_Utilisateur.Text)
         If sUtilisateur <> CheckedList_Utilisateurs.Items(Index) Then
 
@@ -592,6 +610,7 @@ Partial Public Class Collector
                 If sUtilisateur = "" Then sUtilisateur = "Pseudo à renseigner"
                 MsgBox("Le nom d'utilisateur < " & sUtilisateur & " > est déjà utilisé ou est incorret." & vbCrLf & "Veuillez corriger votre saisie.", vbExclamation, "Nom d'utilisateur déjà utilisé")
                 TextBox_Utilisateur.Text = CheckedList_Utilisateurs.Items(Index)
+                sUtilisateur = CheckedList_Utilisateurs.Items(Index)
             End If
 
         End If
