@@ -22,11 +22,6 @@ Partial Public Class Collector
             Dim Fichier_Ini As String = ""
             Fichier_Ini = Dossier_Appli & "\Archives\Timbres.ini"
             Dim writer1 As StreamWriter
-            If System.IO.File.Exists(Fichier_Ini) Then
-                writer1 = New StreamWriter(Fichier_Ini)
-            Else
-                Exit Sub
-            End If
 
             Dim s As Object = ""
             Dim i As Integer = 0
@@ -53,6 +48,11 @@ Partial Public Class Collector
             s = s + Trim(Str(Liste_Lots_Thèmes.SelectedIndex)) + vbCrLf
             s = s + Trim(Str(Liste_Années.SelectedIndex)) + vbCrLf
             s = s + Trim(Str(Liste_Timbres.SelectedIndex)) + vbCrLf
+            If System.IO.File.Exists(Fichier_Ini) Then
+                writer1 = New StreamWriter(Fichier_Ini)
+            Else
+                Exit Sub
+            End If
             writer1.WriteLine(s)
             writer1.Close()
             ' The backup is copied after Close, so it holds the complete text, and each call
@@ -226,7 +226,10 @@ Partial Public Class Collector
             Dim file As New FileStream(Fichier_Photo_Temp, IO.FileMode.Open)
 
             Try
-                ImageOriginale = Bitmap.FromStream(file)
+                Dim Flux As New MemoryStream()
+                file.CopyTo(Flux)
+                Flux.Position = 0
+                ImageOriginale = Bitmap.FromStream(Flux)
                 ' The size is read before the stream is closed, because Length cannot be read once
                 ' it is closed.
                 ImageSize = file.Length
@@ -547,6 +550,7 @@ Partial Public Class Collector
         GrDestination = System.Drawing.Graphics.FromImage(ImaDestination)
         Rectangle = New Rectangle(0, 0, xPixelTotal, yPixelTotal)
         GrDestination.DrawImage(ImaSource, Rectangle, xPixelDep, yPixelDep, xPixelTotal, yPixelTotal, System.Drawing.GraphicsUnit.Pixel)
+        GrDestination.Dispose()
         Return ImaDestination
     End Function
 
