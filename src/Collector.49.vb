@@ -121,6 +121,7 @@ Partial Public Class Collector
                 Dim myBrush As New SolidBrush(Pinceau)
                 g.FillEllipse(myBrush, X - taille_pincaeu, Y - Trait_Hori, Trait_Vert, Trait_Vert)
                 g.Dispose()
+                myBrush.Dispose()
                 BmImage.Dispose()
                 ' The painted image becomes the new rotation base, so a later rotation keeps the
                 ' paint.
@@ -128,7 +129,11 @@ Partial Public Class Collector
             Else
                 ' This samples the centre of the outline circle: horizontally X - (v/2+4) +
                 ' (v+8)/2 = X, and vertically half a stroke above the pointer.
-                Pinceau = BmImage.GetPixel(X, CInt(Y - Trait_Hori / 2))
+                Try
+                    Pinceau = BmImage.GetPixel(X, CInt(Y - Trait_Hori / 2))
+                Finally
+                    BmImage.Dispose()
+                End Try
             End If
             Bouton_Pipette.BackColor = Pinceau
         Catch ex As Exception
@@ -181,6 +186,7 @@ Partial Public Class Collector
             g.TranslateTransform(-bm.Width / 2, -bm.Height / 2)
 
             g.DrawImage(bm, 0, 0)
+            g.Dispose()
             pbNewImage.Image = bm_return
             ' bm is a copy of the restored base, so m_OldImage keeps the unrotated picture for the
             ' next scroll step.
@@ -199,6 +205,8 @@ Partial Public Class Collector
             For i As Integer = 40 To Av_W Step Taille_Ligne_L
                 g2.DrawRectangle(redPen, i, 0, 1, Av_H)
             Next
+            g2.Dispose()
+            redPen.Dispose()
             pbNewImage.Refresh()
         Catch
         End Try
@@ -217,11 +225,15 @@ Partial Public Class Collector
                 Dossier_Import_Retoucher = Path.GetDirectoryName(lbFileName.Text)
             End If
             ' chargement de l'image à retoucher
-            Dim myStream As FileStream = New FileStream(m_ImageFileName, FileMode.Open)
-            pbImage.Image = Image.FromStream(myStream)
-            Dim Taille = myStream.Length
-            pbImage.ImageLocation = m_ImageFileName
-            myStream.Close()
+            Dim myStream As FileStream = New FileStream(m_ImageFileName, FileMode.Open, FileAccess.Read)
+            Dim Taille As Long
+            Try
+                pbImage.Image = Image.FromStream(myStream)
+                Taille = myStream.Length
+                pbImage.ImageLocation = m_ImageFileName
+            Finally
+                myStream.Close()
+            End Try
             ' Rounded up, so a stored 299.99 DPI reads as 300.
             Résolution = Math.Ceiling(CDbl(pbImage.Image.HorizontalResolution))
             Dim m_NewImage As New Bitmap(pbImage.Image)
