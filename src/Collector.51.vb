@@ -122,7 +122,7 @@ Partial Public Class Collector
                     Dim NbIndices% = Liste_Timbres.SelectedIndices.Count - 1
                     Dim ClésConcernés(NbClé%) As Object
                     Dim IndicesConcernés(NbIndices%) As Integer
-                    Dim Indices_Timbres2(NbIndices%) As Integer
+                    Dim Indices_Timbres2(NbClé%) As Integer
                     ' The result is a string holding the selected index minus one, with "-1" and
                     ' "-2" turned into "0". Index 5 gives "4", and index 0 or no selection gives
                     ' "0".
@@ -468,7 +468,7 @@ Partial Public Class Collector
                 ' MANCOLISTE lot are affected.
                 For Compteur0 = 0 To NbClé%
                     If Choix_Lot = "MANCOLISTE" Then RequeteBddTimbres.CommandText = "DELETE From Timbres WHERE (Annee = " & TableauSélection(Compteur0) & ") AND (Lot = 'MANCOLISTE')"
-                    RequeteBddTimbres.ExecuteNonQuery()
+                    If Choix_Lot = "MANCOLISTE" Then RequeteBddTimbres.ExecuteNonQuery()
                 Next
                 ConnectBddTimbres.Commit() : BddTimbres.Close()
             Catch ex As Exception
@@ -481,7 +481,7 @@ Partial Public Class Collector
         BddTimbres.Open()
         ' ANNEEchoisie is converted from its string form to an Integer index into the reloaded
         ' year list.
-        If Choix_Lot = "MANCOLISTE" Then Maj_Thématiques() : Bouton = "Confirmer" : Select_Lot() : Choix_Année = Liste_Années.Items.Item(ANNEEchoisie) : Select_Année() ' (lot) MANCOLISTE
+        If Choix_Lot = "MANCOLISTE" Then Maj_Thématiques() : Bouton = "Confirmer" : Select_Lot() : If Liste_Années.Items.Count > 0 Then Choix_Année = Liste_Années.Items.Item(ANNEEchoisie) : Select_Année() ' (lot) MANCOLISTE
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -508,7 +508,7 @@ Partial Public Class Collector
                 ' Same as the Mancoliste version, but only rows of the DISPOLISTE lot are deleted.
                 For Compteur0 = 0 To NbClé%
                     If Choix_Lot = "DISPOLISTE" Then RequeteBddTimbres.CommandText = "DELETE From Timbres WHERE (Annee = " & TableauSélection(Compteur0) & ") AND (Lot = 'DISPOLISTE')"
-                    RequeteBddTimbres.ExecuteNonQuery()
+                    If Choix_Lot = "DISPOLISTE" Then RequeteBddTimbres.ExecuteNonQuery()
                 Next
                 ConnectBddTimbres.Commit() : BddTimbres.Close()
             Catch ex As Exception
@@ -517,7 +517,7 @@ Partial Public Class Collector
         End Using
         BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
         BddTimbres.Open()
-        If Choix_Lot = "DISPOLISTE" Then Maj_Thématiques() : Bouton = "Confirmer" : Select_Lot() : Choix_Année = Liste_Années.Items.Item(ANNEEchoisie) : Select_Année() ' (lot) DISPOLISTE
+        If Choix_Lot = "DISPOLISTE" Then Maj_Thématiques() : Bouton = "Confirmer" : Select_Lot() : If Liste_Années.Items.Count > 0 Then Choix_Année = Liste_Années.Items.Item(ANNEEchoisie) : Select_Année() ' (lot) DISPOLISTE
         Me.Cursor = Cursors.Default
     End Sub
 
