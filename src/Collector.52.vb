@@ -236,7 +236,7 @@ Partial Public Class Collector
             Dim Ecart1 = (LgDfinal - LgDébut1) / 14
             Dim Ecart2 = (HtDfinal - HtDébut1) / 14
             For i As Integer = 1 To 14
-                PictureBox_Gestion_Catalogue.Size = New Size(PictureBox_Gestion_Catalogue.Width + Ecart1, PictureBox_Gestion_Catalogue.Height + Ecart2)
+                PictureBox_Gestion_Catalogue.Size = New Size(LgDébut1 + Ecart1 * i, HtDébut1 + Ecart2 * i)
             Next
         Else
             PictureBox_Gestion_Catalogue.Size = New Size(120, 140)
@@ -402,6 +402,7 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch ex As Exception
                 BddTimbres.Close()
+                MessageBox.Show("L'opération n'a pas pu être effectuée : " & ex.Message, "Collector", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
 
