@@ -23,25 +23,26 @@ Partial Public Class Collector
             ' as it was before this key.
             Dim Valider3 As String = Trim(ComboBox_Numero3.Text.ToLower.Replace(" ", ""))
             Dim ix
+            Dim FormatValide As Boolean = True
 
             ' Formatage incorrect
-            If InStr(Valider3, "x") = 0 Or Valider3.Substring(Valider3.ToString.Length - 1, 1) = "x" Then
-                ' While the text has no x, or ends with one, the handler returns here. The
-                ' character filter below then does not run, and the key is accepted.
+            If InStr(Valider3, "x") = 0 OrElse Valider3.EndsWith("x") Then
+                ' While the text has no x, or ends with one, the dimensions below are not read.
+                ' The character filter below still runs.
                 Label_Alerte_Pochette.Text = "Format 300x300 maxi"
-                Exit Sub
+                FormatValide = False
             Else
                 Label_Alerte_Pochette.Text = ""
             End If
 
             ' Retourne au format d'origine
-            If e.KeyChar = Chr(13) Then
+            If e.KeyChar = Chr(13) AndAlso FormatValide Then
                 Dim Taille As Object
                 Taille = Split(Trim(ComboBox_Numero3.Text.ToLower.Replace(" ", "")), "x")
-                ' Non-numeric parts throw here, and the empty Catch swallows the error. Nothing is
-                ' resized, and the character filter is skipped.
-                Dim Largeur As Integer = Taille(0)
-                Dim Hauteur As Integer = Taille(1)
+                ' Non-numeric parts leave both sides at 0, so the proposed dimensions are put back.
+                Dim Largeur As Integer = 0
+                Dim Hauteur As Integer = 0
+                If IsNumeric(Taille(0)) And IsNumeric(Taille(1)) Then Largeur = Taille(0) : Hauteur = Taille(1)
 
                 ' Requiring both sides to be above 3 also keeps the ratio divisions away from
                 ' zero. Otherwise the proposed dimensions are put back.
@@ -210,8 +211,17 @@ Partial Public Class Collector
             Dim Taille = 160
             Dim Resol = New Size(Taille, Taille)
             Dim Forme As New FileStream(FichierAvatar_MC, FileMode.Open)
-            Dim Image As Object = Bitmap.FromStream(Forme)
-            Forme.Close()
+            Dim Image As Object
+            Try
+                Image = Bitmap.FromStream(Forme)
+                Forme.Close()
+            Catch ex As Exception
+                Forme.Close()
+                Delete(FichierAvatar_MC)
+                If Exists(Fichier_AvatarSauve) = True Then File.Move(Fichier_AvatarSauve, FichierAvatar_MC)
+                MsgBox("Une erreur est intervenue lors de l'affichage de l'image " & vbCrLf & "...\Photos\AVATAR-MC.JPG qui semble corrompue.", MsgBoxStyle.Exclamation, "Erreur d'accès aux images")
+                Exit Sub
+            End Try
             Dim ImageLargeur, ImageHauteur As Integer
             ImageLargeur = Image.Width
             ImageHauteur = Image.Height
@@ -247,9 +257,9 @@ Partial Public Class Collector
                 MsgBox("Une erreur est intervenue lors de l'affichage de l'image " & vbCrLf & "...\Photos\AVATAR-MC.JPG qui semble corrompue.", MsgBoxStyle.Exclamation, "Erreur d'accès aux images")
             End Try
 
-            ' The file is already replaced when this question is asked. No restores it only when a
-            ' backup exists, so a first avatar stays even after No.
-            Dim Reponse = MsgBox("Remplacer votre Avatar PHILA-Collector par l'image sélectionnée ?", vbQuestion + vbCritical + vbYesNo, "Affecter une nouvelle image d'Avatar")
+            ' The file is already replaced when this question is asked. No restores the backup when
+            ' one exists, and otherwise removes the new file.
+            Dim Reponse = MsgBox("Remplacer votre Avatar PHILA-Collector par l'image sélectionnée ?", vbQuestion + vbYesNo, "Affecter une nouvelle image d'Avatar")
             If Reponse = vbNo Then
                 If Exists(Fichier_AvatarSauve) = True Then
                     Dim Forme8 As New FileStream(Fichier_AvatarSauve, FileMode.Open)
@@ -265,6 +275,9 @@ Partial Public Class Collector
                         Delete(FichierAvatar_MC)
                         File.Move(Fichier_AvatarSauve, FichierAvatar_MC)
                     End If
+                Else
+                    PictureBox_Avatar.BackgroundImage = Nothing
+                    Delete(FichierAvatar_MC)
                 End If
             Else
                 Dim Forme7 As New FileStream(FichierAvatar_MC, FileMode.Open)
@@ -341,7 +354,7 @@ Partial Public Class Collector
             Dim Cible As String = DataGridView_BddImages(11, i).Value
             Dim AfterSplit() As String
             AfterSplit = Split(Cible, "/")
-            If AfterSplit(1) = "" Then Continue For
+            If AfterSplit.Length < 3 OrElse AfterSplit(1) = "" Then Continue For
             ComboBox_Filtrer_Import_Bourse.Items.Add(AfterSplit(2))
             ListBox_Catalogues.Items.Add(AfterSplit(1))
 
@@ -483,6 +496,7 @@ Partial Public Class Collector
                 Catch ex As Exception
 
                     BddTimbres.Close()
+                    MsgBox("Une erreur est intervenue lors de l'enregistrement de l'année sélectionnée. Les modifications de cette année n'ont pas été enregistrées." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Erreur d'accès à la base de données")
 
                 End Try
 
