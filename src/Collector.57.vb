@@ -26,7 +26,7 @@ Partial Public Class Collector
                 ' and skips the loops.
                 NbClé = Liste_Timbres2.SelectedItems.Count - 1
                 ReDim ClésConcernés(NbClé)
-                ReDim ListeConcernés(NbClé)
+                ReDim ListeConcernés(Liste_Timbres.SelectedIndices.Count - 1)
                 Année = Liste_Années.SelectedIndex
                 Liste_Timbres.SelectedIndices.CopyTo(ListeConcernés, 0)
                 For i = 0 To NbClé
@@ -45,7 +45,7 @@ Partial Public Class Collector
                 ' SelMultiple is raised while selections are set in code. The change handler is
                 ' then called once explicitly.
                 SelMultiple = True
-                For i = NbClé To 0 Step -1
+                For i = UBound(ListeConcernés) To 0 Step -1
                     Liste_Timbres.SelectedIndex = ListeConcernés(i)
                 Next
                 SelMultiple = False
@@ -57,7 +57,7 @@ Partial Public Class Collector
                     Bouton = "Modifier"
                     Select_Année()
 
-                    For i = NbClé To 0 Step -1
+                    For i = UBound(ListeConcernés) To 0 Step -1
                         Liste_Timbres.SelectedIndex = ListeConcernés(i)
                     Next
                 Else
@@ -235,6 +235,7 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch ex As Exception
                 BddTimbres.Close()
+                MsgBox("Une erreur est intervenue pendant le retrait des timbres oblitérés. Aucune modification n'a été enregistrée." & vbCrLf & ex.Message, vbExclamation, "Erreur de mise à jour")
             End Try
         End Using
         BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
@@ -602,9 +603,8 @@ Partial Public Class Collector
         Dim NbListBox As Integer = ListBox_Inverser.Items.Count - 1
         SelMultiple = True
         For j = 0 To NbListBox
-            ' Membership is tested by item value, not position, so equal entries can affect each
-            ' other's outcome.
-            If ListBox_Inverser.SelectedItems.Contains(ListBox_Inverser.Items(j)) Then
+            ' Membership is tested by position, so equal entries are toggled independently.
+            If ListBox_Inverser.SelectedIndices.Contains(j) Then
                 ListBox_Inverser.SetSelected(j, False)
             Else
                 ListBox_Inverser.SetSelected(j, True)
