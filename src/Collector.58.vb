@@ -200,9 +200,10 @@ Partial Public Class Collector
                     ConnectBddTimbres.Commit()
                     BddTimbres.Close()
                 Catch ex As Exception
-                    ' Closing without Commit rolls back this year's updates. No error is shown,
+                    ' Closing without Commit rolls back this year's updates. An error is shown,
                     ' and the next year is still processed.
                     BddTimbres.Close()
+                    MsgBox("Une erreur est intervenue pendant le traitement de l'année " & CStr(Annee(j)) & "." & vbCrLf & "Les modifications de cette année sont annulées.", vbExclamation, "Erreur de mise à jour")
                 End Try
             End Using
 
@@ -238,7 +239,7 @@ Partial Public Class Collector
         Dim baseName, V As Object
         Dim Zc, Zp As String
         Dim Tablo() As String
-        Dim StreamWriteurCsv As System.IO.StreamWriter
+        Dim StreamWriteurCsv As System.IO.StreamWriter = Nothing
 
         If DataGrid_Listes.Rows.Count = 0 Then
             Bouton_Exportcsv.Enabled = False
@@ -274,18 +275,18 @@ Partial Public Class Collector
             Exit Sub
         End If
 
+        ' Sous Mono, le chemin rendu par la boîte de dialogue est séparé par des « / ».
+        SaveFileDialog1.FileName = SaveFileDialog1.FileName.Replace("/", "\")
         If Microsoft.VisualBasic.Right(SaveFileDialog1.FileName, 4).ToUpper <> ".TXT" Then
-            ' Every dot in the whole path is removed, so "C:\Archives\liste.csv" becomes
+            ' Every dot in the file name is removed, so "C:\Archives\liste.csv" becomes
             ' "C:\Archives\listecsv.txt".
-            SaveFileDialog1.FileName = SaveFileDialog1.FileName.ToString.Replace(".", "")
+            SaveFileDialog1.FileName = Microsoft.VisualBasic.Left(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName, "\")) & Microsoft.VisualBasic.Mid(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName, "\") + 1).Replace(".", "")
             SaveFileDialog1.FileName += ".txt"
 
         End If
 
         ' Zp keeps the folder with its trailing "\". Zc is the bare file name cleaned below, e.g.
         ' "Tous Pays-2.txt" becomes "Tous_Pays_2".
-        ' Sous Mono, le chemin rendu par la boîte de dialogue est séparé par des « / ».
-        SaveFileDialog1.FileName = SaveFileDialog1.FileName.Replace("/", "\")
         Zp = Microsoft.VisualBasic.Mid(SaveFileDialog1.FileName, 1, InStrRev(SaveFileDialog1.FileName, "\"))
         Zc = Microsoft.VisualBasic.Mid(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName, "\") + 1, Len(SaveFileDialog1.FileName))
         Zc = Zc.Replace(".txt", "")
@@ -376,6 +377,7 @@ Partial Public Class Collector
             StreamWriteurCsv.Close()
 
         Catch ex As Exception
+            If StreamWriteurCsv IsNot Nothing Then StreamWriteurCsv.Close()
             MsgBox("Le fichier « " & baseName & " » est inaccessible ou ouvert dans une autre application." & vbCrLf & "Export abandonné.", vbExclamation, "Erreur d'accès au fichier")
         End Try
 
