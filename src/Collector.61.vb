@@ -332,7 +332,7 @@ Partial Public Class Collector
                     BddTimbres.Close()
 
                 Catch ex As Exception
-                    ConnectBddTimbres.Commit()
+                    ' Closing with the transaction pending cancels this year's changes.
                     BddTimbres.Close()
                 End Try
 
@@ -389,15 +389,16 @@ Partial Public Class Collector
 
                                 ' afficher la photo dans le pictureBox d'affichage
 
-                                Dim fs As New FileStream(Fichier_Photo_Temp, FileMode.Open)
+                                Dim longueur As Long
+                                Using fs As New FileStream(Fichier_Photo_Temp, FileMode.Open)
 
-                                ' convertir le FileStream en Image
-                                pbImage.Image = Image.FromStream(fs)
+                                    ' convertir le FileStream en Image
+                                    pbImage.Image = Image.FromStream(fs)
 
-                                ' pour avoir l'info sur la taille d'image
-                                Dim longueur As Long = fs.Length
-                                ' The file length is read before the stream is closed.
-                                fs.Close()
+                                    ' pour avoir l'info sur la taille d'image
+                                    longueur = fs.Length
+                                    ' The file length is read before the stream is closed.
+                                End Using
 
                                 pbImage.ImageLocation = Fichier_Photo_Temp.Replace("\", "/")
                                 m_ImageFileName = Fichier_Photo_Temp
@@ -424,7 +425,7 @@ Partial Public Class Collector
             End If
 
         Catch ex As Exception
-
+            Label_DimScan.Text = ex.Message
         End Try
 
     End Sub
