@@ -24,9 +24,11 @@ Partial Public Class Collector
 
             lbFileName.Text = File
             Dim fs As New FileStream(File, FileMode.Open)
-            pbImage.Image = System.Drawing.Image.FromStream(fs)
+            Dim ImageFlux As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
+            pbImage.Image = New Bitmap(ImageFlux)
             Dimension = fs.Length
-            Largeur = pbImage.Image.HorizontalResolution
+            Largeur = ImageFlux.HorizontalResolution
+            ImageFlux.Dispose()
             pbImage.ImageLocation = File
             fs.Close()
             ' Rounded up, so 299.7 becomes 300; the size is 25.4 * pixels / DPI, e.g. 2480 px at
@@ -80,6 +82,7 @@ Partial Public Class Collector
         ' failure.
         Try
 
+            If pbNewImage.Image IsNot m_ImageSansHorizontales AndAlso pbNewImage.Image IsNot m_OldImage Then pbNewImage.Image.Dispose()
             pbNewImage.Image = MyBitMapZV
             m_OldImage = MyBitMapZV.Clone
 
@@ -108,8 +111,12 @@ Partial Public Class Collector
             Dim g1 As Graphics = Graphics.FromImage(n2)
             g1.FillRectangle(Brushes.Black, 0, 0, x, y)
             g1.DrawImage(boutime, 0, 0)
+            g1.Dispose()
+            boutime.Dispose()
             pbNewImage.Image = n2
+            MyBitMapZV.Dispose()
             pbNewImage.Refresh()
+            m_OldImage.Dispose()
             m_OldImage = n2.Clone
 
             Poids_Image()
@@ -160,8 +167,11 @@ Partial Public Class Collector
         Graphe = Graphics.FromImage(IM)
 
         Graphe.DrawImage(BMP, New Rectangle(0, 0, IM.Width, IM.Height), 0, 0, IM.Width, IM.Height, GraphicsUnit.Pixel, Attrib)
+        Graphe.Dispose()
+        Attrib.Dispose()
 
         pbNewImage.Image = IM
+        If BMP IsNot m_ImageSansHorizontales AndAlso BMP IsNot m_OldImage Then BMP.Dispose()
     End Sub
 
     Private Sub SetCouleurRet(ByVal Coeffcontrast)
@@ -199,7 +209,10 @@ Partial Public Class Collector
         Graphe = Graphics.FromImage(IM)
 
         Graphe.DrawImage(BMP, New Rectangle(0, 0, IM.Width, IM.Height), 0, 0, IM.Width, IM.Height, GraphicsUnit.Pixel, Attrib)
+        Graphe.Dispose()
+        Attrib.Dispose()
         pbNewImage.Image = IM
+        If BMP IsNot m_ImageSansHorizontales AndAlso BMP IsNot m_OldImage Then BMP.Dispose()
 
     End Sub
 
@@ -229,7 +242,10 @@ Partial Public Class Collector
         Graphe = Graphics.FromImage(IM)
 
         Graphe.DrawImage(BMP, New Rectangle(0, 0, IM.Width, IM.Height), 0, 0, IM.Width, IM.Height, GraphicsUnit.Pixel, Attrib)
+        Graphe.Dispose()
+        Attrib.Dispose()
         pbNewImage.Image = IM
+        If BMP IsNot m_ImageSansHorizontales AndAlso BMP IsNot m_OldImage Then BMP.Dispose()
 
     End Sub
 
