@@ -62,6 +62,7 @@ Partial Public Class Collector
                  & "Désactivez ce mode dans « Configurer / Options de démarrage »" & vbCrLf _
                  & "puis réalisez à nouveau l'actualisation des données partagées.", vbExclamation, _
                         "Listing des données partagées IMPOSSIBLE")
+            Bouton_Actualiser2.Enabled = True
             Exit Sub
         End If
         ' Declared as Object, so Download is bound at run time and a wrong argument list only
@@ -408,7 +409,7 @@ L2:
         ComboBox_Fichier.Items(0) = ComboBox_Fichier.Items(0) & " (x" &
                                     Trim(Val(1) + Val(Nb_FICHIERS_IMAGES) + Val(Nb_INFOS) + Val(Nb_COTES) + _
                                          Val(Nb_CATALOGUES) + Val(Nb_ALBUMS_VIRTUELS)) & ")"
-        If Me.NbEXEMiseajour > 1 Then
+        If Me.NbEXEMiseajour > 0 Then
             Me.Label77.ForeColor = Color.OrangeRed
             Me.Label77.Text = "1 mise à jour disponible"
         Else
