@@ -70,6 +70,7 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch ex As Exception
                 BddTimbres.Close()
+                MessageBox.Show("La qualité n'a pas pu être enregistrée : " & ex.Message, "Qualité", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
         ' Leaving the Using block disposes the shared connection, so a new one is opened here for
@@ -145,6 +146,7 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch ex As Exception
                 BddTimbres.Close()
+                MessageBox.Show("La série n'a pas pu être enregistrée : " & ex.Message, "Série", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
         BddTimbres = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
@@ -202,6 +204,7 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch ex As Exception
                 BddTimbres.Close()
+                MessageBox.Show("Les valeurs n'ont pas pu être mises à jour : " & ex.Message, "Valeurs", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End Using
         BddTimbres = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
