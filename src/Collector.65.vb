@@ -232,7 +232,6 @@ Partial Public Class Collector
                         Dim fs As New System.IO.FileStream(SImage, _
                                 IO.FileMode.Open)
                         Dim imgSourceFS As Image = Image.FromStream(fs)
-                        fs.Close()
                         Dim w As Integer = imgSourceFS.Width
                         Dim h As Integer = imgSourceFS.Height
                         'CALCUL DES PROPORTIONS
@@ -247,6 +246,8 @@ Partial Public Class Collector
                         End If
                         Dim imgTemp As System.Drawing.Image
                         imgTemp = imgSourceFS.GetThumbnailImage(w, h, Nothing, IntPtr.Zero)
+                        imgSourceFS.Dispose()
+                        fs.Close()
                         ' The same temporary file is overwritten for every row. AddPicture with
                         ' LinkToFile False and SaveWithDocument True embeds a copy, so reusing the
                         ' file does not change earlier pictures.
@@ -262,7 +263,7 @@ Partial Public Class Collector
                     Feuille.Cells(Index_ligne, 1) = "EXPORT SANS IMAGE"
                 End If
                 Feuille.Rows(Index_ligne).WrapText = True
-                Feuille.Rows(Index_ligne).VerticalAlignment = True
+                Feuille.Rows(Index_ligne).VerticalAlignment = Excel.XlVAlign.xlVAlignCenter
                 'COMPLETER CELLULES
                 Feuille.Cells(Index_ligne, 2) = DataGrid_Listes.Item(17, Koto).Value
                 num = 1
@@ -419,7 +420,19 @@ Erreur:
         ComboBox_Filtrer_Recherche.Enabled = True
         CheckBox_Rechercher.Enabled = True
         If ListBox_Recherches.SelectedIndex > 16 And ListBox_Recherches.SelectedIndex < 31 Then CheckBox_Texte_Exact.Enabled = True
+        QuitterExcel(Application)
         Cursor = Cursors.Default
+    End Sub
+
+    Private Sub QuitterExcel(ByVal App As Excel.Application)
+        Try
+            If App IsNot Nothing Then
+                App.DisplayAlerts = False
+                App.Quit()
+                Marshal.ReleaseComObject(App)
+            End If
+        Catch
+        End Try
     End Sub
 
 #End Region

@@ -1,7 +1,7 @@
 ' Stand-in for Microsoft Excel (Microsoft.Office.Interop.Excel), a host program that can't be had here.
 ' It holds the workbook that the export writes: each sheet keeps the values and formulas of its cells,
 ' and the formatting calls are accepted. Applications made visible stay listed in
-' Application.Ouvertes, as Excel would stay open with the unsaved workbook.
+' Application.Ouvertes, as Excel would stay open with the unsaved workbook, until Quit.
 Imports System.Collections.Generic
 
 Namespace Global.Microsoft.Office.Interop.Excel
@@ -38,6 +38,10 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 If value AndAlso Not Ouvertes.Contains(Me) Then Ouvertes.Add(Me)
             End Set
         End Property
+        Public Property DisplayAlerts As Boolean = True
+        Public Sub Quit()
+            Ouvertes.Remove(Me)
+        End Sub
     End Class
 
     Public Class Workbooks
