@@ -23,6 +23,7 @@ Partial Public Class Collector
         'Vérifie que l'email ne comporte pas d'erreur essentielle de frappe
         If InStr(TextBoxAndroidMail.Text, "@") < InStrRev(TextBoxAndroidMail.Text, ".") And TextBoxAndroidMail.Text.Length - InStrRev(TextBoxAndroidMail.Text, ".") < 2 _
             Or InStr(TextBoxAndroidMail.Text, ".") = 0 _
+            Or InStr(TextBoxAndroidMail.Text, "@") = 0 _
             Or InStr(Microsoft.VisualBasic.Right(TextBoxAndroidMail.Text, 5), ".") = 0 _
             Or Microsoft.VisualBasic.Left(TextBoxAndroidMail.Text, 1) = "@" Then
             TextBox_InfoPartage.Text = "Cette adresse E-mail est invalide, effectuez une nouvelle saisie."
