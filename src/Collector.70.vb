@@ -44,7 +44,7 @@ Partial Public Class Collector
         sText = Replace(sText, "î", "i")
         sText = Replace(sText, "ÿ", "y")
 
-        If Mid(sText, Len(sText), 1) = "." Then
+        If Len(sText) > 0 AndAlso Mid(sText, Len(sText), 1) = "." Then
             sText = Mid(sText, 1, Len(sText) - 1) & "_"
         End If
 
