@@ -190,7 +190,7 @@ Partial Public Class Collector
                                 stringDeuxDimensionsCat(0, NbrCollectionLuesPrerequis + 1 + Idx) = value.ToString.ToUpper
                                 ReDim Preserve stringDeuxDimensionsCat(2, NbrCollectionLuesPrerequis + 1 + Idx + 1)
                             Next
-                            NbrCollectionLuesPrerequis = NbrCollectionLuesPrerequis + Idx - 1
+                            NbrCollectionLuesPrerequis = NbrCollectionLuesPrerequis + Idx
                             IniReader.Close()
                             ' recherche des mises à jour
                             Dim stringAffich As Object
@@ -288,6 +288,7 @@ Partial Public Class Collector
                             PictureBox_Evaluation.Focus()
 
                         Catch ex As Exception
+                            If IniReader IsNot Nothing Then IniReader.Close()
                             Label_Patienter.Visible = False
                             MsgBox("Une erreur est survenue pendant l'acquisition de données sur Internet." & vbCrLf &
                             "Vérifiez votre connexion à Internet, réessayez dans quelques minutes.", vbExclamation, "Vérification des Catalogues")
