@@ -280,6 +280,7 @@ Partial Public Class Collector
         ' The focused control maps to no column, so nothing is written.
         If Maj = "" Then Exit Sub
         EntréeRecherche = False : AlbumsModif = True
+        Dim Échec_Maj As Boolean = False
         Try
             Dim Mise_À_Jour As OleDb.OleDbCommand = BddTimbres.CreateCommand
             Using BddTimbres
@@ -309,8 +310,12 @@ Partial Public Class Collector
                 End If
                 ConnectBddTimbres.Commit() : BddTimbres.Close()
             End Using
-        Catch ex As Exception : BddTimbres.Close() : End Try
+        Catch ex As Exception
+            BddTimbres.Close() : Échec_Maj = True
+            MsgBox("La modification n'a pas été enregistrée." + vbCrLf + ex.Message, MsgBoxStyle.Critical, "Erreur de mise à jour")
+        End Try
         BddTimbres = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb") : BddTimbres.Open()
+        If Échec_Maj Then Exit Sub
         ' A year or lot change moves the stamps to another listing, so only the reload at L2
         ' applies.
         If Composant_Actif = "TextBox_Année" Or Composant_Actif = "ComboBox_Lots" Then GoTo L2
