@@ -65,10 +65,10 @@ Partial Public Class Collector
                 If InStr(OpenFileDialog1.FileName.ToLower, "filigrane") <> 0 Then Exit Sub
                 Dim Choix_Section As String = ""
 
-                ' The whole path is tested and the last match wins, so "C:\gif\a.png" gives PNG.
-                If InStr(OpenFileDialog1.FileName.ToLower, "jpg") <> 0 Then Choix_Section = "JPG"
-                If InStr(OpenFileDialog1.FileName.ToLower, "gif") <> 0 Then Choix_Section = "GIF"
-                If InStr(OpenFileDialog1.FileName.ToLower, "png") <> 0 Then Choix_Section = "PNG"
+                ' Only the file extension is tested, so "C:\gif\a.png" gives PNG.
+                If InStr(IO.Path.GetExtension(OpenFileDialog1.FileName).ToLower, "jpg") <> 0 Then Choix_Section = "JPG"
+                If InStr(IO.Path.GetExtension(OpenFileDialog1.FileName).ToLower, "gif") <> 0 Then Choix_Section = "GIF"
+                If InStr(IO.Path.GetExtension(OpenFileDialog1.FileName).ToLower, "png") <> 0 Then Choix_Section = "PNG"
 
                 ' Overwriting replaces an earlier watermark of the same type, and the deletes
                 ' below remove the other two types.
