@@ -16,7 +16,7 @@ Partial Public Class Collector
 #Region "Import/Export avec MC Timbres"
 
     Private Sub Bouton_IMP_ANDROID_Click(sender As System.Object, e As System.EventArgs) Handles Bouton_IMP_ANDROID.Click
-        Dim NbTimbre As Integer, Imp1 As Integer
+        Dim NbTimbre As Integer, Imp1 As Integer, NbRejet As Integer
 
         'L'acquisition de données sur internet requière une connexion OK
         If Not IsInternetActif() Then Exit Sub
@@ -213,7 +213,7 @@ Partial Public Class Collector
 
                 ' NbTimbre is incremented only after every field of the record has been read. A
                 ' record that throws part way (a missing element, or a price CDec cannot convert)
-                ' is dropped by the empty Catch, and its half-filled slot is overwritten by the
+                ' is dropped and counted by the Catch, and its half-filled slot is overwritten by the
                 ' next record. Keep this increment last.
                 NbTimbre = NbTimbre + 1
                 ReDim Preserve NumeroVignette(NbTimbre)
@@ -245,6 +245,7 @@ Partial Public Class Collector
                 ReDim Preserve PrixDispoliste(NbTimbre)
                 ReDim Preserve PrixCollection(NbTimbre)
             Catch ex As Exception
+                NbRejet = NbRejet + 1
             End Try
         Next
         Label_ExportMC.Visible = False
@@ -482,6 +483,8 @@ Partial Public Class Collector
 
             If Imp3 = 1 Then NoteCat = NoteCat + (vbLf & Imp3 & " timbre dont l'année est NON conforme, a été archivé en 9999 dans son catalogue." & vbLf)
             If Imp3 > 1 Then NoteCat = NoteCat + (vbLf & Imp3 & " timbres dont les années sont NON conformes, ont été archivés dans leurs catalogues en 9999." & vbLf)
+            If NbRejet = 1 Then NoteCat = NoteCat + (vbLf & NbRejet & " référence illisible ou incomplète du fichier MC Timbres est NON importée." & vbLf)
+            If NbRejet > 1 Then NoteCat = NoteCat + (vbLf & NbRejet & " références illisibles ou incomplètes du fichier MC Timbres sont NON importées." & vbLf)
 
             ' The difference is the number of records not imported. Example: L2 = 10, lin = 6,
             ' Imp1 = 1, Imp2 = 1 gives 8 - 10 = -2, reported as 2 stamps. Exactly -1 takes the
