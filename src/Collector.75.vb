@@ -17,7 +17,11 @@ Partial Public Class Collector
 
     Private Sub FtpClientUpload_FinUploadProgress(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles FtpClientUpload.UploadFileCompleted
         Try
-            MsgBox("L'export des timbres de la Collection, de la Mancoliste et de la Dispoliste a été réalisé avec succès. Vous pouvez le télécharger dans l'application Android MC Timbres à l'aide du menu Import PHILA-Collector et l'identifiant « " & Me.TextBoxAndroidMail.Text & " »", MsgBoxStyle.Information, "Export PHILA-Collector => MC Timbres")
+            If e.Cancelled OrElse e.Error IsNot Nothing Then
+                MsgBox("Une erreur est survenue pendant le transfert des données vers Internet. Veuillez essayer à nouveau dans quelques minutes.", MsgBoxStyle.Exclamation, "Export PHILA-Collector => MC Timbres")
+            Else
+                MsgBox("L'export des timbres de la Collection, de la Mancoliste et de la Dispoliste a été réalisé avec succès. Vous pouvez le télécharger dans l'application Android MC Timbres à l'aide du menu Import PHILA-Collector et l'identifiant « " & Me.TextBoxAndroidMail.Text & " »", MsgBoxStyle.Information, "Export PHILA-Collector => MC Timbres")
+            End If
             Me.Label_Compteur_Android.Text = "Terminé"
             Me.ProgressBar_Android.Value = 0
             Me.Bouton_Actualiser2.Enabled = True
@@ -40,9 +44,13 @@ Partial Public Class Collector
         Me.RésolutionImageCopy = 0.0
         If File.Exists(Fichier) Then
             Dim fs As New FileStream(Fichier, FileMode.Open)
-            X = Image.FromStream(fs)
-            Me.RésolutionImageCopy = X.HorizontalResolution
-            fs.Close()
+            Try
+                X = Image.FromStream(fs)
+                Me.RésolutionImageCopy = X.HorizontalResolution
+                X.Dispose()
+            Finally
+                fs.Close()
+            End Try
         End If
 
         My.Computer.Clipboard.SetImage(Me.PictureBox_Timbre.Image)
@@ -223,6 +231,7 @@ Partial Public Class Collector
 
         Dim FichierTmp = Dossier_Appli & "\Liste.html"
         Dim objWrite As New System.IO.StreamWriter(FichierTmp, False, System.Text.Encoding.UTF8)
+        Try
 
         objWrite.WriteLine("<head><meta charset='utf-8'><HTML><body bgcolor=white>")
         objWrite.WriteLine("<font face=arial,helvetica size=2 color=black>") 'Ecriture d'une ligne
@@ -292,7 +301,7 @@ Partial Public Class Collector
                         If IsDBNull(dgv(j, i).Value) Then dgv(j, i).Value = ""
                         reponse &= "> <font face=arial,helvetica size=2 color=black>"
                         Dim TexteFinal As String = Microsoft.VisualBasic.Left(dgv(j, i).Value, Padding(j))
-                        If j = 5 Or j = 6 Or j = 7 Then TexteFinal = FormatCurrency(CStr(dgv(j, i).Value), 2)
+                        If (j = 5 Or j = 6 Or j = 7) AndAlso CStr(dgv(j, i).Value) <> "" Then TexteFinal = FormatCurrency(CStr(dgv(j, i).Value), 2)
                         If j = 11 Then TexteFinal = Microsoft.VisualBasic.Left(dgv(j, i).Value, Padding(j))
                         objWrite.WriteLine(reponse + TexteFinal + "</font></TD>")
                     End If
@@ -300,9 +309,11 @@ Partial Public Class Collector
                 objWrite.WriteLine("</TR>")
             End If
         Next
-        objWrite.WriteLine("<TABLE></HTML></head>")
+        objWrite.WriteLine("</TABLE></HTML></head>")
         objWrite.Flush() ' Vider le tampon d'écriture
+        Finally
         objWrite.Close() ' Fermer le fichier
+        End Try
 
         Return FichierTmp
 
