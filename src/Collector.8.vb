@@ -294,11 +294,11 @@ Partial Public Class Collector
                     CheckBox_Maj_Auto.Checked = False
                 End If
 
-                ' This runs after the connectivity check, so the stored value replaces the offline
-                ' state set when a ping failed. Any value other than "Checked" clears it.
+                ' This runs after the connectivity check. A stored "Checked" sets the offline
+                ' state; any other value clears it only when both pings succeeded.
                 If CStr(sHorsConnexion) = "Checked" Then
                     CheckBox_Hors_Connexion.Checked = True
-                Else
+                ElseIf PingPhila = True And PingFTP = True Then
                     CheckBox_Hors_Connexion.Checked = False
                 End If
 
@@ -403,6 +403,7 @@ Partial Public Class Collector
                 For lecture = 0 To 24
                     tableau(lecture) = IniReader.ReadLine()
                 Next
+                IniReader.Close()
                 sBdd = tableau(0)
                 sUtilisateur = tableau(11)
                 ' ReadLine returns Nothing past the end of the file, so a short file also fails
@@ -466,7 +467,7 @@ Partial Public Class Collector
 Suite:
             ' Str puts a leading space before a non-negative number, so Trim is needed. Index 3
             ' gives "Exporter3.mdb".
-            Label_Exporter.Text &= "Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb"
+            If Start <> 1 Then Label_Exporter.Text &= "Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb"
             If File.Exists(Dossier_Appli & "\Archives\" & "Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb") Then
                 Label_Restaurer.Text = "Restaurer la dernière archive manuelle " & "Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb" & " du " & FormatDateTime(File.GetLastWriteTime(Dossier_Appli & "\Archives\" & "Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb"), DateFormat.LongDate) & " à " & FormatDateTime(File.GetLastWriteTime(Dossier_Appli & "\Archives\" & "Exporter" & Trim(Str(Ancien_Bdd)) & ".mdb"), DateFormat.ShortTime)
             Else
@@ -651,11 +652,11 @@ Suite:
                 Dim Avatar As New System.IO.FileStream(Dossier_Appli & "\Photos\AVATAR-MC.JPG", IO.FileMode.Open)
                 Try
                     PictureBox_Accueil.BackgroundImageLayout = ImageLayout.Zoom
-                    PictureBox_Accueil.BackgroundImage = System.Drawing.Image.FromStream(Avatar)
+                    PictureBox_Accueil.BackgroundImage = New Bitmap(System.Drawing.Image.FromStream(Avatar))
                     PictureBox_Accueil.Image = My.Resources.contour_rond
                     PictureBox_Avatar.Image = My.Resources.contour
                     PictureBox_Avatar.BackgroundImageLayout = ImageLayout.Stretch
-                    PictureBox_Avatar.BackgroundImage = System.Drawing.Image.FromStream(Avatar)
+                    PictureBox_Avatar.BackgroundImage = New Bitmap(PictureBox_Accueil.BackgroundImage)
                 Catch ex As Exception
                     Avatar.Close()
                     MsgBox("Une erreur est intervenue lors de l'affichage de l'image " & vbCrLf &
