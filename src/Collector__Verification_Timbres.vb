@@ -30,7 +30,7 @@ Partial Public Class Collector
             Exit Sub
         End If
 
-        ' The wait cursor is set before any early Exit Sub below, and only this guard restores the
+        ' The wait cursor is set before any early Exit Sub below, and those exits restore the
         ' default cursor.
         Me.Cursor = Cursors.WaitCursor
 
@@ -97,13 +97,13 @@ Partial Public Class Collector
                     & "FROM Timbres " ' le blanc final indispensable
 
 
-        ' When no year or "Toutes" is chosen, this stays as the unclosed "IN (". The queries below
+        ' When "Toutes" is chosen, this stays as the unclosed "IN (". The queries below
         ' insert it only in their non-"Toutes" form.
         Condition_Années = "IN ("
 
         ' Sélection de toutes les années
         If ListBox_Années.SelectedIndex = -1 Then
-
+            Condition_Années = "IS NULL OR Annee IS NOT NULL"
         Else
             ' Only the first selected item is compared with "Toutes". If "Toutes" is selected
             ' together with other years, no IN list is built.
@@ -139,13 +139,13 @@ Partial Public Class Collector
         ' On va donc remplacer l'astérisque par %.
         Numéro2 = Numéro2.Replace("*", "%")
 
-        ' Le texte saisi est mis en minuscules uniquement si ce n'est pas une recherche de page catalogue et si le texte exact n'est pas demandé
-        If Numéro2.Length > 0 And ListBox_Recherches.SelectedIndex <> 19 And CheckBox_Texte_Exact.Checked = False Then
+        ' Le texte saisi est mis en minuscules uniquement si ce n'est pas une recherche de page catalogue ou de date et si le texte exact n'est pas demandé
+        If Numéro2.Length > 0 And ListBox_Recherches.SelectedIndex <> 19 And ListBox_Recherches.SelectedIndex <> 29 And ListBox_Recherches.SelectedIndex <> 30 And CheckBox_Texte_Exact.Checked = False Then
 
             ' Text is lowered and expanded letter by letter into LIKE character classes, so
-            ' accented and unaccented forms match each other. The page search (19) and exact-text
-            ' mode skip this step and use the typed text as is, apart from the ? and * wildcard
-            ' replacement.
+            ' accented and unaccented forms match each other. The page search (19), the date
+            ' searches (29, 30) and exact-text mode skip this step and use the typed text as is,
+            ' apart from the ? and * wildcard replacement.
             Numéro2 = Numéro2.ToLower
             ' Remplacement des lettres accentuées ou non par la liste de leurs variantes, des espaces et tirets par l'underscore.
             Dim Liste = " aàáâãäåoòóôõöøeèéêëiìíîïuùúûüyÿñç-"
@@ -261,6 +261,7 @@ Partial Public Class Collector
         ' (15) sits inside the Else, so it also needs non-empty search text.
         If Numéro2 = "" Then
 
+            Me.Cursor = Cursors.Default
             ComboBox_Texte_Saisi.Focus()
             ComboBox_Texte_Saisi.SelectAll()
 
@@ -270,6 +271,7 @@ Partial Public Class Collector
 
             If ComboBox_Album2.Text = "" And ListBox_Recherches.SelectedIndex = 15 Then
                 ' An album listing without an album name runs no query.
+                Me.Cursor = Cursors.Default
                 Exit Sub
             End If
 
@@ -583,7 +585,7 @@ Partial Public Class Collector
 
             ElseIf ListBox_Recherches.SelectedIndex = 29 And ListBox_Pays_Lots.SelectedIndex < Val(TextBox_Nb_Pays.Text) Then
                 ' Recherche limitée aux timbres d'un pays dont la Date d'émisssion est ...
-                If Not IsDate(Numéro2) Then Exit Sub
+                If Not IsDate(Numéro2) Then Me.Cursor = Cursors.Default : Exit Sub
                 ' The text is checked with IsDate, then converted back to a string in the current
                 ' culture's short date form, without a time for a midnight value. It is compared
                 ' with the first ten characters of DateEmission, so stored dates must begin in
@@ -599,7 +601,7 @@ Partial Public Class Collector
 
             ElseIf ListBox_Recherches.SelectedIndex = 29 And ListBox_Pays_Lots.SelectedIndex >= Val(TextBox_Nb_Pays.Text) Then
                 ' Recherche limitée aux timbres d'un lot dont la Date d'émisssion est ...
-                If Not IsDate(Numéro2) Then Exit Sub
+                If Not IsDate(Numéro2) Then Me.Cursor = Cursors.Default : Exit Sub
                 ' Same date rule as the country form: the first ten characters of DateEmission
                 ' must equal the culture's short date string.
                 Numéro2 = CDate(Numéro2)
@@ -612,7 +614,7 @@ Partial Public Class Collector
 
             ElseIf ListBox_Recherches.SelectedIndex = 30 And ListBox_Pays_Lots.SelectedIndex < Val(TextBox_Nb_Pays.Text) Then
                 ' Recherche limitée aux timbres d'un pays dont la Date de retrait est ...
-                If Not IsDate(Numéro2) Then Exit Sub
+                If Not IsDate(Numéro2) Then Me.Cursor = Cursors.Default : Exit Sub
                 ' Same date rule applied to DateRetrait: the date is validated, converted back to
                 ' the culture's short date string and compared with its first ten characters.
                 Numéro2 = CDate(Numéro2)
@@ -626,7 +628,7 @@ Partial Public Class Collector
 
             ElseIf ListBox_Recherches.SelectedIndex = 30 And ListBox_Pays_Lots.SelectedIndex >= Val(TextBox_Nb_Pays.Text) Then
                 ' Recherche limitée aux timbres d'un lot dont la Date de retrait est ...
-                If Not IsDate(Numéro2) Then Exit Sub
+                If Not IsDate(Numéro2) Then Me.Cursor = Cursors.Default : Exit Sub
                 ' Same DateRetrait rule for lots. Text that is not a date runs no query.
                 Numéro2 = CDate(Numéro2)
                 If CStr(ListBox_Années.SelectedItem) <> "Toutes" Then _
