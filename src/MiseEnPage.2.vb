@@ -6,7 +6,7 @@ Partial Public Class MiseEnPage
     ''' shared TexteAlbum_Temp before the hint replaces it, so the leave handler can put it back.
     ''' </summary>
     Private Sub Liste_Textes_Enter(sender As Object, e As EventArgs) Handles Liste_Textes.Enter, Liste_Textes.MouseEnter
-        Collector.TexteAlbum_Temp = Label_ErreurTexte.Text
+        If Label_ErreurTexte.Text <> "Sélectionner un ou des TEXTE-XX." Then Collector.TexteAlbum_Temp = Label_ErreurTexte.Text
         Label_ErreurTexte.Text = "Sélectionner un ou des TEXTE-XX."
         ' The centre and vertical alignment pictures stay hidden while the list is in use.
         PictureAlignCentre.Visible = False
