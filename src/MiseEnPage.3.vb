@@ -183,14 +183,14 @@ Partial Public Class MiseEnPage
         TextBox_XYTexte.Text = Int(Val(ValX)) & "x" & Int(Val(ValY))
         If Liste_Timbres_Page.SelectedItems.Count = 1 Then
             Bouton_ModTexte_Click(Nothing, Nothing)
-        Else
+        ElseIf Liste_Textes.SelectedItems.Count = 0 Then
             Collector.TexteAlbum_Temp = Label_ErreurTexte.Text
             Label_ErreurTexte.Text = "Un seul timbre doit être sélectionné !"
         End If
 
         If Liste_Textes.SelectedItems.Count = 1 Then
             Bouton_ModTexte_Click(Nothing, Nothing)
-        Else
+        ElseIf Liste_Timbres_Page.SelectedItems.Count = 0 Then
             Collector.TexteAlbum_Temp = Label_ErreurTexte.Text
             Label_ErreurTexte.Text = "Un seul TEXTE-XX doit être sélectionné !"
         End If
