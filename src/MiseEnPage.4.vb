@@ -103,7 +103,7 @@ Partial Public Class MiseEnPage
             ' 150 and sets DeplacerWeb. Without "x", InStr returns 0 and the whole text is
             ' converted.
             X_ = InStr(1, TextBox_XYTexte.Text, "x")
-            Lot = CInt(Mid(TextBox_XYTexte.Text, X_ + 1, 20))
+            Lot = Val(Mid(TextBox_XYTexte.Text, X_ + 1, 20))
             If Lot > 150 Then
                 Collector.DeplacerWeb = True
             Else
@@ -162,7 +162,7 @@ Partial Public Class MiseEnPage
             ' _______________ Test de la valeur de Numero 2
 
             X_ = InStr(1, TextBox_XYTexte.Text, "x")
-            Lot = CInt(Mid(TextBox_XYTexte.Text, X_ + 1, 20))
+            Lot = Val(Mid(TextBox_XYTexte.Text, X_ + 1, 20))
             If Lot > 150 Then
                 Collector.DeplacerWeb = True
             Else
@@ -194,16 +194,21 @@ Partial Public Class MiseEnPage
     Private Sub TextBox_Prochain_Enter(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles TextBox_Prochain.Enter, TextBox_Prochain.MouseEnter
         ' Proposes the next name as the last list entry's two-digit suffix plus one, so "TEXTE-07"
-        ' gives "TEXTE-08". This needs a non-empty list whose last item ends in two digits. Length
-        ' 8 is "TEXTE-" plus two digits.
+        ' gives "TEXTE-08". An empty list gives "TEXTE-01"; otherwise the last item must end in two
+        ' digits. Length 8 is "TEXTE-" plus two digits.
         If Strings.Left(TextBox_Prochain.Text, 6) <> "TEXTE-" Or TextBox_Prochain.Text.Length <> 8 Then
-            TextBox_Prochain.Text = "TEXTE-" & Format(CInt(Strings.Right(CStr(Liste_Textes.Items.Item(Liste_Textes.Items.Count - 1)), 2)) + 1, "00")
+            TextBox_Prochain.Text = ProchainTexte()
         End If
-        If IsError(CInt(Strings.Right(TextBox_Prochain.Text, 2))) Or CInt(Strings.Right(TextBox_Prochain.Text, 2)) < 0 Then
-            TextBox_Prochain.Text = "TEXTE-" & Format(CInt(Strings.Right(CStr(Liste_Textes.Items.Item(Liste_Textes.Items.Count - 1)), 2)) + 1, "00")
+        If Not IsNumeric(Strings.Right(TextBox_Prochain.Text, 2)) OrElse CInt(Strings.Right(TextBox_Prochain.Text, 2)) < 0 Then
+            TextBox_Prochain.Text = ProchainTexte()
         End If
         Label_ErreurTexte.Text = Collector.TexteAlbum_Temp
     End Sub
+
+    Private Function ProchainTexte() As String
+        If Liste_Textes.Items.Count = 0 Then Return "TEXTE-01"
+        Return "TEXTE-" & Format(CInt(Strings.Right(CStr(Liste_Textes.Items.Item(Liste_Textes.Items.Count - 1)), 2)) + 1, "00")
+    End Function
 
 #End Region
 
@@ -272,8 +277,10 @@ Partial Public Class MiseEnPage
                 Coordonnée_Verticale = Mid(TextBox_XYTexte.Text, 1, Valeur - 1)
                 XY_Timbre = Mid(TextBox_XYTexte.Text, Valeur + 1, 20)
                 ' The vertical value is the part before "x", so "40x175" gives 40. An item without
-                ' "x" keeps 0 here, and 0 then becomes the minimum for the whole selection.
+                ' "x" gets the largest value here, so it never sets the minimum.
                 Min_Y(Y) = CInt(Coordonnée_Verticale)
+            Else
+                Min_Y(Y) = Integer.MaxValue
             End If
 
         Next
