@@ -14,7 +14,7 @@ Partial Public Class MiseEnPage
         ' With no position there is nothing to shift, and the hint text and TexteAlbum_Temp are
         ' left as they are.
         If TextBox_XYTexte.Text = "" Then Exit Sub
-        Dim i, j As Object
+        Dim i, j As Object, Erreur As String = ""
         Dim Nombre As Object = Liste_Timbres_Page.SelectedItems.Count
         If Liste_Timbres_Page.SelectedItems.Count = 0 Then Nombre = Liste_Textes.SelectedItems.Count
         ' Holds Nombre + 1 slots, and slot 0 is unused so the loops can run from 1. With nothing
@@ -55,7 +55,7 @@ Partial Public Class MiseEnPage
             ' is undone, so Y = 3 with step 5 stays 3.
             If Val(TexteX) <= 0 Or Val(TexteY) <= 0 Or Val(TexteX) > 210 Or Val(TexteY) > 297 Then
                 TexteY = CDbl(TexteY) + CInt(ComboBox_Pas.SelectedItem)
-                Label_ErreurTexte.Text = "Format invalide : Ordonnée minimum 5 mm"
+                Erreur = "Format invalide : Ordonnée minimum 5 mm"
                 TextBox_XYTexte.Text = TexteX & "x5"
             End If
             TextBox_XYTexte.Text = TexteX & "x" & TexteY
@@ -73,7 +73,7 @@ Partial Public Class MiseEnPage
                 Liste_Textes.SelectedIndex = Indices(i)
             End If
         Next i
-        Label_ErreurTexte.Text = ""
+        Label_ErreurTexte.Text = Erreur
         Collector.TexteAlbum_Temp = ""
         Me.Refresh()
     End Sub
@@ -94,7 +94,7 @@ Partial Public Class MiseEnPage
     ''' </summary>
     Private Sub PictureGauche_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureGauche.Click
         If TextBox_XYTexte.Text = "" Then Exit Sub
-        Dim i, j As Object
+        Dim i, j As Object, Erreur As String = ""
         Dim Nombre As Object = Liste_Timbres_Page.SelectedItems.Count
         If Liste_Timbres_Page.SelectedItems.Count = 0 Then Nombre = Liste_Textes.SelectedItems.Count
         Dim Indices(Nombre) As Integer
@@ -124,7 +124,7 @@ Partial Public Class MiseEnPage
             TexteX = CDbl(TexteX) - CInt(ComboBox_Pas.SelectedItem)
             If Val(TexteX) <= 0 Or Val(TexteY) <= 0 Or Val(TexteX) > 210 Or Val(TexteY) > 297 Then
                 TexteX = CDbl(TexteX) + CInt(ComboBox_Pas.SelectedItem)
-                Label_ErreurTexte.Text = "Format invalide : Abscisse minimum 5 mm"
+                Erreur = "Format invalide : Abscisse minimum 5 mm"
                 TextBox_XYTexte.Text = "5x" & TexteY
             End If
             TextBox_XYTexte.Text = TexteX & "x" & TexteY
@@ -139,7 +139,7 @@ Partial Public Class MiseEnPage
                 Liste_Textes.SelectedIndex = Indices(i)
             End If
         Next i
-        Label_ErreurTexte.Text = ""
+        Label_ErreurTexte.Text = Erreur
         Collector.TexteAlbum_Temp = ""
         Me.Refresh()
     End Sub
@@ -156,7 +156,7 @@ Partial Public Class MiseEnPage
     ''' </summary>
     Private Sub PictureDroite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureDroite.Click
         If TextBox_XYTexte.Text = "" Then Exit Sub
-        Dim i, j As Object
+        Dim i, j As Object, Erreur As String = ""
 
         Dim Nombre As Object = Liste_Timbres_Page.SelectedItems.Count
         If Liste_Timbres_Page.SelectedItems.Count = 0 Then Nombre = Liste_Textes.SelectedItems.Count
@@ -187,7 +187,7 @@ Partial Public Class MiseEnPage
             TexteX = CDbl(TexteX) + CInt(ComboBox_Pas.SelectedItem)
             If Val(TexteX) <= 0 Or Val(TexteY) <= 0 Or Val(TexteX) > 200 Or Val(TexteY) > 297 Then
                 TexteX = CDbl(TexteX) - CInt(ComboBox_Pas.SelectedItem)
-                Label_ErreurTexte.Text = "Format invalide : Abscisse maximum 200 mm"
+                Erreur = "Format invalide : Abscisse maximum 200 mm"
                 TextBox_XYTexte.Text = "200x" & TexteY
             End If
             TextBox_XYTexte.Text = TexteX & "x" & TexteY
@@ -202,7 +202,7 @@ Partial Public Class MiseEnPage
                 Liste_Textes.SelectedIndex = Indices(i)
             End If
         Next i
-        Label_ErreurTexte.Text = ""
+        Label_ErreurTexte.Text = Erreur
         Collector.TexteAlbum_Temp = ""
         Me.Refresh()
     End Sub
@@ -219,7 +219,7 @@ Partial Public Class MiseEnPage
     ''' </summary>
     Private Sub PictureBas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBas.Click
         If TextBox_XYTexte.Text = "" Then Exit Sub
-        Dim i, j As Object
+        Dim i, j As Object, Erreur As String = ""
 
         Dim Nombre As Object = Liste_Timbres_Page.SelectedItems.Count
         If Liste_Timbres_Page.SelectedItems.Count = 0 Then Nombre = Liste_Textes.SelectedItems.Count
@@ -250,7 +250,7 @@ Partial Public Class MiseEnPage
             TexteY = CDbl(TexteY) + CInt(ComboBox_Pas.SelectedItem)
             If Val(TexteX) <= 0 Or Val(TexteY) <= 0 Or Val(TexteX) > 210 Or Val(TexteY) > 280 Then
                 TexteY = CDbl(TexteY) - CInt(ComboBox_Pas.SelectedItem)
-                Label_ErreurTexte.Text = "Format invalide : Ordonnée maximum 280 mm"
+                Erreur = "Format invalide : Ordonnée maximum 280 mm"
                 TextBox_XYTexte.Text = TexteX & "x280"
             End If
             TextBox_XYTexte.Text = TexteX & "x" & TexteY
@@ -265,7 +265,7 @@ Partial Public Class MiseEnPage
                 Liste_Textes.SelectedIndex = Indices(i)
             End If
         Next i
-        Label_ErreurTexte.Text = ""
+        Label_ErreurTexte.Text = Erreur
         Collector.TexteAlbum_Temp = ""
         Me.Refresh()
     End Sub
