@@ -228,7 +228,7 @@ Partial Public Class MiseEnPage
         End If
         'On a trouvé la première clef libre.
         lreadconnection.Close()
-        Using Collector.BddTimbres
+        Try
             Try
                 Collector.ConnectBddTimbres = Collector.BddTimbres.BeginTransaction
                 Collector.RequeteBddTimbres.Connection = Collector.BddTimbres
@@ -247,9 +247,11 @@ Partial Public Class MiseEnPage
             Finally
                 Collector.RequeteBddTimbres.Parameters.Clear()
             End Try
-        End Using
-        Collector.BddTimbres = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
-        Collector.BddTimbres.Open()
+        Finally
+            Collector.BddTimbres.Dispose()
+            Collector.BddTimbres = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
+            Collector.BddTimbres.Open()
+        End Try
         Dim CmdTexte As OleDb.OleDbCommand = Collector.BddTimbres.CreateCommand()
         If Collector.Liste_Pays.Items.IndexOf(Collector.SauvePaysLotAlbum) <> -1 Then
             CmdTexte.CommandText = "SELECT Clef, Numero, Numero2, ValeurCouleur, Observation FROM Timbres WHERE (Pays = " + Collector.GetStringSQL(Collector.SauvePaysLotAlbum) + ") AND (Annee = 1000) AND (Lot IS NULL) AND (Page=" + Collector.GetStringSQL(Trim(Collector.ListBox_PagesAlbum.Text)) + ") ORDER BY Numero"
