@@ -73,6 +73,7 @@ Partial Public Class MiseEnPage
                     End Try
                 End Using
             Else
+                Select_Reader1.Close()
                 Dim Select_Cmd_Max As OleDbCommand = Collector.BddTimbres.CreateCommand
                 Select_Cmd_Max.CommandText = "SELECT MAX(Clef) FROM Timbres"
                 Dim Select_Reader_Max As OleDbDataReader = Select_Cmd_Max.ExecuteReader
