@@ -65,6 +65,7 @@ Partial Public Class Collector
         EMAIL_sauve_windows = TextBoxAndroidMail.Text
         ' Only an empty field is rejected; spaces pass. The text becomes part of the local file
         ' name and the FTP URI, so it must be valid in both.
+        Try
         Select Case EMAIL_sauve_windows
             Case ""
                 MsgBox("Votre E-mail d'identification MC Timbres sous Android est invalide." _
@@ -92,6 +93,7 @@ Partial Public Class Collector
 
                     'Création du fichier XML
                     Dim Fichier_Xml As StreamWriter = New StreamWriter(CStr(Chemin_Fichier_export), True, Encoding.UTF8)
+                    Try
                     Fichier_Xml.WriteLine("<?xml version=""1.0"" encoding=""utf-8""?>")
                     Fichier_Xml.WriteLine("<OBJECTS>")
                     Fichier_Xml.WriteLine("<VERSIONXML><![CDATA[1.0]]></VERSIONXML>")
@@ -337,7 +339,7 @@ Partial Public Class Collector
                                 Else
                                     Val_DateRetrait = CreerXmlTag("PARAM_05", "")
                                 End If
-                                Val_Tirage = CreerXmlTag("PARAM_06", CStr(Data_Reader_TIMBRES.GetValue(11)))            'Tirage
+                                Val_Tirage = CreerXmlTag("PARAM_06", Data_Reader_TIMBRES.GetValue(11).ToString)            'Tirage
                                 Val_Impression = CreerXmlTag("PARAM_07", Data_Reader_TIMBRES.GetValue(12).ToString)     'Impression
                                 Val_Graveur = CreerXmlTag("PARAM_08", Data_Reader_TIMBRES.GetValue(13).ToString)        'Graveur
                                 Val_Dentelure = CreerXmlTag("PARAM_09", Data_Reader_TIMBRES.GetValue(14).ToString)      'Dentelure
@@ -412,7 +414,7 @@ Partial Public Class Collector
                                 Else
                                     Val_DateRetrait = CreerXmlTag("PARAM_05", "")
                                 End If
-                                Val_Tirage = CreerXmlTag("PARAM_06", CStr(Data_Reader_TIMBRES.GetValue(11)))            'Tirage
+                                Val_Tirage = CreerXmlTag("PARAM_06", Data_Reader_TIMBRES.GetValue(11).ToString)            'Tirage
                                 Val_Impression = CreerXmlTag("PARAM_07", Data_Reader_TIMBRES.GetValue(12).ToString)     'Impression
                                 Val_Graveur = CreerXmlTag("PARAM_08", Data_Reader_TIMBRES.GetValue(13).ToString)        'Graveur
                                 Val_Dentelure = CreerXmlTag("PARAM_09", Data_Reader_TIMBRES.GetValue(14).ToString)      'Dentelure
@@ -629,15 +631,18 @@ Partial Public Class Collector
                                         Dim Flux_Image As FileStream = New FileStream(Chemin_nIMG, FileMode.Open)
                                         Dim Bmp As Bitmap = CType(Image.FromStream(Flux_Image), Bitmap)
                                         Dim lg As Long = Flux_Image.Length
-                                        Flux_Image.Close()
                                         ' Only files larger than 32768 bytes (32 KiB) are
                                         ' re-encoded through RedimImage. A file of exactly 32768
                                         ' bytes is copied unchanged.
                                         If lg > 32768 Then
-                                            Bmp = CType(RedimImage(Bmp, 320, 320), Bitmap)
-                                            Bmp.Save(Dossier_Image & "\" & nImage, ImageFormat.Jpeg)
+                                            Dim Bmp_Redim As Bitmap = CType(RedimImage(Bmp, 320, 320), Bitmap)
+                                            Bmp_Redim.Save(Dossier_Image & "\" & nImage, ImageFormat.Jpeg)
+                                            Bmp_Redim.Dispose()
                                             Bmp.Dispose()
+                                            Flux_Image.Close()
                                         Else
+                                            Bmp.Dispose()
+                                            Flux_Image.Close()
                                             File.Copy(Chemin_nIMG, Dossier_Image & "\" & nImage, True)
                                         End If
                                         ' k counts both rectos and versos placed in the temp tree;
@@ -685,9 +690,11 @@ Partial Public Class Collector
                                         If Img.Length > 32768 Then
                                             Dim Flux_Image As FileStream = New FileStream(Chemin_dIMG, FileMode.Open)
                                             Dim Bmp As Bitmap = CType(Image.FromStream(Flux_Image), Bitmap)
+                                            Dim Bmp_Redim As Bitmap = CType(RedimImage(Bmp, 320, 320), Bitmap)
+                                            Bmp_Redim.Save(Dossier_Image & "\" & dImage, ImageFormat.Jpeg)
+                                            Bmp_Redim.Dispose()
+                                            Bmp.Dispose()
                                             Flux_Image.Close()
-                                            Bmp = CType(RedimImage(Bmp, 320, 320), Bitmap)
-                                            Bmp.Save(Dossier_Image & "\" & dImage, ImageFormat.Jpeg)
                                         Else
                                             File.Copy(Chemin_dIMG, Dossier_Image & "\" & dImage, True)
                                         End If
@@ -781,6 +788,16 @@ Partial Public Class Collector
                                             ' NetworkCredential takes the user name then the
                                             ' password, so stringUserMdp must hold them in that
                                             ' order.
+                                            If PingFTP = False Then
+                                                MsgBox("L'espace de téléchargement est actuellement inaccessible." & vbCrLf _
+                                                       & "PHILA-Collector est passé automatiquement en mode" & vbCrLf _
+                                                       & "HORS CONNEXION.", vbExclamation, "Export PHILA-Collector => MC Timbres IMPOSSIBLE")
+                                                Label_Compteur_Android.Text = "Terminé"
+                                            ElseIf CheckBox_Hors_Connexion.Checked = True Then
+                                                MsgBox("PHILA-Collector est en mode HORS CONNEXION." & vbCrLf _
+                                                       & "Désactivez ce mode dans « Configurer / Options de démarrage »" & vbCrLf _
+                                                       & "puis réalisez à nouveau l'export vers MC Timbres.", vbExclamation, "Export PHILA-Collector => MC Timbres IMPOSSIBLE")
+                                            Else
                                             FtpClientUpload.Credentials = New NetworkCredential(stringUserMdp(0), stringUserMdp(1))
                                             FtpClientUpload.UploadFileAsync(New Uri(CStr(Site_ftp + "/www/public/phila/export_phila-collector_" + EMAIL_sauve_windows + ".zip")), ZipFic)
 
@@ -794,10 +811,12 @@ Partial Public Class Collector
                                                 Me.Cursor = Cursors.WaitCursor
                                                 If Onglets.SelectedIndex <> 7 Then Onglets.SelectedIndex = 7
                                             Loop
+                                            End If
                                     End Select
 
-                                    ' After the Select the label always reads "Terminé", because
-                                    ' No sets it and Yes waits for it. The ZIP is therefore
+                                    ' After the Select the label reads "Terminé" except in offline
+                                    ' mode, because No and an unreachable server set it and the
+                                    ' upload waits for it. The ZIP is therefore
                                     ' deleted unless an exception skipped this line.
                                     If Label_Compteur_Android.Text = "Terminé" And File.Exists(ZipFic) Then
                                         File.Delete(ZipFic)
@@ -837,8 +856,8 @@ Partial Public Class Collector
                                 Case MsgBoxResult.No               'Export vers internet non souhaité
                                     Label_Compteur_Android.Text = "Terminé"
                                 Case Else                           'Export vers Internet Oui
-                                    ' The reachability and offline checks exist only on this path;
-                                    ' the upload with pictures at 669 runs without them.
+                                    ' The same reachability and offline checks also guard the
+                                    ' upload with pictures.
                                     If PingFTP = False Then
                                         MsgBox("L'espace de téléchargement est actuellement inaccessible." & vbCrLf _
                                                & "PHILA-Collector est passé automatiquement en mode" & vbCrLf _
@@ -883,8 +902,12 @@ Partial Public Class Collector
                             End Try
                         End If
                     End If
+                    Finally
+                        Fichier_Xml.Dispose()
+                    End Try
                 End If
         End Select
+        Finally
 
         ' Every path past the internet test ends here, restoring the cursor, the controls and the
         ' bar.
@@ -895,6 +918,7 @@ Partial Public Class Collector
         Label_Compteur_Android.Text = "Export terminé"
         ProgressBar_Android.Value = 0
         TextBox_Erreur.Text = ""
+        End Try
     End Sub
 
 #End Region
