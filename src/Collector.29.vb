@@ -156,9 +156,10 @@ Partial Public Class Collector
                         Exit Do
                     Catch objErr
                         ' Closing a connection with a pending transaction rolls it back, so one
-                        ' failing stamp undoes every update for this year, with no message; years
+                        ' failing stamp undoes every update for this year, with a message; years
                         ' already committed stay saved and the loop carries on with the next year.
                         BddTimbres.Close()
+                        MsgBox("Année " & TableTemp_Années(NoItem).ToString & " : les timbres n'ont pas été modifiés." & vbCrLf & objErr.Message, MsgBoxStyle.Exclamation, "Timbres oblitérés par année")
                         Exit Do
                     End Try
                 Loop While 1 = 0

@@ -335,6 +335,7 @@ Private Sub Bouton_ModActivité_Click(sender As System.Object, e As System.Event
 
             Catch ex As Exception
                 BddTimbres.Close()
+                MsgBox("La modification de l'activité n'a pas pu être enregistrée." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Erreur d'enregistrement")
             End Try
 
         End Using

@@ -151,6 +151,7 @@ Partial Public Class Collector
 
                 Catch ex As Exception
                     BddTimbres.Close()
+                    MsgBox("Une erreur est intervenue lors de l'enregistrement de l'année sélectionnée. Les modifications de cette année n'ont pas été enregistrées." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Erreur d'accès à la base de données")
 
                 End Try
             End Using

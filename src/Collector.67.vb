@@ -128,6 +128,7 @@ Partial Public Class Collector
             Catch ex As Exception
 
                 BddTimbres.Close()
+                MsgBox("L'ajout à la Mancoliste n'a pas pu être enregistré." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Erreur d'enregistrement")
             End Try
         End Using
 
@@ -273,6 +274,7 @@ Partial Public Class Collector
                 Catch ex As Exception
 
                     BddTimbres.Close()
+                    MsgBox("Une erreur est intervenue lors de l'enregistrement de l'année sélectionnée. Les modifications de cette année n'ont pas été enregistrées." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Erreur d'accès à la base de données")
                 End Try
             End Using
             BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
