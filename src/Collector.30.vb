@@ -92,6 +92,7 @@ Partial Public Class Collector
         GridMofif = True
         AlbumsModif = True
 
+        Try
         Using BddTimbres
             ConnectBddTimbres = BddTimbres.BeginTransaction
             CommandeSql.Connection = BddTimbres
@@ -135,6 +136,7 @@ Partial Public Class Collector
             ConnectBddTimbres.Commit()
             BddTimbres.Close()
         End Using
+        Finally
 
         BddTimbres = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
         BddTimbres.Open()
@@ -143,6 +145,7 @@ Partial Public Class Collector
         Label_ExportMC.Visible = False
         Cursor = Cursors.Default
         Onglets.Enabled = True
+        End Try
     End Sub
 
     Private Sub ToolStripGrille_SoustraireOblitTous_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripGrille_SoustraireOblitTous.Click
@@ -157,6 +160,7 @@ Partial Public Class Collector
         GridMofif = True
         AlbumsModif = True
 
+        Try
         Using BddTimbres
             ConnectBddTimbres = BddTimbres.BeginTransaction
             CommandeSql.Connection = BddTimbres
@@ -195,6 +199,7 @@ Partial Public Class Collector
             ConnectBddTimbres.Commit()
             BddTimbres.Close()
         End Using
+        Finally
 
         BddTimbres = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
         BddTimbres.Open()
@@ -203,6 +208,7 @@ Partial Public Class Collector
         Label_ExportMC.Visible = False
         Cursor = Cursors.Default
         Onglets.Enabled = True
+        End Try
     End Sub
 
     Private Sub ToolStripGrille_AjoutOblit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripGrille_AjoutOblit.Click
