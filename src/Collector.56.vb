@@ -153,6 +153,7 @@ Partial Public Class Collector
                 Catch Ex As Exception
                     ' Gestion des erreurs 
                     BddTimbres.Close()
+                    MsgBox("Une erreur est intervenue lors de l'enregistrement de l'année sélectionnée. Les modifications de cette année n'ont pas été enregistrées." & vbCrLf & Ex.Message, MsgBoxStyle.Exclamation, "Erreur d'accès à la base de données")
 
                 End Try
             End Using
@@ -391,7 +392,7 @@ Partial Public Class Collector
 
                 NbClé = Liste_Timbres2.SelectedItems.Count - 1
                 ReDim ClésConcerneés(NbClé)
-                ReDim CléNumClé(NbClé)
+                ReDim CléNumClé(Liste_Timbres.SelectedIndices.Count - 1)
                 ' The year index is taken before the removal, so the same year can be selected
                 ' again once the lists are rebuilt.
                 IndexAnnée = Liste_Années.SelectedIndex
@@ -410,7 +411,7 @@ Partial Public Class Collector
 
                 ' Affichage des nouveaux manquants
                 SelMultiple = True
-                For NumClé = NbClé To 0 Step -1
+                For NumClé = UBound(CléNumClé) To 0 Step -1
                     Liste_Timbres.SelectedIndex = CléNumClé(NumClé)
                 Next NumClé
                 SelMultiple = False
@@ -422,7 +423,7 @@ Partial Public Class Collector
                 If Liste_Timbres2.Items.Count = 0 Then
                     Bouton = "Modifier"
                     Select_Année()
-                    For NumClé = NbClé To 0 Step -1
+                    For NumClé = UBound(CléNumClé) To 0 Step -1
                         Liste_Timbres.SelectedIndex = CléNumClé(NumClé)
                     Next NumClé
                 Else
@@ -551,7 +552,7 @@ Partial Public Class Collector
 
         ' Utilisation de la connexion à la base de données
         Using BddTimbres
-            ' On any error, Close rolls back an open transaction and the error is dropped. The
+            ' On any error, Close rolls back an open transaction and the error is reported. The
             ' caller still refreshes the lists afterwards.
             Try
 
@@ -633,6 +634,7 @@ Partial Public Class Collector
             Catch Ex As Exception
                 ' Gestion des erreurs 
                 BddTimbres.Close()
+                MsgBox("Une erreur est intervenue pendant le retrait des timbres neufs. Aucune modification n'a été enregistrée." & vbCrLf & Ex.Message, vbExclamation, "Erreur de mise à jour")
 
             End Try
 
