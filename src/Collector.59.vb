@@ -129,7 +129,7 @@ Partial Public Class Collector
                     ConnectBddTimbres.Commit()
                     BddTimbres.Close()
                 Catch ex As Exception
-                    ConnectBddTimbres.Commit()
+                    ' Closing with the transaction pending cancels this year's changes.
                     BddTimbres.Close()
                 End Try
             End Using
@@ -264,7 +264,7 @@ Partial Public Class Collector
                     ConnectBddTimbres.Commit()
                     BddTimbres.Close()
                 Catch ex As Exception
-                    ConnectBddTimbres.Commit()
+                    ' Closing with the transaction pending cancels this year's changes.
                     BddTimbres.Close()
                 End Try
             End Using
@@ -301,7 +301,7 @@ Partial Public Class Collector
         If SaveFileDialog1.FileName = "" Then Me.Refresh() : Exit Sub
         ' A name not ending in .mdb, in any letter case, has its dots removed and .mdb appended.
         If Strings.Right(SaveFileDialog1.FileName, 4).ToUpper <> ".MDB" Then
-            SaveFileDialog1.FileName = SaveFileDialog1.FileName.ToString.Replace(".", "")
+            SaveFileDialog1.FileName = Path.Combine(Path.GetDirectoryName(SaveFileDialog1.FileName), Path.GetFileName(SaveFileDialog1.FileName).Replace(".", ""))
             SaveFileDialog1.FileName &= ".mdb"
         End If
 
@@ -361,6 +361,7 @@ Partial Public Class Collector
             If File.Exists(Dossier_Appli & "\Archives\" & "Compact.mdb") Then File.Delete(Dossier_Appli & "\Archives\" & "Compact.mdb")
 
         Catch ex As Exception
+            If Not IsNothing(BddExport) Then BddExport.Close()
             MsgBox("Une erreur est intervenue pendant le processus d'enregistrement des Activités." & vbCrLf & "Caractères spéciaux incompatibles avec Microsoft MS Access." & vbCrLf & "Accès impossible à l'emplacement d'enregistrement." & vbCrLf & "Autres ... contactez le support. Merci.", MsgBoxStyle.Exclamation, "Erreur d'enregistrement des Activités")
         End Try
         BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")
