@@ -480,12 +480,12 @@ Partial Public Class Collector
             p = p & "<div id=""page" & NumeroPage.ToString & """ style=""position:absolute; left:" & CType((q + s) * dCoeff, Integer) - 100 _
                     & "px; top:" & CType(r * dCoeff, Integer) + CType(t * dCoeff, Integer) + 2 + (NumeroPage * j) & "px; width=100px; height=16px" _
                     & "z-index:11; "">" _
-                    & "<P ALIGN=right><font face=""" & sPoliceTextes & Chr(34) & "STYLE=" & Chr(34) & "font-size=" & CType(3 * dCoeff, Integer) & "px" & Chr(34) _
+                    & "<P ALIGN=right><font face=""" & sPoliceTextes & Chr(34) & "STYLE=" & Chr(34) & "font-size:" & CType(3 * dCoeff, Integer) & "px" & Chr(34) _
                     & " color=black>" & sPageNumber & "</p></font></div>"
 
             p = p & "<div id=""lien" & NumeroPage.ToString & """ style=""position:absolute; left:" & CType(q * dCoeff, Integer) _
                     & "px; top:" & CType(r * dCoeff, Integer) + CType(t * dCoeff, Integer) + 2 + (NumeroPage * j) & "px; z-index:10; "">" _
-                    & "<font face=""" & sPoliceTextes & Chr(34) & "STYLE=" & Chr(34) & "font-size=" & CType(3 * dCoeff, Integer) & "px" & Chr(34) _
+                    & "<font face=""" & sPoliceTextes & Chr(34) & "STYLE=" & Chr(34) & "font-size:" & CType(3 * dCoeff, Integer) & "px" & Chr(34) _
                     & " color=black>" & "https://www.stamp-albums.example" & "</font></div>"
 
             ' The findepage anchor sits 24 pixels above the bottom of the frame.
@@ -542,7 +542,7 @@ Partial Public Class Collector
                     & "<table>" _
                     & "<tr>" _
                     & "<td style=""padding-left: 10px; padding-right: 10px"">" _
-                    & "<font face=""" & sPoliceTextes & Chr(34) & "STYLE=" & Chr(34) & "font-size=" & CType(6 * dCoeff, Integer) & "px" & Chr(34) _
+                    & "<font face=""" & sPoliceTextes & Chr(34) & "STYLE=" & Chr(34) & "font-size:" & CType(6 * dCoeff, Integer) & "px" & Chr(34) _
                     & " color=black>" _
                     & "<b>" & UCase(sPays) & "</b>" _
                     & "</font>" _

@@ -118,7 +118,9 @@ Partial Public Class Collector
                         If ImageStream.Length > 65536 Then
                             If Not File.Exists(NomCheminMiniature & "\" & sPays2) Then
                                 'Créer et sauver la miniature (taille maxi/maxi)
-                                ImportImage = RedimImage(ImportImage, 320, 320)
+                                Dim imgOriginale As System.Drawing.Image = ImportImage
+                                ImportImage = RedimImage(imgOriginale, 320, 320)
+                                If ImportImage IsNot imgOriginale Then imgOriginale.Dispose()
                                 ImportImage.Save(NomCheminMiniature & "\" & sPays2, Imaging.ImageFormat.Jpeg)
                             End If
                             ' Image paths are relative to Dossier_Appli, where Timbre.html is
@@ -277,9 +279,9 @@ Partial Public Class Collector
                 sChaine += "<div id=""image"" style=""position:absolute; left:" + CStr(15) + "px; top:" + CStr(10 + intTitre * intLargeurPage) + "px; z-index:1; Width= 720 px; """ + ">" + _
                    "<left><table><tr>" + _
                    "<td background=Photos/BLACK.JPG><font face=" + Chr(34) + "" + sPoliceTextes + _
-                   Chr(34) + "STYLE=" + Chr(34) + "font-size=" + CStr(20) + "px" + Chr(34) + " color=white><b>" + _
+                   Chr(34) + "STYLE=" + Chr(34) + "font-size:" + CStr(20) + "px" + Chr(34) + " color=white><b>" + _
                    sNomPays + " - </b></font><font face=" + Chr(34) + sPoliceTextes + Chr(34) + _
-                   "STYLE=" + Chr(34) + "font-size=" + CStr(16) + "px" + Chr(34) + " color=white> (Page " + CStr(intTitre + 1) + "/" + CStr(NbPages) + ")</font></tr></table></left></div>"
+                   "STYLE=" + Chr(34) + "font-size:" + CStr(16) + "px" + Chr(34) + " color=white> (Page " + CStr(intTitre + 1) + "/" + CStr(NbPages) + ")</font></tr></table></left></div>"
 
                 For intImage = 1 To 8
                     For intVignette = 0 To 4
@@ -313,7 +315,7 @@ Partial Public Class Collector
                                 sChaine += "left:" + CStr(intBordure + 20) + "px; "
                                 sChaine += "top:" + CStr(intLigneTitreHeight + intColonneVigneteHeight - 50 + (intImage - 1) * intMarge + intTitre * intLargeurPage) + "px; "">"
                                 sChaine += "<b><font face=" + Chr(34) + "" + sPoliceTextes + Chr(34) + " style=" + Chr(34) + "position:absolute; "
-                                sChaine += "font-size=" + CStr(11) + "px"" color=black>"
+                                sChaine += "font-size:" + CStr(11) + "px"" color=black>"
                                 sChaine += MaxPays(0, htm_timbres) + " x" + MaxPays(7, htm_timbres)
                                 sChaine += "</font></b></div>"
                             End If
@@ -350,7 +352,7 @@ Partial Public Class Collector
             ' at the top.
             sChaine += "<div id=""image"" style=""position:absolute; left:" + CStr(15) + "px; top:" + CStr(10 + intTitre * intLargeurPage) + "px; z-index:1; Width= 720 px; """ + ">" + _
                "<left><table><tr>" + _
-               "<td background=Photos/BLACK.JPG><font face=" + Chr(34) + "" + sPoliceTextes + Chr(34) + "STYLE=" + Chr(34) + "font-size=" + CStr(20) + "px" + Chr(34) + " color=white><b>" + sNomPays + "</b></font></tr></table></left></div>"
+               "<td background=Photos/BLACK.JPG><font face=" + Chr(34) + "" + sPoliceTextes + Chr(34) + "STYLE=" + Chr(34) + "font-size:" + CStr(20) + "px" + Chr(34) + " color=white><b>" + sNomPays + "</b></font></tr></table></left></div>"
 
             For intImage = 1 To 8
                 sChaine += "<div id=""image"" style=""position:absolute; left:" + CStr(5) + "px; top:" + CStr(intLigneTitreHeight + (intMarge * (intImage - 1)) + intTitre * intLargeurPage) + "px; z-index:" + CStr((intImage) * 10) + ";" + """>"

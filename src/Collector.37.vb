@@ -155,7 +155,7 @@ Partial Public Class Collector
                 sHTMLAChargerTemp = sHTMLAChargerTemp & CInt(sY * dCoeff) + CInt(nHauteur * dCoeff) + 2 & "px; z-index:2; width=100px;'>"
             End If
             sHTMLAChargerTemp = sHTMLAChargerTemp _
-                    & "<left><font face='" & sPoliceTextes & "' STYLE='font-size=" & CInt(d2 * dCoeff) & "px' color=black>"
+                    & "<left><font face='" & sPoliceTextes & "' STYLE='font-size:" & CInt(d2 * dCoeff) & "px' color=black>"
             sHTMLAChargerTemp = sHTMLAChargerTemp _
                     & sNumero
             sHTMLAChargerTemp = sHTMLAChargerTemp _
@@ -292,7 +292,7 @@ Partial Public Class Collector
             sHTMLAChargerTemp = sHTMLAChargerTemp _
                     & "<div id='image' style='position:absolute; left:" & CInt((75 + sX) * dCoeff) & "px; top:" & CInt((sY - 1) * dCoeff) & "px; z-index:1; width= " & CInt(120 * dCoeff) & "px;'>"
             sHTMLAChargerTemp = sHTMLAChargerTemp _
-                                & "<left><font face='" & sPoliceTextes & "' STYLE=' font-size=" & CInt(d2 * dCoeff) & "px' color=black>" _
+                                & "<left><font face='" & sPoliceTextes & "' STYLE=' font-size:" & CInt(d2 * dCoeff) & "px' color=black>" _
                                 & "<b><u>" & sPays & " - " & sAnnee & "</u></b> - n° " & sNumero + " - " & sCouleur & "<br>" _
                                 & sDescription.Replace(vbCr, " ") _
                                 & "<br>" _
