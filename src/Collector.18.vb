@@ -208,7 +208,7 @@ Partial Public Class Collector
                 ' exists, and the placeholder stays when neither file exists.
                 If File.Exists(FichierPhoto_Coll_Pers_Mini) Then 'Si image non présente alors affichage de l'image "phila no image"
                     Dim FichierImageMini As FileStream 'Recherche de l'image miniature
-                    FichierImageMini = New FileStream(FichierPhoto_Coll_Pers_Mini, IO.FileMode.Open)
+                    FichierImageMini = New FileStream(FichierPhoto_Coll_Pers_Mini, IO.FileMode.Open, IO.FileAccess.Read)
                     Try
                         Using ImageLue As Image = Image.FromStream(FichierImageMini)
                             ImageReduite = New Bitmap(ImageLue)
@@ -233,7 +233,7 @@ Partial Public Class Collector
                 Else
                     If File.Exists(FichierPhoto_Coll_Pers) Then 'Si image non présente alors affichage de l'image "phila no image"
                         Dim FichierImage As FileStream 'Recherche de l'image
-                        FichierImage = New FileStream(FichierPhoto_Coll_Pers, IO.FileMode.Open)
+                        FichierImage = New FileStream(FichierPhoto_Coll_Pers, IO.FileMode.Open, IO.FileAccess.Read)
                         Try
                             Using ImageLue As Image = Image.FromStream(FichierImage)
                                 ImageReduite = New Bitmap(ImageLue)

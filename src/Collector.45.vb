@@ -256,7 +256,7 @@ Partial Public Class Collector
             ' form. Near the bottom edge it is drawn above the cursor.
             If DataGrid_Listes.CurrentCell.ColumnIndex = 19 Then PictureBox_Vignette.Left = e.X - 305
             If DataGrid_Listes.Height - e.Y < 200 Then PictureBox_Vignette.Top = e.Y + DataGrid_Listes.Top - 205
-            Dim Fichier As New FileStream(Image, FileMode.Open)
+            Dim Fichier As New FileStream(Image, FileMode.Open, FileAccess.Read)
             Try
                 PictureBox_Vignette.Image = System.Drawing.Image.FromStream(Fichier)
                 Fichier.Close()

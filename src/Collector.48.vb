@@ -223,7 +223,7 @@ Partial Public Class Collector
             End If
 
             If Fichier_Photo_Temp.ToString = "" Then Exit Sub
-            Dim file As New FileStream(Fichier_Photo_Temp, IO.FileMode.Open)
+            Dim file As New FileStream(Fichier_Photo_Temp, IO.FileMode.Open, IO.FileAccess.Read)
 
             Try
                 Dim Flux As New MemoryStream()

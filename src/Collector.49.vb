@@ -228,7 +228,10 @@ Partial Public Class Collector
             Dim myStream As FileStream = New FileStream(m_ImageFileName, FileMode.Open, FileAccess.Read)
             Dim Taille As Long
             Try
-                pbImage.Image = Image.FromStream(myStream)
+                Dim Flux As New MemoryStream()
+                myStream.CopyTo(Flux)
+                Flux.Position = 0
+                pbImage.Image = Image.FromStream(Flux)
                 Taille = myStream.Length
                 pbImage.ImageLocation = m_ImageFileName
             Finally

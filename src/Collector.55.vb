@@ -213,7 +213,7 @@ Partial Public Class Collector
             Dim Forme As New FileStream(FichierAvatar_MC, FileMode.Open)
             Dim Image As Object
             Try
-                Image = Bitmap.FromStream(Forme)
+                Image = New Bitmap(Bitmap.FromStream(Forme))
                 Forme.Close()
             Catch ex As Exception
                 Forme.Close()
@@ -250,7 +250,7 @@ Partial Public Class Collector
             SaveJPGWithCompressionSetting(bmp, FichierAvatar_MC, 90)
             Dim Forme9 As New FileStream(FichierAvatar_MC, FileMode.Open)
             Try
-                PictureBox_Avatar.BackgroundImage = System.Drawing.Image.FromStream(Forme9)
+                PictureBox_Avatar.BackgroundImage = New Bitmap(System.Drawing.Image.FromStream(Forme9))
                 Forme9.Close()
             Catch ex As Exception
                 Forme9.Close()
@@ -264,7 +264,7 @@ Partial Public Class Collector
                 If Exists(Fichier_AvatarSauve) = True Then
                     Dim Forme8 As New FileStream(Fichier_AvatarSauve, FileMode.Open)
                     Try
-                        PictureBox_Avatar.BackgroundImage = System.Drawing.Image.FromStream(Forme8)
+                        PictureBox_Avatar.BackgroundImage = New Bitmap(System.Drawing.Image.FromStream(Forme8))
                         Forme8.Close()
                     Catch ex As Exception
                         Forme8.Close()
@@ -283,7 +283,7 @@ Partial Public Class Collector
                 Dim Forme7 As New FileStream(FichierAvatar_MC, FileMode.Open)
                 Try
                     PictureBox_Accueil.BackgroundImageLayout = ImageLayout.Zoom
-                    PictureBox_Accueil.BackgroundImage = System.Drawing.Image.FromStream(Forme7)
+                    PictureBox_Accueil.BackgroundImage = New Bitmap(System.Drawing.Image.FromStream(Forme7))
                     PictureBox_Accueil.Image = My.Resources.contour_rond
                     Forme7.Close()
                 Catch ex As Exception
