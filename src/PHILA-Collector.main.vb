@@ -258,8 +258,8 @@ Partial Public Class Collector
                             T2 = CreerXmlTag("COLLECTION_T2", CStr(Data_Reader_TIMBRES.GetValue(1)))           '    Exposition oblitérée (Quantité collectée Oblitérée)
                             Val_Description = CreerXmlTag("OBJECT_DESC", Data_Reader_TIMBRES.GetValue(5).ToString)
                             Val_ValeurCouleur = CreerXmlTag("PARAM_01", Data_Reader_TIMBRES.GetValue(6).ToString)                  'ValeurCouleur
-                            Val_CoteNeuf = CreerXmlTag("PARAM_02", CStr(Data_Reader_TIMBRES.GetValue(7)))      'CoteNeuf
-                            Val_CoteOblitere = CreerXmlTag("PARAM_03", CStr(Data_Reader_TIMBRES.GetValue(8)))  'CoteOblitere
+                            Val_CoteNeuf = CreerXmlTag("PARAM_02", Data_Reader_TIMBRES.GetValue(7).ToString)      'CoteNeuf
+                            Val_CoteOblitere = CreerXmlTag("PARAM_03", Data_Reader_TIMBRES.GetValue(8).ToString)  'CoteOblitere
                             ' IsDate guards CDate, so an empty or unparsable date yields an empty
                             ' PARAM_04 tag instead of an exception.
                             If IsDate(Data_Reader_TIMBRES.GetValue(9).ToString) Then
@@ -327,8 +327,8 @@ Partial Public Class Collector
                                 Val_Numero = CreerXmlTag("OBJECT_NAME", CStr(Data_Reader_TIMBRES.GetValue(4)))        'Numéro d'objet
                                 Val_Description = CreerXmlTag("OBJECT_DESC", Data_Reader_TIMBRES.GetValue(5).ToString)
                                 Val_ValeurCouleur = CreerXmlTag("PARAM_01", Data_Reader_TIMBRES.GetValue(6).ToString)   'ValeurCouleur
-                                Val_CoteNeuf = CreerXmlTag("PARAM_02", CStr(Data_Reader_TIMBRES.GetValue(7)))           'CoteNeuf
-                                Val_CoteOblitere = CreerXmlTag("PARAM_03", CStr(Data_Reader_TIMBRES.GetValue(8)))       'CoteOblitere
+                                Val_CoteNeuf = CreerXmlTag("PARAM_02", Data_Reader_TIMBRES.GetValue(7).ToString)           'CoteNeuf
+                                Val_CoteOblitere = CreerXmlTag("PARAM_03", Data_Reader_TIMBRES.GetValue(8).ToString)       'CoteOblitere
                                 If IsDate(Data_Reader_TIMBRES.GetValue(9).ToString) Then
                                     Val_DateEmission = CreerXmlTag("PARAM_04", CDate(Data_Reader_TIMBRES.GetValue(9).ToString))        'DateEmission
                                 Else
@@ -402,8 +402,8 @@ Partial Public Class Collector
                                 Val_Numero = CreerXmlTag("OBJECT_NAME", CStr(Data_Reader_TIMBRES.GetValue(4)))         'Numéro d'objet
                                 Val_Description = CreerXmlTag("OBJECT_DESC", Data_Reader_TIMBRES.GetValue(5).ToString)
                                 Val_ValeurCouleur = CreerXmlTag("PARAM_01", Data_Reader_TIMBRES.GetValue(6).ToString)   'ValeurCouleur
-                                Val_CoteNeuf = CreerXmlTag("PARAM_02", CStr(Data_Reader_TIMBRES.GetValue(7)))           'CoteNeuf
-                                Val_CoteOblitere = CreerXmlTag("PARAM_03", CStr(Data_Reader_TIMBRES.GetValue(8)))       'CoteOblitere
+                                Val_CoteNeuf = CreerXmlTag("PARAM_02", Data_Reader_TIMBRES.GetValue(7).ToString)           'CoteNeuf
+                                Val_CoteOblitere = CreerXmlTag("PARAM_03", Data_Reader_TIMBRES.GetValue(8).ToString)       'CoteOblitere
                                 If IsDate(Data_Reader_TIMBRES.GetValue(9).ToString) Then
                                     Val_DateEmission = CreerXmlTag("PARAM_04", CDate(Data_Reader_TIMBRES.GetValue(9).ToString))        'DateEmission
                                 Else
@@ -628,7 +628,7 @@ Partial Public Class Collector
                                         ' 5, so start is 6, length is 8 and the result is
                                         ' "N12.jpg".
                                         Dim nImage As String = Mid(Chemin_nIMG, InStrRev(Chemin_nIMG, "\") + 1, Chemin_nIMG.Length - InStrRev(Chemin_nIMG, "\") + 1)
-                                        Dim Flux_Image As FileStream = New FileStream(Chemin_nIMG, FileMode.Open)
+                                        Dim Flux_Image As FileStream = New FileStream(Chemin_nIMG, FileMode.Open, FileAccess.Read)
                                         Dim Bmp As Bitmap = CType(Image.FromStream(Flux_Image), Bitmap)
                                         Dim lg As Long = Flux_Image.Length
                                         ' Only files larger than 32768 bytes (32 KiB) are
@@ -688,7 +688,7 @@ Partial Public Class Collector
                                         Dim dImage As String = Mid(Chemin_dIMG, InStrRev(Chemin_dIMG, "\") + 1, Chemin_dIMG.Length - InStrRev(Chemin_dIMG, "\") + 1)
                                         Dim Img As FileInfo = New FileInfo(Chemin_dIMG)
                                         If Img.Length > 32768 Then
-                                            Dim Flux_Image As FileStream = New FileStream(Chemin_dIMG, FileMode.Open)
+                                            Dim Flux_Image As FileStream = New FileStream(Chemin_dIMG, FileMode.Open, FileAccess.Read)
                                             Dim Bmp As Bitmap = CType(Image.FromStream(Flux_Image), Bitmap)
                                             Dim Bmp_Redim As Bitmap = CType(RedimImage(Bmp, 320, 320), Bitmap)
                                             Bmp_Redim.Save(Dossier_Image & "\" & dImage, ImageFormat.Jpeg)
