@@ -411,6 +411,7 @@ Partial Public Class Collector
                 End If
                 Bd.Close()
             Catch Errsysteme As Exception
+                TextBox_Sauve.Text = "La mise à jour des tailles de champs de Timbres.mdb a échoué : " & Errsysteme.Message
                 Bd.Close()
             End Try
 

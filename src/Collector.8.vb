@@ -531,6 +531,7 @@ Suite:
                     End If
                     db.Close()
                 Catch ex As Exception
+                    TextBox_Sauve.Text = "La mise à jour des tailles de champs de Timbres.mdb a échoué : " & ex.Message
                     db.Close()
                 End Try
 
