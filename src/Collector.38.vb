@@ -97,7 +97,7 @@ Partial Public Class Collector
             file.WriteLine("</TR>")
         Next
 
-        file.WriteLine("</HTML></HEAD>")
+        file.WriteLine("</TABLE></HTML></HEAD>")
         file.Flush()
         file.Close()
         Return FichierHTML

@@ -60,9 +60,9 @@ Partial Public Class Collector
                 Exit Sub
 
             Case Else
-                ' Any path containing "filigrane", in any case, is ignored, including the stored
+                ' Any file name containing "filigrane", in any case, is ignored, including the stored
                 ' FILIGRANE files themselves.
-                If InStr(OpenFileDialog1.FileName.ToLower, "filigrane") <> 0 Then Exit Sub
+                If InStr(IO.Path.GetFileName(OpenFileDialog1.FileName).ToLower, "filigrane") <> 0 Then Exit Sub
                 Dim Choix_Section As String = ""
 
                 ' Only the file extension is tested, so "C:\gif\a.png" gives PNG.

@@ -126,9 +126,9 @@ Partial Public Class MiseEnPage
             ' drops the multi-selection, which is why the indices were saved first.
             If Liste_Timbres_Page.SelectedItems.Count <> 0 Then Liste_Timbres_Page.ClearSelected() : Liste_Timbres_Page.SelectedIndex = Tableau_Temp(j) Else Liste_Textes.ClearSelected() : Liste_Textes.SelectedIndex = Tableau_Temp(j)
             ValX = InStr(1, TextBox_XYTexte.Text, "x")
-            ' A non-numeric Y makes CInt throw. Without an "x", the slot keeps 0, which then
-            ' becomes the minimum.
-            If ValX > 0 Then TextesX = Mid(TextBox_XYTexte.Text, 1, ValX - 1) : TextesY = Mid(TextBox_XYTexte.Text, ValX + 1, 20) : Tableau_Y(j) = CInt(TextesY)
+            ' A non-numeric Y makes CInt throw. Without an "x", the slot gets the largest value,
+            ' so it never sets the minimum.
+            If ValX > 0 Then TextesX = Mid(TextBox_XYTexte.Text, 1, ValX - 1) : TextesY = Mid(TextBox_XYTexte.Text, ValX + 1, 20) : Tableau_Y(j) = CInt(TextesY) Else Tableau_Y(j) = Integer.MaxValue
         Next
         ' Reselects the saved items while finding the minimum, so the next loop still sees a
         ' selection in the same list.
@@ -160,7 +160,7 @@ Partial Public Class MiseEnPage
         Label_ErreurTexte.Text = "Aligner par le haut."
     End Sub
     Private Sub TextBox_XYTexte_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox_XYTexte.Enter, TextBox_XYTexte.MouseEnter
-        Collector.TexteAlbum_Temp = Label_ErreurTexte.Text
+        If Label_ErreurTexte.Text <> "Positionner sur la page. Format valide XxY." Then Collector.TexteAlbum_Temp = Label_ErreurTexte.Text
         Label_ErreurTexte.Text = "Positionner sur la page. Format valide XxY."
     End Sub
     Private Sub TextBox_XYTexte_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox_XYTexte.KeyPress
