@@ -230,9 +230,16 @@ Public Class CatalogueTests
                   Fiche.TextBox_Description.Text = "Oui"
                   Répondre(MsgBoxResult.Yes)
                   Lever(Fiche.Liste_Timbres, "OnMouseEnter", EventArgs.Empty)
+                  ' Une cote retapée pour la même somme laisse en suspens la saisie d'avant.
+                  Cliquer(Fiche.Liste_Timbres, 0)
+                  Fiche.TextBox_Description.Text = "Retouche"
+                  Lever(Fiche.TextBox_CoteNeuf, "OnEnter", EventArgs.Empty)
+                  Fiche.TextBox_CoteNeuf.Text = "2,50"
+                  Répondre(MsgBoxResult.Yes)
+                  Lever(Fiche.Liste_Timbres, "OnMouseEnter", EventArgs.Empty)
               End Sub)
-        Assert.Equal(2, Vues.Where(Function(v) v.StartsWith("Enregistrer les modifications ?")).Count)
-        Assert.Equal({"1a|10c vermillon|2.5|", "2||0.0|Oui"}, Lire("SELECT Numero || '|' || IFNULL(ValeurCouleur, '') || '|' || IFNULL(CoteNeuf, '') || '|' || IFNULL(Description, '') FROM Timbres ORDER BY Clef"))
+        Assert.Equal(3, Vues.Where(Function(v) v.StartsWith("Enregistrer les modifications ?")).Count)
+        Assert.Equal({"1a|10c vermillon|2.5|Retouche", "2||0.0|Oui"}, Lire("SELECT Numero || '|' || IFNULL(ValeurCouleur, '') || '|' || IFNULL(CoteNeuf, '') || '|' || IFNULL(Description, '') FROM Timbres ORDER BY Clef"))
         Assert.True(File.Exists(Path.Combine(Photos, "N1a.jpg")))
         Assert.False(File.Exists(Path.Combine(Photos, "N1.jpg")))
     End Sub

@@ -29,10 +29,10 @@ Public Class RecherchesTests
     End Function
 
     ''' <summary>Installation neuve avec les timbres de l'essai, relancée pour que les listes les chargent, sur l'onglet Recherches.</summary>
-    Private Shared Function Démarrer() As Global.Collector.Collector
+    Private Shared Function Démarrer(Optional Autres As String = "") As Global.Collector.Collector
         Dim Fiche = Démarrer_Programme()
         SurUI(Sub() Fiche.Dispose())
-        Using c = Base(), Cde = New SqliteCommand(Timbres, c)
+        Using c = Base(), Cde = New SqliteCommand(Timbres & ";" & Autres, c)
             Cde.ExecuteNonQuery()
         End Using
         Fiche = SurUI(Function()
@@ -89,6 +89,7 @@ Public Class RecherchesTests
     Public Sub La_recherche_de_texte_ignore_les_accents_sauf_en_texte_exact()
         Dim Fiche = Démarrer()
         Lire("UPDATE Timbres SET Observation = 'Thèmes et Mots-Clés : Fleurs.' WHERE Clef = 3")
+        Lire("UPDATE Timbres SET DateEmission = '1990-05-12 00:00:00' WHERE Clef = 2")
         SurUI(Sub()
                   ' Un mot-clé choisi cherche les observations (27) ; la première ligne, vide, revient à la saisie d'un numéro (18).
                   Chercher(Fiche, "France", 0, 23)
@@ -110,8 +111,8 @@ Public Class RecherchesTests
                   Fiche.Bouton_Rechercher.PerformClick()
                   Assert.Equal("1", Numéros(Fiche))
                   Fiche.CheckBox_Texte_Exact.Checked = False
-                  ' Critères : numéro commençant par, cote inférieure à, page.
-                  For Each Cas In {(18, "A", "A 4"), (20, "1", "1 3"), (19, "12", "1 2")}
+                  ' Critères : numéro commençant par, cote inférieure à, date d'émission tapée avec des tirets, page.
+                  For Each Cas In {(18, "A", "A 4"), (20, "1", "1 3"), (29, "12-05-1990", "2"), (19, "12", "1 2")}
                       Fiche.ListBox_Recherches.SelectedIndex = Cas.Item1
                       Fiche.ComboBox_Texte_Saisi.Text = Cas.Item2
                       Fiche.Bouton_Rechercher.PerformClick()
@@ -157,7 +158,7 @@ Public Class RecherchesTests
 
     <Fact>
     Public Sub Les_saisies_et_les_comptes_de_la_grille_vont_dans_la_base()
-        Dim Fiche = Démarrer()
+        Dim Fiche = Démarrer("INSERT INTO Timbres (Numero, Annee, Description, Pays, Lot, NbTbrTotal, NbOblitere, Valeur, CoteNeuf, CoteOblitere) VALUES ('7', 2000, 'Bloc ancien', 'Monaco', 'DISPOLISTE', 0, 0, 1.5, 1, 0.5)")
         SurUI(Sub()
                   Chercher(Fiche, "France", 0, 39)
                   Saisir(Fiche, 5, 0, "2.5")
@@ -181,7 +182,11 @@ Public Class RecherchesTests
                   Fiche.ToolStripGrille_SoustraireOblitTous.PerformClick()
                   Assert.Equal("10|2", Lire("SELECT SUM(NbTbrTotal) || '|' || SUM(NbOblitere) FROM Timbres WHERE Pays = 'France'"))
                   Assert.Contains("Nb de timbres possédés : 10 dont 8 N** et 2 Obl.", Fiche.TextBox_Résultat.Text)
+                  ' Dans la DISPOLISTE, une description saisie laisse la valeur enregistrée.
+                  Chercher(Fiche, "DISPOLISTE", 0, 39)
+                  Saisir(Fiche, 4, 0, "Bloc")
               End Sub)
+        Assert.Equal("Bloc|1.5", Lire("SELECT Description || '|' || Valeur FROM Timbres WHERE Lot = 'DISPOLISTE'"))
     End Sub
 
     <Fact>
