@@ -213,6 +213,14 @@ Public Class PartageTests
             Assert.Contains("<OBJECT_NAME><![CDATA[1230]]></OBJECT_NAME>", Xml)
         End Using
         Assert.Empty(Directory.GetFiles(Path.Combine(Dossier, "Archives"), "export_phila-collector_*"))
+        ' Sans pays choisi, l'export prend aussi tous les pays.
+        File.Delete(Dépôt)
+        Répondre(MsgBoxResult.Yes, MsgBoxResult.Ok)
+        SurUI(Sub()
+                  Fiche.ComboBox_Filtrer_Exporter_MC.SelectedIndex = -1
+                  Fiche.Bouton_EXP_ANDROID.PerformClick()
+              End Sub)
+        Assert.True(File.Exists(Dépôt))
     End Sub
 
     <Fact>
