@@ -21,7 +21,7 @@ Public Class RetoucheTests
         Directory.CreateDirectory(Path.Combine(Dossier, "Photos", "France"))
         File.Copy(Timbre("N1.jpg"), Path.Combine(Dossier, "Photos", "France", "N1.jpg"), True)
         SurUI(Sub()
-                  ' Le chemin que la fiche du timbre laisse (Collector.48.vb:194).
+                  ' Le chemin que la fiche du timbre laisse (Collector.FicheImages.vb:194).
                   Fiche.GetType.GetField("Fichier_Photo_Temp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(Fiche, Dossier & "\Photos\France\N1.jpg")
                   Fiche.Onglets.SelectedTab = Fiche.TabPageRetoucher
                   Assert.Equal(New Size(600, 400), Fiche.pbImage.Image.Size)
