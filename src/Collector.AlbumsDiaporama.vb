@@ -10,17 +10,17 @@ Partial Public Class Collector
         'Procédure pour éviter de gérer les drapeaux par cases à cocher
 
         'Efface le drapeau
-        Dim Bidon As Object = Choix_Pays
-        Dim Bidon2 As Object = Choix_Lot
+        Dim Pays_Choisi As Object = Choix_Pays
+        Dim Lot_Choisi As Object = Choix_Lot
         Fichier_Drapeau1 = ""
 
-        If Bidon <> "" Then
-            Fichier_Drapeau1 = Dossier_Appli + "\Photos\Drapeaux\" + Bidon + ".bmp"
+        If Pays_Choisi <> "" Then
+            Fichier_Drapeau1 = Dossier_Appli + "\Photos\Drapeaux\" + Pays_Choisi + ".bmp"
         End If
 
         ' A non-empty Choix_Lot overrides the country path with the name shown in ComboBox_Pays.
         ' With neither value set, the path stays empty and the flag is hidden.
-        If Bidon2 <> "" Then
+        If Lot_Choisi <> "" Then
             Fichier_Drapeau1 = (Dossier_Appli & "\Photos\Drapeaux\" & ComboBox_Pays.Text & ".bmp")
         End If
 
@@ -392,8 +392,8 @@ Partial Public Class Collector
                 Dim Page As String = Trim(ListBox_PagesAlbum.Text)
                 ' The zoom slider is passed in tenths, so 38 becomes 3.8. A non-empty result is
                 ' used as the address to show.
-                Dim bidon As Object = GenerateHtmlPage(Page, ListBox_PaysAlbum.Text, cbNumerotation.Checked, cbEncadrement.Checked, cbFondNoir.Checked, cbPhotos.Checked, TrackBar1.Value / 10, cbCadre.Checked, cbGrille.Checked, cbTextes.Checked, cbZoom.Checked, cbCadreExt.Checked, cbTitre.Checked, cbPage.Checked, cbPhiligrane.Checked, cB_Valeur_Couleur.Checked, cbPerforations.Checked, cbEnNoirEtBlanc.Checked, 0)
-                If Len(bidon) > 0 Then WebBrowser_Diaporama.Navigate(New Uri(CStr(bidon)))
+                Dim Adresse_Page As Object = GenerateHtmlPage(Page, ListBox_PaysAlbum.Text, cbNumerotation.Checked, cbEncadrement.Checked, cbFondNoir.Checked, cbPhotos.Checked, TrackBar1.Value / 10, cbCadre.Checked, cbGrille.Checked, cbTextes.Checked, cbZoom.Checked, cbCadreExt.Checked, cbTitre.Checked, cbPage.Checked, cbPhiligrane.Checked, cB_Valeur_Couleur.Checked, cbPerforations.Checked, cbEnNoirEtBlanc.Checked, 0)
+                If Len(Adresse_Page) > 0 Then WebBrowser_Diaporama.Navigate(New Uri(CStr(Adresse_Page)))
                 ' The index wraps to 0 after the last entry, so the slideshow loops until it is
                 ' stopped. Entries come from IndexFeuilletés, so with a saved multi-selection only
                 ' those pages are shown.

@@ -84,8 +84,8 @@ Partial Public Class Collector
     Private Sub CalculsCotes()
         ' Récupère la somme des côtes d'une liste
         Dim SommeCoteNeufMystère As Object  ' Déclaration d'une variable de retour de requête
-        Dim ValoMystère, CoteMystère As String
-        Dim Query_Year96 As Integer
+        Dim Lot_Choisi, Pays_Choisi As String
+        Dim Année_Choisie As Integer
         Dim SqlCoteNeuf, SqlCoteTot, SommeValoMystère, SqlCoteAnnée, Count_SqlNbTbrTotal, SqlNbOblitere As OleDb.OleDbCommand ' Déclaration d'une variable de commande SQL
         Dim NbOblitere As Integer
 
@@ -96,64 +96,64 @@ Partial Public Class Collector
         SqlCoteAnnée = BddTimbres.CreateCommand
         SqlNbOblitere = BddTimbres.CreateCommand
 
-        CoteMystère = Liste_Pays.SelectedItem
-        ValoMystère = Liste_Lots_Thèmes.SelectedItem
+        Pays_Choisi = Liste_Pays.SelectedItem
+        Lot_Choisi = Liste_Lots_Thèmes.SelectedItem
 
         ' With no year selected, CInt(Nothing) gives 0, which shows the "no year" message and runs
         ' no query.
-        Query_Year96 = CInt(Liste_Années.SelectedItem)
+        Année_Choisie = CInt(Liste_Années.SelectedItem)
 
-        If Query_Year96 = 0 Then
+        If Année_Choisie = 0 Then
             Label_Titre_Année.Text = "Aucune année sélectionnée."
         Else
 
             ' Récupère la somme des côtes d'un pays
-            If CoteMystère <> "" Then
+            If Pays_Choisi <> "" Then
 
                 ' Country totals keep only rows with no Lot, so stamps filed under a theme are not
                 ' counted again under their country.
-                SqlCoteTot.CommandText = "SELECT SUM(NbTbrTotal) FROM Timbres WHERE (Pays = " + GetStringSQL(CoteMystère) _
-                + ") AND (Lot IS NULL) AND (Annee = " + CType(Query_Year96, String) + ")"
+                SqlCoteTot.CommandText = "SELECT SUM(NbTbrTotal) FROM Timbres WHERE (Pays = " + GetStringSQL(Pays_Choisi) _
+                + ") AND (Lot IS NULL) AND (Annee = " + CType(Année_Choisie, String) + ")"
 
-                SqlNbOblitere.CommandText = "SELECT SUM(NbOblitere) FROM Timbres WHERE (Pays = " + GetStringSQL(CoteMystère) _
-                + ") AND (Lot IS NULL) AND (Annee = " + CType(Query_Year96, String) + ")"
+                SqlNbOblitere.CommandText = "SELECT SUM(NbOblitere) FROM Timbres WHERE (Pays = " + GetStringSQL(Pays_Choisi) _
+                + ") AND (Lot IS NULL) AND (Annee = " + CType(Année_Choisie, String) + ")"
 
-                SqlCoteNeuf.CommandText = "SELECT SUM(CoteNeuf) FROM Timbres WHERE (Pays = " + GetStringSQL(CoteMystère) _
-                + ") AND (Lot IS NULL) AND (Annee = " + CType(Query_Year96, String) + ")" ' Calcul de la cote totale N**
+                SqlCoteNeuf.CommandText = "SELECT SUM(CoteNeuf) FROM Timbres WHERE (Pays = " + GetStringSQL(Pays_Choisi) _
+                + ") AND (Lot IS NULL) AND (Annee = " + CType(Année_Choisie, String) + ")" ' Calcul de la cote totale N**
 
                 ' Owned value counts mint copies at CoteNeuf and used copies at CoteOblitere.
                 ' Example: CoteNeuf 2.00, CoteOblitere 0.50, three copies with one used give
                 ' 2.00*2 + 0.50*1 = 4.50.
-                SqlCoteAnnée.CommandText = "SELECT SUM(CoteNeuf*(NbTbrTotal-NbOblitere)+CoteOblitere*NbOblitere) FROM Timbres WHERE (Pays = " + GetStringSQL(CoteMystère) _
-                + ") AND (Lot IS NULL) AND (Annee = " + CType(Query_Year96, String) + ")"
+                SqlCoteAnnée.CommandText = "SELECT SUM(CoteNeuf*(NbTbrTotal-NbOblitere)+CoteOblitere*NbOblitere) FROM Timbres WHERE (Pays = " + GetStringSQL(Pays_Choisi) _
+                + ") AND (Lot IS NULL) AND (Annee = " + CType(Année_Choisie, String) + ")"
 
-                SommeValoMystère.CommandText = "SELECT SUM(Valeur) FROM Timbres WHERE (Pays = " + GetStringSQL(CoteMystère) _
-                + ") AND (Lot IS NULL) AND (Annee = " + CType(Query_Year96, String) + ")"
+                SommeValoMystère.CommandText = "SELECT SUM(Valeur) FROM Timbres WHERE (Pays = " + GetStringSQL(Pays_Choisi) _
+                + ") AND (Lot IS NULL) AND (Annee = " + CType(Année_Choisie, String) + ")"
 
-                Count_SqlNbTbrTotal.CommandText = "SELECT COUNT(Clef) FROM Timbres WHERE (Pays = " + GetStringSQL(CoteMystère) _
-                + ") AND (Lot IS NULL) AND (Annee = " + CType(Query_Year96, String) + ")"
+                Count_SqlNbTbrTotal.CommandText = "SELECT COUNT(Clef) FROM Timbres WHERE (Pays = " + GetStringSQL(Pays_Choisi) _
+                + ") AND (Lot IS NULL) AND (Annee = " + CType(Année_Choisie, String) + ")"
             End If
 
             ' Récupère la somme des côtes d'un thème
-            If ValoMystère <> "" Then
+            If Lot_Choisi <> "" Then
 
-                SqlCoteTot.CommandText = "SELECT SUM(NbTbrTotal) FROM Timbres WHERE (Lot = " + GetStringSQL(ValoMystère) _
-                + ") AND (Annee = " + CType(Query_Year96, String) + ")"
+                SqlCoteTot.CommandText = "SELECT SUM(NbTbrTotal) FROM Timbres WHERE (Lot = " + GetStringSQL(Lot_Choisi) _
+                + ") AND (Annee = " + CType(Année_Choisie, String) + ")"
 
-                SqlNbOblitere.CommandText = "SELECT SUM(NbOblitere) FROM Timbres WHERE (Lot = " + GetStringSQL(ValoMystère) _
-                + ") AND (Annee = " + CType(Query_Year96, String) + ")"
+                SqlNbOblitere.CommandText = "SELECT SUM(NbOblitere) FROM Timbres WHERE (Lot = " + GetStringSQL(Lot_Choisi) _
+                + ") AND (Annee = " + CType(Année_Choisie, String) + ")"
 
-                SqlCoteNeuf.CommandText = "SELECT SUM(CoteNeuf) FROM Timbres WHERE (Lot = " + GetStringSQL(ValoMystère) _
-                + ") AND (Annee = " + CType(Query_Year96, String) + ")" ' Calcul de la cote totale N**
+                SqlCoteNeuf.CommandText = "SELECT SUM(CoteNeuf) FROM Timbres WHERE (Lot = " + GetStringSQL(Lot_Choisi) _
+                + ") AND (Annee = " + CType(Année_Choisie, String) + ")" ' Calcul de la cote totale N**
 
-                SqlCoteAnnée.CommandText = "SELECT SUM(CoteNeuf*(NbTbrTotal-NbOblitere)+CoteOblitere*NbOblitere) FROM Timbres WHERE (Lot = " + GetStringSQL(ValoMystère) _
-                + ") AND (Annee = " + CType(Query_Year96, String) + ")"
+                SqlCoteAnnée.CommandText = "SELECT SUM(CoteNeuf*(NbTbrTotal-NbOblitere)+CoteOblitere*NbOblitere) FROM Timbres WHERE (Lot = " + GetStringSQL(Lot_Choisi) _
+                + ") AND (Annee = " + CType(Année_Choisie, String) + ")"
 
-                SommeValoMystère.CommandText = "SELECT SUM(Valeur) FROM Timbres WHERE (Lot = " + GetStringSQL(ValoMystère) _
-                + ") AND (Annee = " + CType(Query_Year96, String) + ")"
+                SommeValoMystère.CommandText = "SELECT SUM(Valeur) FROM Timbres WHERE (Lot = " + GetStringSQL(Lot_Choisi) _
+                + ") AND (Annee = " + CType(Année_Choisie, String) + ")"
 
-                Count_SqlNbTbrTotal.CommandText = "SELECT COUNT(Clef) FROM Timbres WHERE (Lot = " + GetStringSQL(ValoMystère) _
-                + ") AND (Annee = " + CType(Query_Year96, String) + ")"
+                Count_SqlNbTbrTotal.CommandText = "SELECT COUNT(Clef) FROM Timbres WHERE (Lot = " + GetStringSQL(Lot_Choisi) _
+                + ") AND (Annee = " + CType(Année_Choisie, String) + ")"
 
             End If
 
@@ -194,10 +194,10 @@ Partial Public Class Collector
 
             If Query_Count = 1 Then NbTimbre = " timbre référencé" Else NbTimbre = " timbres référencés"
 
-            Label_Titre_Année.Text = "Année sélectionnée, " & CType(Query_Year96, String) & ", " & CType(Query_Count, String) & NbTimbre
+            Label_Titre_Année.Text = "Année sélectionnée, " & CType(Année_Choisie, String) & ", " & CType(Query_Count, String) & NbTimbre
             ' This sums CoteNeuf once per row, not once per copy owned, unlike the owned value
             ' below.
-            Label_CoteTot_Année.Text = "Cote totale N** de l'année " & CType(Query_Year96, String) & " : " & FormatCurrency(Return_CoteTotale, 2, TriState.UseDefault, TriState.True, TriState.True) & "."
+            Label_CoteTot_Année.Text = "Cote totale N** de l'année " & CType(Année_Choisie, String) & " : " & FormatCurrency(Return_CoteTotale, 2, TriState.UseDefault, TriState.True, TriState.True) & "."
             Label_NbTimbres_Année.Text = "Je possède " & CType(Return_NbTbrTotal, String) & " timbre(s) dont " & CType(Return_NbTbrTotal - CInt(NbOblitere), String) & " neuf(s) et " & CType(NbOblitere, String) & " oblitéré(s),"
             Label_CoteAnnée_Collection.Text = "coté(s) à " & FormatCurrency(Return_CoteAnnée, 2, TriState.UseDefault, TriState.True, TriState.True) _
                 & ", valorisé(s) à " & FormatCurrency(SommeCoteNeufMystère, 2, TriState.UseDefault, TriState.True, TriState.True) & "."

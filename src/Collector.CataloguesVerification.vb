@@ -83,23 +83,23 @@ Partial Public Class Collector
                             'Ajoute dans l'Archive d'identification des téléchargements pour cette collection.
                             If System.IO.File.Exists(Archive_TELECHARGEMENTS) = False Then
                                 Dim MyStreamW As New StreamWriter(Archive_TELECHARGEMENTS, True, System.Text.Encoding.UTF8)
-                                Dim Iw
-                                Dim valeurw
+                                Dim Nb_Pays
+                                Dim Nb_Lots
                                 Dim valeurFinaleW
 
                                 ' CInt throws on a non-numeric count, which lands in the Catch
                                 ' below. The count must not exceed the number of items in
                                 ' Liste_Pays.
-                                Iw = CInt(TextBox_Nb_Pays.Text)
-                                If Iw > 0 Then
-                                    For ind As Integer = 0 To Iw - 1
+                                Nb_Pays = CInt(TextBox_Nb_Pays.Text)
+                                If Nb_Pays > 0 Then
+                                    For ind As Integer = 0 To Nb_Pays - 1
                                         valeurFinaleW = Liste_Pays.Items(ind).ToString.ToUpper + "/0"
                                         MyStreamW.WriteLine(valeurFinaleW)
                                     Next
                                 End If
-                                valeurw = CInt(TextBox_Nb_Lots.Text)
-                                If valeurw > 0 Then
-                                    For ind As Integer = 0 To valeurw - 1
+                                Nb_Lots = CInt(TextBox_Nb_Lots.Text)
+                                If Nb_Lots > 0 Then
+                                    For ind As Integer = 0 To Nb_Lots - 1
                                         valeurFinaleW = Liste_Lots_Thèmes.Items(ind).ToString.ToUpper + "/0"
                                         MyStreamW.WriteLine(valeurFinaleW)
                                     Next

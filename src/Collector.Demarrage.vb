@@ -397,7 +397,7 @@ Partial Public Class Collector
                 ComboBox_Echelles.Text = ComboBox_Echelles.Items(sEchelle)
             Catch ex As Exception
             End Try
-            Dim Inconnu As Boolean = False
+            Dim Copie_Restaurée As Boolean = False
             While File.Exists(Dossier_Appli & "\Archives\Timbres.ini")
                 IniReader = File.OpenText(Dossier_Appli & "\Archives\Timbres.ini")
                 For lecture = 0 To 24
@@ -411,16 +411,16 @@ Partial Public Class Collector
                 If sBdd = "" Or sBdd = Nothing Then
                     Me.TopMost = True
                     IniReader.Close()
-                    If Inconnu = False Then
+                    If Copie_Restaurée = False Then
                         MsgBox("Le fichier d'initialisation est non conforme !" & vbcrlf & _
                        "PHILA-Collector va poursuivre le démarrage à partir d'une sauvegarde.", MsgBoxStyle.Exclamation, "Fichier d'initialisation non conforme")
                     End If
                     Me.TopMost = False
-                    ' The backup is copied over Timbres.ini only once per start, because Inconnu
+                    ' The backup is copied over Timbres.ini only once per start, because Copie_Restaurée
                     ' blocks a second copy.
-                    If File.Exists(Dossier_Appli & "\Archives\Copie Timbres.ini") = True And Inconnu = False Then
+                    If File.Exists(Dossier_Appli & "\Archives\Copie Timbres.ini") = True And Copie_Restaurée = False Then
                         File.Copy(Dossier_Appli & "\Archives\Copie Timbres.ini", Dossier_Appli & "\Archives\Timbres.ini", True)
-                        Inconnu = True
+                        Copie_Restaurée = True
                     Else
                         MsgBox("Le fichier d'initialisation et sa sauvegarde sont absents ou non conformes !" & vbcrlf & _
                                   "PHILA-Collector ne peut pas démarrer et doit être fermé." & vbcrlf & _
@@ -518,13 +518,13 @@ Suite:
                 Try
                     DAO.SetOption(62, 100000)
                     '*** FORCER LES TAILLES ADEQUATES DES CHAMPS DE LA TABLE TIMBRE
-                    Dim TdFD As TableDef = db.TableDefs("Timbres")
-                    Dim LFD As Integer = TdFD.Fields("Numero").Size()
+                    Dim Table_Timbres As TableDef = db.TableDefs("Timbres")
+                    Dim Taille_Numero As Integer = Table_Timbres.Fields("Numero").Size()
 
                     ' The ALTER statements run only while Numero is not 16 characters wide, so
                     ' after one successful pass they are skipped. Any failure closes the DAO
                     ' database and startup continues.
-                    If LFD <> 16 Then
+                    If Taille_Numero <> 16 Then
                         db.Execute("ALTER TABLE Timbres ALTER COLUMN Numero TEXT(16)")
                         db.Execute("ALTER TABLE Timbres ALTER COLUMN Observation MEMO")
                         db.Execute("ALTER TABLE Timbres ALTER COLUMN Description MEMO")

@@ -332,7 +332,7 @@ Partial Public Class Collector
             NewName = NewName.Replace(":", "")
             NewName = NewName.Replace("!", "")
             Dim NomBdd As Object = Trim(NewName) & ".mdb"
-            Dim NewNewName As Object = NomBdd.ToString.Replace(".mdb", "")
+            Dim Nom_Table As Object = NomBdd.ToString.Replace(".mdb", "")
 
             Me.Refresh()
 
@@ -345,7 +345,7 @@ Partial Public Class Collector
             Dim NumActivité As String = "WHERE Numero LIKE 'ACTIVITE'"
             ' The new table holds only the rows whose Numero is ACTIVITE. The copied Timbres and
             ' Bourse tables are then dropped so a single table remains. Drop errors are ignored.
-            Cmd.CommandText = "SELECT * INTO " + NewNewName + " FROM Timbres " + NumActivité
+            Cmd.CommandText = "SELECT * INTO " + Nom_Table + " FROM Timbres " + NumActivité
             Cmd.ExecuteNonQuery()
             Try
                 Cmd.CommandText = "DROP TABLE " + "Timbres"

@@ -173,10 +173,10 @@ Partial Public Class Collector
         End If
 
         'CREATION DES LIGNES
-        Dim Koto As Integer
+        Dim Ligne_Grille As Integer
         Dim Index_ligne, Index_ligne2 As Integer
         Dim Taille_Row As Double
-        Dim Pays As String
+        Dim Numero_Lu As String
         Label_ExportXLS2.Visible = True
         Label_ExportXLS2.BringToFront()
         Index_ligne2 = 0
@@ -208,12 +208,12 @@ Partial Public Class Collector
         Feuille.Rows(1).VerticalAlignment = Excel.XlVAlign.xlVAlignCenter
         Feuille.Cells(1, 11).HorizontalAlignment = Excel.XlHAlign.xlHAlignRight
 
-        For Koto = 0 To Deb
-            If DataGrid_Listes.Rows.Item(Koto).Visible = True Then
+        For Ligne_Grille = 0 To Deb
+            If DataGrid_Listes.Rows.Item(Ligne_Grille).Visible = True Then
                 ' Data starts at sheet row 4, below the title, blank and header rows. Hidden grid
                 ' rows are counted in Index_ligne2, so the exported rows have no gaps. For
                 ' example, grid row 5 with 2 hidden rows before it lands on sheet row 7.
-                Index_ligne = Koto + 4 - Index_ligne2
+                Index_ligne = Ligne_Grille + 4 - Index_ligne2
                 ' Index_ligne - 3 is the ordinal of the exported row.
                 Label_ExportXLS2.Text = Entete & Index_ligne - 3 & " sur " & _
                 P.ToString & vbCr & "(Touche « Échap » pour arrêter)"
@@ -222,10 +222,10 @@ Partial Public Class Collector
                 Else
                     Feuille.Rows(Index_ligne).RowHeight = 37.5
                 End If
-                Pays = DataGrid_Listes.Item(1, Koto).Value
-                Dim Anné As Object = DataGrid_Listes.Item(17, Koto).Value
+                Numero_Lu = DataGrid_Listes.Item(1, Ligne_Grille).Value
+                Dim Pays_Lu As Object = DataGrid_Listes.Item(17, Ligne_Grille).Value
                 ' Pictures are looked up as Photos\<grid column 17>\N<grid column 1>.jpg.
-                Dim SImage As String = Dossier_Appli + "\Photos\" + Anné + "\N" + Pays + ".jpg"
+                Dim SImage As String = Dossier_Appli + "\Photos\" + Pays_Lu + "\N" + Numero_Lu + ".jpg"
                 If Mode_Image Then
                     If File.Exists(SImage) Then
                         'Si image trouvée => la sauvegarder en JPG
@@ -265,20 +265,20 @@ Partial Public Class Collector
                 Feuille.Rows(Index_ligne).WrapText = True
                 Feuille.Rows(Index_ligne).VerticalAlignment = Excel.XlVAlign.xlVAlignCenter
                 'COMPLETER CELLULES
-                Feuille.Cells(Index_ligne, 2) = DataGrid_Listes.Item(17, Koto).Value
+                Feuille.Cells(Index_ligne, 2) = DataGrid_Listes.Item(17, Ligne_Grille).Value
                 num = 1
 
                 Do
                     ' Grid columns 1 to 13 go to sheet columns C to O. Grid column 17 goes to B
                     ' and grid column 18 goes to P.
-                    Feuille.Cells(Index_ligne, num + 2) = DataGrid_Listes.Item(num, Koto).Value
+                    Feuille.Cells(Index_ligne, num + 2) = DataGrid_Listes.Item(num, Ligne_Grille).Value
                     num += 1
                 Loop Until num > 13
                 ' Whole-column references resolve by implicit intersection to this row's G, M, H
                 ' and N cells. For example, 2.00 * 3 + 1.50 * 2 = 9.00. This formula overwrites
                 ' the grid value just written to column 15.
                 Feuille.Cells(Index_ligne, 15).Formula = "=G:G*M:M+H:H*N:N"
-                Feuille.Cells(Index_ligne, 16) = DataGrid_Listes.Item(18, Koto).Value
+                Feuille.Cells(Index_ligne, 16) = DataGrid_Listes.Item(18, Ligne_Grille).Value
                 'BORDURE BAS DE LIGNE
                 Feuille.Range("A" & Index_ligne & ":" & "P" & Index_ligne).Borders( _
                     Excel.XlBordersIndex.xlEdgeBottom).Weight = 2
@@ -300,7 +300,7 @@ Partial Public Class Collector
                 & " MS Excel pour sauvegarder le fichier.", MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, "Export MS Excel")
                 ' Setting the loop counter to its upper bound ends the For loop after this row.
                 ' Rows already written stay on the sheet.
-                If R = MsgBoxResult.No Then Koto = DataGrid_Listes.Rows.Count - 1
+                If R = MsgBoxResult.No Then Ligne_Grille = DataGrid_Listes.Rows.Count - 1
             End If
         Next
         CancelPressed = False

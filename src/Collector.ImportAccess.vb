@@ -169,7 +169,7 @@ Partial Public Class Collector
                     RequeteBddTimbres.Connection = BddTimbres : RequeteExportMC.Connection = BddTimbres : Requete1.Connection = BddTimbres
                     RequeteBddTimbres.Transaction = ConnectBddTimbres : RequeteExportMC.Transaction = ConnectBddTimbres : Requete1.Transaction = ConnectBddTimbres
                     Dim ReaderExportMC As OleDb.OleDbDataReader, ReaderExportMC1 As OleDb.OleDbDataReader
-                    Dim Température As String = "", Modèle As Integer = 0, Critère_Retrait
+                    Dim Observation_Existante As String = "", Modèle As Integer = 0, Réponse
                     Dim Debut As DateTime = Date.Now, Duree As TimeSpan, Compteur As Integer = 0, TimbreTrouvé As Boolean
                     PaysImport = ""
                     LotImport = ""
@@ -192,7 +192,7 @@ Partial Public Class Collector
                             GoTo Tb_Suivant
                         End If
                         Type_Catalogue_Télécharge = Mid(Champ(1), 2, 5)
-                        Température = ""
+                        Observation_Existante = ""
                         If ActivActu = "" Then
                             ActivActu = Mid(Champ(11), 2, Champ(11).Length - 2).Replace("''", "'")
                             PaysImport = ActivActu
@@ -207,7 +207,7 @@ Partial Public Class Collector
                             CleExporté(0) = 0
                             RequeteExportMC.CommandText = "Select Clef, Numero, Observation FROM Timbres WHERE (Numero = " & Champ(1) & ") And (Annee = " & Champ(2) & ") And (Pays = " & Champ(11) & ") And (Page= " & Champ(21) & ")"
                             ReaderExportMC = RequeteExportMC.ExecuteReader() : While ReaderExportMC.Read()
-                                CleExporté(0) = ReaderExportMC.GetValue(0) : Température = ReaderExportMC.GetValue(2).ToString
+                                CleExporté(0) = ReaderExportMC.GetValue(0) : Observation_Existante = ReaderExportMC.GetValue(2).ToString
                             End While
                             ReaderExportMC.Close()
                             NbEnregOK = NbEnregOK + 1
@@ -222,7 +222,7 @@ Partial Public Class Collector
                                     ReaderExportMC = RequeteExportMC.ExecuteReader()
                                     While ReaderExportMC.Read
                                         If ReaderExportMC.GetValue(1) = Champ(1).Replace("'", "") Then IndexExistant = ReaderExportMC.GetValue(0)
-                                        Température = ReaderExportMC.GetValue(2).ToString
+                                        Observation_Existante = ReaderExportMC.GetValue(2).ToString
                                         ReDim Preserve CleExporté(NbEnregOK)
                                         CleExporté(NbEnregOK) = IndexExistant
                                         NbEnregOK = NbEnregOK + 1
@@ -236,7 +236,7 @@ Partial Public Class Collector
                                     ReaderExportMC = RequeteExportMC.ExecuteReader()
                                     While ReaderExportMC.Read
                                         If ReaderExportMC.GetValue(1) = Champ(1).Replace("'", "") Then IndexExistant = ReaderExportMC.GetValue(0)
-                                        Température = ReaderExportMC.GetValue(2).ToString
+                                        Observation_Existante = ReaderExportMC.GetValue(2).ToString
                                         ReDim Preserve CleExporté(NbEnregOK)
                                         CleExporté(NbEnregOK) = IndexExistant
                                         NbEnregOK = NbEnregOK + 1
@@ -283,7 +283,7 @@ Partial Public Class Collector
                                         Champ(9) = "'0'"
                                     End If
                                     If Racine = "" Then
-                                        If Température = "" And Champ(10) <> "NULL" And Type_Catalogue_Télécharge <> "TEXTE" Then RequeteSQL &= ",Observation = " & Champ(10)
+                                        If Observation_Existante = "" And Champ(10) <> "NULL" And Type_Catalogue_Télécharge <> "TEXTE" Then RequeteSQL &= ",Observation = " & Champ(10)
                                         If Action_Album And Champ(10) <> "NULL" And Type_Catalogue_Télécharge = "TEXTE" Then RequeteSQL &= ",Observation = " & Champ(10)
                                     Else
                                         If Champ(10) <> "NULL" And Type_Catalogue_Télécharge <> "TEXTE" Then RequeteSQL &= ",Observation = " & Champ(10)
@@ -337,8 +337,8 @@ Tb_Suivant:
                             Label_Téléchargement.Text = "Import depuis " & Int(Duree.TotalMinutes) & " mn " & Int(Duree.TotalSeconds) - 60 * Int(Duree.TotalMinutes) & " sec"
                             If CancelPressed Then
                                 CancelPressed = False
-                                Critère_Retrait = MsgBox("Interrompre l'import des données en cours ?", vbQuestion + vbYesNo, "Import d'un Catalogue ou d'une Thématique")
-                                If Critère_Retrait = vbYes Then Exit While
+                                Réponse = MsgBox("Interrompre l'import des données en cours ?", vbQuestion + vbYesNo, "Import d'un Catalogue ou d'une Thématique")
+                                If Réponse = vbYes Then Exit While
                             End If
                         End If
                     End While

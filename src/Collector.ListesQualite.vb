@@ -25,9 +25,9 @@ Partial Public Class Collector
                     ' A key with no row makes GetValue throw, so the batch ends in the Catch
                     ' before anything is written.
                     Lecture.CommandText = "SELECT Utilisateur3, NbTbrTotal FROM Timbres WHERE Clef = " & ClésConcernés(r)
-                    Dim Ouput = Lecture.ExecuteReader() 'Lecture des données.
-                    Ouput.Read()
-                    NbTbr(r) = Ouput.GetValue(0).ToString
+                    Dim Lecteur = Lecture.ExecuteReader() 'Lecture des données.
+                    Lecteur.Read()
+                    NbTbr(r) = Lecteur.GetValue(0).ToString
                     ' Position 6 must exist for the Mid below, so a value of five characters or
                     ' fewer is replaced by the seven-character default.
                     If NbTbr(r).Length <= 5 Then 'Cette étape permet de corriger d'éventuelle erreur 
@@ -40,15 +40,15 @@ Partial Public Class Collector
                     ' A stamp whose NbTbrTotal is 0 always keeps quality "0", whatever was chosen.
                     ' An empty NbTbrTotal makes CInt throw, which ends in the Catch before any
                     ' update is written.
-                    If CInt(Ouput.GetValue(1).ToString) = 0 Then Mid(NbTbr(r), 6, 1) = "0" 'Cette ligne permet de corriger d'éventuelles erreurs
+                    If CInt(Lecteur.GetValue(1).ToString) = 0 Then Mid(NbTbr(r), 6, 1) = "0" 'Cette ligne permet de corriger d'éventuelles erreurs
                     ' The array is kept one slot ahead of r. With 3 keys it ends with indices 0 to
                     ' 3, and the last slot is never written.
                     ReDim Preserve NbTbr(r + 1)
                     ' Only the first key's total is kept. It decides at the end whether the
                     ' quality boxes fall back to index 0.
-                    If r = 0 Then NombreTbr = Val(Ouput.GetValue(1).ToString)
+                    If r = 0 Then NombreTbr = Val(Lecteur.GetValue(1).ToString)
                     ' The reader is closed before the next ExecuteReader on the same command.
-                    Ouput.Close()
+                    Lecteur.Close()
                 Next
                 ConnectBddTimbres = BddTimbres.BeginTransaction()
                 RequeteBddTimbres.Connection = BddTimbres
@@ -99,9 +99,9 @@ Partial Public Class Collector
                 Dim Lecture = BddTimbres.CreateCommand() 'Permet de lire sur les châmps utilisateurs.
                 For r = 0 To DernièreClé
                     Lecture.CommandText = "SELECT Utilisateur3 FROM Timbres WHERE Clef = " & ClésConcernés(r)
-                    Dim Ouput = Lecture.ExecuteReader() 'Lecture des données.
-                    Ouput.Read()
-                    NbTbr(r) = Ouput.GetValue(0).ToString
+                    Dim Lecteur = Lecture.ExecuteReader() 'Lecture des données.
+                    Lecteur.Read()
+                    NbTbr(r) = Lecteur.GetValue(0).ToString
                     If NbTbr(r).Length <= 5 Then 'Cette étape permet de corriger d'éventuelle erreur 
                         NbTbr(r) = "XXXXQ0X"
                     End If
@@ -130,7 +130,7 @@ Partial Public Class Collector
                         End If
                     End If
                     ReDim Preserve NbTbr(r + 1)
-                    Ouput.Close()
+                    Lecteur.Close()
                 Next
                 ConnectBddTimbres = BddTimbres.BeginTransaction()
                 RequeteBddTimbres.Connection = BddTimbres
@@ -183,15 +183,15 @@ Partial Public Class Collector
                 Dim Lecture = BddTimbres.CreateCommand() 'Permet de lire sur les cases Nb neuf, Nb oblitéré et Nb total.
                 For r = 0 To DernièreClé
                     Lecture.CommandText = "SELECT CoteNeuf, CoteOblitere, NbTbrTotal, NbOblitere FROM Timbres WHERE Clef = " & ClésConcernés(r)
-                    Dim Ouput = Lecture.ExecuteReader() 'Lecture des données.
-                    Ouput.Read()
+                    Dim Lecteur = Lecture.ExecuteReader() 'Lecture des données.
+                    Lecteur.Read()
                     ' Mint copies are the total minus the used ones. With CoteNeuf 10, NbTbrTotal
                     ' 5, NbOblitere 2, CoteOblitere 4 and rates 0.8 and 0.5, the result is 10 × 3
                     ' × 0.8 + 4 × 2 × 0.5 = 28. A null column makes this throw, and the batch ends
                     ' in the Catch.
-                    Valeurs(r) = Ouput(0) * (Ouput(2) - Ouput(3)) * NeufConsidéré + Ouput(1) * Ouput(3) * OblitéréConsidéré
+                    Valeurs(r) = Lecteur(0) * (Lecteur(2) - Lecteur(3)) * NeufConsidéré + Lecteur(1) * Lecteur(3) * OblitéréConsidéré
                     ReDim Preserve Valeurs(r + 1)
-                    Ouput.Close()
+                    Lecteur.Close()
                 Next
                 ConnectBddTimbres = BddTimbres.BeginTransaction()
                 RequeteBddTimbres.Connection = BddTimbres

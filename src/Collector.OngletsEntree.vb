@@ -315,7 +315,7 @@ Partial Public Class Collector
         If IsNothing(Pays_lu) Then Pays_lu = ""
         If IsNothing(Année_lue) Then Année_lue = ""
         If IsNothing(Page_lue) Then Page_lue = ""
-        Dim Resperçu As Boolean = False
+        Dim Listes_Modifiées As Boolean = False
 
 
         If Liste_Pays.Items.Count = 0 And Liste_Lots_Thèmes.Items.Count = 0 Then
@@ -328,14 +328,14 @@ Partial Public Class Collector
         'SI LE NOMBRE DE PAYS EST SUPERIEUR À 0
         For Each Pays In Liste_Pays.Items
             If ListBox_PaysAlbum.Items.IndexOf(Pays) = -1 Then 'S'IL EXISTE UN PAYS DOUBLON
-                Resperçu = True
+                Listes_Modifiées = True
                 Effacer_Albums()
                 Exit For
             End If
         Next
         For Each Pays In Liste_Lots_Thèmes.Items '...OU UN LOT OU UN THÈME DOUBLON
             If ListBox_PaysAlbum.Items.IndexOf(Pays) = -1 Then
-                Resperçu = True
+                Listes_Modifiées = True
                 Effacer_Albums()
                 Exit For
             End If
@@ -343,7 +343,7 @@ Partial Public Class Collector
         For Each Pays In ListBox_PaysAlbum.Items '...OU UN PAYS OU UN LOT OU UN THÈME SUPPRIMÉ
             If Liste_Pays.Items.IndexOf(Pays) = -1 Then
                 If Liste_Lots_Thèmes.Items.IndexOf(Pays) = -1 Then
-                    Resperçu = True
+                    Listes_Modifiées = True
                     Effacer_Albums()
                     Exit For
                 End If
@@ -351,7 +351,7 @@ Partial Public Class Collector
         Next
         ' When nothing changed and no country is selected, the first country and first year are
         ' selected.
-        If Resperçu = False And ListBox_PaysAlbum.Items.Count > 0 And ListBox_PaysAlbum.SelectedItem = "" Then 'si un élément a été rajouté
+        If Listes_Modifiées = False And ListBox_PaysAlbum.Items.Count > 0 And ListBox_PaysAlbum.SelectedItem = "" Then 'si un élément a été rajouté
             ListBox_PaysAlbum.SelectedIndex = 0
             ListBox_AnnéesAlbum.SelectedIndex = 0
         End If

@@ -234,8 +234,8 @@ Partial Public Class Collector
         Dim i As Integer
         Dim j As Object
         Dim CollectionE As Object
-        Dim rlt As Object
-        Dim Srch As String
+        Dim Année_Fichier As Object
+        Dim Ligne_Csv As String
         Dim baseName, V As Object
         Dim Zc, Zp As String
         Dim Tablo() As String
@@ -258,8 +258,8 @@ Partial Public Class Collector
 
         SaveFileDialog1.InitialDirectory = Dossier_Appli & "\Archives\"
 
-        rlt = ListBox_Années.SelectedItem.ToString.Replace("Toutes", "")
-        Zc = Trim(CollectionE.ToString.Replace("'", "").Replace(" ", "_").Replace(",", "").Replace(";", "") + "_" + rlt + "_" + FormatDateTime(Today, DateFormat.ShortDate).Replace("/", "_") + ".txt")
+        Année_Fichier = ListBox_Années.SelectedItem.ToString.Replace("Toutes", "")
+        Zc = Trim(CollectionE.ToString.Replace("'", "").Replace(" ", "_").Replace(",", "").Replace(";", "") + "_" + Année_Fichier + "_" + FormatDateTime(Today, DateFormat.ShortDate).Replace("/", "_") + ".txt")
         ' An empty year leaves "__" in the name, and it is collapsed once here.
         Zc = Zc.Replace("__", "_")
         SaveFileDialog1.FileName = Zc
@@ -348,26 +348,26 @@ Partial Public Class Collector
                 If Tablo(i).ToString <> "" Then StreamWriteurCsv.WriteLine(Tablo(i))
             Next i
             StreamWriteurCsv.WriteLine("")
-            Srch = "Pays§Thématique§"
+            Ligne_Csv = "Pays§Thématique§"
             ' The header order must match the rows below: column 17, column 20, columns 1 to
             ' ColumnCount-8, then column 18.
             For V = 1 To DataGrid_Listes.ColumnCount - 8
-                Srch = Srch & CStr(DataGrid_Listes.Columns.Item(V).HeaderText) & "§"
+                Ligne_Csv = Ligne_Csv & CStr(DataGrid_Listes.Columns.Item(V).HeaderText) & "§"
             Next V
-            Srch = Srch & DataGrid_Listes.Columns.Item(18).HeaderText
-            StreamWriteurCsv.WriteLine(Srch)
+            Ligne_Csv = Ligne_Csv & DataGrid_Listes.Columns.Item(18).HeaderText
+            StreamWriteurCsv.WriteLine(Ligne_Csv)
 
             For i = 0 To DataGrid_Listes.RowCount - 1
                 ' Rows hidden by the current filter are not exported.
                 If DataGrid_Listes.Rows(i).Visible = True Then
-                    Srch = DataGrid_Listes.Item(17, i).Value.ToString & "§" & DataGrid_Listes.Item(20, i).Value.ToString & "§"
+                    Ligne_Csv = DataGrid_Listes.Item(17, i).Value.ToString & "§" & DataGrid_Listes.Item(20, i).Value.ToString & "§"
                     For V = 1 To DataGrid_Listes.ColumnCount - 8
                         ' "§" and line breaks in values become spaces, so each row stays on one
                         ' line with the same number of fields as the header.
-                        Srch = Srch & DataGrid_Listes.Item(V, i).Value.ToString.Replace("§", " ").Replace(vbCrLf, " ").Replace(vbLf, " ") & "§"
+                        Ligne_Csv = Ligne_Csv & DataGrid_Listes.Item(V, i).Value.ToString.Replace("§", " ").Replace(vbCrLf, " ").Replace(vbLf, " ") & "§"
                     Next V
 
-                    StreamWriteurCsv.WriteLine(Srch & DataGrid_Listes.Item(18, i).Value.ToString.Replace("§", " ").Replace(vbCrLf, " ").Replace(vbLf, " "))
+                    StreamWriteurCsv.WriteLine(Ligne_Csv & DataGrid_Listes.Item(18, i).Value.ToString.Replace("§", " ").Replace(vbCrLf, " ").Replace(vbLf, " "))
 
                 End If
 
@@ -401,7 +401,7 @@ Partial Public Class Collector
     Private Sub Bouton_Exportcsv_MouseEnter(sender As Object, e As EventArgs) Handles Bouton_Exportcsv.MouseEnter
 
         Dim annes As Object
-        Dim fil, Srch As String
+        Dim fil, Année_Max As String
 
         ' The text is saved before this handler replaces it with the export prompt.
         Texte_Temp2 = TextBox_Résultat.Text
@@ -424,11 +424,11 @@ Partial Public Class Collector
         Else
             ' Years are compared as strings from "1800". This orders correctly only for four-digit
             ' years, e.g. "1950" and "1962" give "1962".
-            Srch = "1800"
+            Année_Max = "1800"
             For Each i As String In ListBox_Années.SelectedItems
-                If i > Srch Then Srch = i
+                If i > Année_Max Then Année_Max = i
             Next i
-            annes = CStr(ListBox_Années.SelectedItem) & " à " & Srch
+            annes = CStr(ListBox_Années.SelectedItem) & " à " & Année_Max
         End If
         fil = ComboBox_Album2.Text
         If ListBox_Recherches.SelectedIndex = 15 Then 'X vignettes d'un album

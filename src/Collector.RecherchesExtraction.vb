@@ -126,11 +126,11 @@ Partial Public Class Collector
             DataGrid_Listes.RowCount = i + 1
 
             DataGrid_Listes.Item(0, i).Value = TbrPhila2.GetValue(0) 'Table Données - SendNoPhilanum
-            Dim Millésime As String
+            Dim Numero_Lu As String
             ' GetString needs non-null text in column 1. This value also names the picture files
             ' below.
-            Millésime = TbrPhila2.GetString(1) 'Table Données - Année
-            DataGrid_Listes.Item(1, i).Value = Millésime 'Table Pays - Pays
+            Numero_Lu = TbrPhila2.GetString(1) 'Table Données - Numero
+            DataGrid_Listes.Item(1, i).Value = Numero_Lu 'Table Données - Numero
             DataGrid_Listes.Item(2, i).Value = TbrPhila2.GetValue(2) 'Table Données - Annee
             DataGrid_Listes.Item(3, i).Value = TbrPhila2.GetValue(3).ToString 'Table Données - Valeur + couleur 
             DataGrid_Listes.Item(3, i).ReadOnly = False
@@ -183,13 +183,13 @@ Partial Public Class Collector
             ValeurTbrPays_Select = (TbrPhila2.GetValue(7) - TbrPhila2.GetValue(8)) * TbrPhila2.GetValue(5) + TbrPhila2.GetValue(6) * TbrPhila2.GetValue(8) 'Valeur des timbres du pays sélectionné
             PrixTbrPays_Select = (TbrPhila2.GetValue(12)) 'Prix d'achat des timbres du pays sélectionné
             DataGrid_Listes.Item(13, i).Value = CDec(ValeurTbrPays_Select) 'Valeur des timbres du pays sélectionné
-            Dim Annee_ As String, SendNoPhila_ As String
-            Annee_ = TbrPhila2.GetValue(14).ToString
-            SendNoPhila_ = TbrPhila2.GetValue(15).ToString
-            DataGrid_Listes.Item(17, i).Value = Annee_ 'Champ invisible : Année
+            Dim Pays_Lu As String, Lot_Lu As String
+            Pays_Lu = TbrPhila2.GetValue(14).ToString
+            Lot_Lu = TbrPhila2.GetValue(15).ToString
+            DataGrid_Listes.Item(17, i).Value = Pays_Lu 'Champ invisible : Pays
             DataGrid_Listes.Item(18, i).ReadOnly = False
             DataGrid_Listes.Item(18, i).Value = TbrPhila2.GetValue(16).ToString 'Variété / cadre
-            DataGrid_Listes.Item(20, i).Value = SendNoPhila_  'Numéro PHILA du timbre de la collection personnelle
+            DataGrid_Listes.Item(20, i).Value = Lot_Lu  'Numéro PHILA du timbre de la collection personnelle
             Dim FichierPhoto_Coll_Pers As String
             Dim ImageReduite As Bitmap
             Dim Résultat_Ratio As Double
@@ -201,9 +201,9 @@ Partial Public Class Collector
                 ImageReduite = My.Resources.phila_no_picture
                 Largeur = 64 : Hauteur = 64
 
-                FichierPhoto_Coll_Pers = Dossier_Appli & "\Photos\" & Annee_ & "\N" & Millésime & ".jpg" 'Recherche de l'image principale
+                FichierPhoto_Coll_Pers = Dossier_Appli & "\Photos\" & Pays_Lu & "\N" & Numero_Lu & ".jpg" 'Recherche de l'image principale
                 Dim FichierPhoto_Coll_Pers_Mini As String
-                FichierPhoto_Coll_Pers_Mini = Dossier_Appli & "\Miniatures\" & Annee_ & "\N" & Millésime & ".jpg" 'Recherche de l'image miniature
+                FichierPhoto_Coll_Pers_Mini = Dossier_Appli & "\Miniatures\" & Pays_Lu & "\N" & Numero_Lu & ".jpg" 'Recherche de l'image miniature
                 ' The miniature is preferred. The full image is read only when no miniature
                 ' exists, and the placeholder stays when neither file exists.
                 If File.Exists(FichierPhoto_Coll_Pers_Mini) Then 'Si image non présente alors affichage de l'image "phila no image"
@@ -278,7 +278,7 @@ Partial Public Class Collector
                 ' the Escape key can set CancelPressed and the progress label can repaint.
                 Application.DoEvents()
                 If CheckBox_Rech_Photos_Checked Then
-                    Label_ExportMC.Text = vbCrLf & "Extraction de l'enregistrement " & CStr(i) & " sur " & CStr(k_select) & vbCrLf & "Traitement de l'image N" & Millésime & ".jpg" & vbCrLf & "(Touche « Échap » pour arrêter)"
+                    Label_ExportMC.Text = vbCrLf & "Extraction de l'enregistrement " & CStr(i) & " sur " & CStr(k_select) & vbCrLf & "Traitement de l'image N" & Numero_Lu & ".jpg" & vbCrLf & "(Touche « Échap » pour arrêter)"
                 Else
                     Label_ExportMC.Text = vbCrLf & "Extraction de l'enregistrement " & CStr(i) & " sur " & CStr(k_select) & vbCrLf & "(Touche « Échap » pour arrêter)"
                 End If

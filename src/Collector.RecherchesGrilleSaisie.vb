@@ -76,36 +76,36 @@ Partial Public Class Collector
                 If CptChamp = 5 Then 'CoteNeuf
                     GridMofif = True
                     AlbumsModif = True
-                    Dim SGSM = DataGrid_Listes.CurrentCell.Value
+                    Dim Saisie = DataGrid_Listes.CurrentCell.Value
                     ' A typed dot becomes a comma so the value parses with a comma decimal
                     ' separator. Non-numeric or negative input is stored as 0.
-                    SGSM = SGSM.ToString.Replace(".", ",")
-                    If Not IsNumeric(SGSM) Then SGSM = 0
-                    If SGSM < 0 Then SGSM = 0
-                    Champ(2) = GetDoubleSQL(SGSM)
-                    DataGrid_Listes.CurrentCell.Value = CDec(SGSM)
+                    Saisie = Saisie.ToString.Replace(".", ",")
+                    If Not IsNumeric(Saisie) Then Saisie = 0
+                    If Saisie < 0 Then Saisie = 0
+                    Champ(2) = GetDoubleSQL(Saisie)
+                    DataGrid_Listes.CurrentCell.Value = CDec(Saisie)
                     Requete.CommandText = "UPDATE Timbres SET CoteNeuf = " & Champ(2) & " WHERE Clef = " & Str(Clef_Lue)
                 End If
                 If CptChamp = 6 Then 'CoteOblitere
                     GridMofif = True
                     AlbumsModif = True
-                    Dim SGSM = DataGrid_Listes.CurrentCell.Value
-                    SGSM = SGSM.ToString.Replace(".", ",")
-                    If Not IsNumeric(SGSM) Then SGSM = 0
-                    If SGSM < 0 Then SGSM = 0
-                    Champ(2) = GetDoubleSQL(SGSM)
-                    DataGrid_Listes.CurrentCell.Value = CDec(SGSM)
+                    Dim Saisie = DataGrid_Listes.CurrentCell.Value
+                    Saisie = Saisie.ToString.Replace(".", ",")
+                    If Not IsNumeric(Saisie) Then Saisie = 0
+                    If Saisie < 0 Then Saisie = 0
+                    Champ(2) = GetDoubleSQL(Saisie)
+                    DataGrid_Listes.CurrentCell.Value = CDec(Saisie)
                     Requete.CommandText = "UPDATE Timbres SET CoteOblitere = " & Champ(2) & " WHERE Clef = " & Str(Clef_Lue)
                 End If
                 If CptChamp = 7 Then 'Valeur
                     GridMofif = True
                     AlbumsModif = True
-                    Dim SGSM = DataGrid_Listes.CurrentCell.Value
-                    SGSM = SGSM.ToString.Replace(".", ",")
-                    If Not IsNumeric(SGSM) Then SGSM = 0
-                    If SGSM < 0 Then SGSM = 0
-                    Champ(2) = GetDoubleSQL(SGSM)
-                    DataGrid_Listes.CurrentCell.Value = CDec(SGSM)
+                    Dim Saisie = DataGrid_Listes.CurrentCell.Value
+                    Saisie = Saisie.ToString.Replace(".", ",")
+                    If Not IsNumeric(Saisie) Then Saisie = 0
+                    If Saisie < 0 Then Saisie = 0
+                    Champ(2) = GetDoubleSQL(Saisie)
+                    DataGrid_Listes.CurrentCell.Value = CDec(Saisie)
                     Requete.CommandText = "UPDATE Timbres SET Valeur = " & Champ(2) & " WHERE Clef = " & Str(Clef_Lue)
                 End If
                 If CptChamp = 8 Then 'Page
@@ -164,18 +164,18 @@ Partial Public Class Collector
                 If CptChamp = 11 Then 'NbNeuf
                     GridMofif = True
                     AlbumsModif = True
-                    ' Ligncour holds the column index of the other quantity column and Colcour the
-                    ' row index.
-                    Dim Ligncour = DataGrid_Listes.CurrentCell.ColumnIndex + 1
-                    Dim Colcour = DataGrid_Listes.CurrentCell.RowIndex
-                    Dim SGSM = DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",").Replace("&", "")
+                    ' Col_Autre holds the column index of the other quantity column and Ligne_Cour
+                    ' the row index.
+                    Dim Col_Autre = DataGrid_Listes.CurrentCell.ColumnIndex + 1
+                    Dim Ligne_Cour = DataGrid_Listes.CurrentCell.RowIndex
+                    Dim Saisie = DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",").Replace("&", "")
                     ' Quantities are whole numbers. The comma stops Val, so "3.7" is saved as 3.
                     ' Zero or negative input gives 0 and is shown in red, otherwise in green.
-                    If Val(SGSM) <= 0 Then Champ(2) = "0" : DataGrid_Listes.CurrentCell.Value = 0 Else Champ(2) = Fix(Val(DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",")))
-                    Champ(3) = Fix(Val(CStr(DataGrid_Listes(Ligncour, Colcour).Value.ToString.Replace(".", ","))))
+                    If Val(Saisie) <= 0 Then Champ(2) = "0" : DataGrid_Listes.CurrentCell.Value = 0 Else Champ(2) = Fix(Val(DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",")))
+                    Champ(3) = Fix(Val(CStr(DataGrid_Listes(Col_Autre, Ligne_Cour).Value.ToString.Replace(".", ","))))
                     DataGrid_Listes.CurrentCell.Value = CDec(Champ(2)) 'NbNeuf
-                    DataGrid_Listes(Ligncour, Colcour).Value = CDec(Champ(3)) 'NbOblitere
-                    If Champ(2) = "0" Then DataGrid_Listes(11, Colcour).Style.ForeColor = Color.Red Else DataGrid_Listes(11, Colcour).Style.ForeColor = Color.Green
+                    DataGrid_Listes(Col_Autre, Ligne_Cour).Value = CDec(Champ(3)) 'NbOblitere
+                    If Champ(2) = "0" Then DataGrid_Listes(11, Ligne_Cour).Style.ForeColor = Color.Red Else DataGrid_Listes(11, Ligne_Cour).Style.ForeColor = Color.Green
                     ' Total is the sum of both counts. Valeur is each count times its price, so 2
                     ' at 1.5 plus 3 at 0.5 gives 4.5.
                     Dim Total As Object = Val(Champ(3)) + Val(Champ(2))
@@ -185,14 +185,14 @@ Partial Public Class Collector
                 If CptChamp = 12 Then 'NbOblitere
                     GridMofif = True
                     AlbumsModif = True
-                    Dim Ligncour = DataGrid_Listes.CurrentCell.ColumnIndex - 1
-                    Dim Colcour = DataGrid_Listes.CurrentCell.RowIndex
-                    Dim SGSM = DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",").Replace("&", "")
-                    If Val(SGSM) <= 0 Then Champ(2) = "0" : DataGrid_Listes.CurrentCell.Value = 0 Else Champ(2) = Fix(Val(DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",")))
-                    Champ(3) = Fix(Val(CStr(DataGrid_Listes(Ligncour, Colcour).Value.ToString.Replace(".", ","))))
+                    Dim Col_Autre = DataGrid_Listes.CurrentCell.ColumnIndex - 1
+                    Dim Ligne_Cour = DataGrid_Listes.CurrentCell.RowIndex
+                    Dim Saisie = DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",").Replace("&", "")
+                    If Val(Saisie) <= 0 Then Champ(2) = "0" : DataGrid_Listes.CurrentCell.Value = 0 Else Champ(2) = Fix(Val(DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",")))
+                    Champ(3) = Fix(Val(CStr(DataGrid_Listes(Col_Autre, Ligne_Cour).Value.ToString.Replace(".", ","))))
                     DataGrid_Listes.CurrentCell.Value = CDec(Champ(2)) 'NbOblitere
-                    DataGrid_Listes(Ligncour, Colcour).Value = CDec(Champ(3)) 'NbNeuf
-                    If Champ(2) = "0" Then DataGrid_Listes(12, Colcour).Style.ForeColor = Color.Red Else DataGrid_Listes(12, Colcour).Style.ForeColor = Color.Green
+                    DataGrid_Listes(Col_Autre, Ligne_Cour).Value = CDec(Champ(3)) 'NbNeuf
+                    If Champ(2) = "0" Then DataGrid_Listes(12, Ligne_Cour).Style.ForeColor = Color.Red Else DataGrid_Listes(12, Ligne_Cour).Style.ForeColor = Color.Green
                     Dim Total As Object = Val(Champ(3)) + Val(Champ(2))
                     Valeur = Val(Champ(3)) * CoteNeuf + Val(Champ(2)) * CoteOblitere
                     Requete.CommandText = "UPDATE Timbres SET NbOblitere = " & Champ(2) & ", NbTbrTotal = " & CStr(Total) & " WHERE Clef = " & Str(Clef_Lue)

@@ -862,16 +862,16 @@ Partial Public Class Collector
             End If
             Extraire_Recherche()
             '19/05/2020
-            Dim R35 As Object = DataGrid_Listes.Rows.Count
-            NbSansImage = R35
-            If R35 <> 0 Then
+            Dim NbLignes As Object = DataGrid_Listes.Rows.Count
+            NbSansImage = NbLignes
+            If NbLignes <> 0 Then
                 ' The grid stays hidden while rows are hidden one by one. It is shown again after
                 ' the loop.
                 DataGrid_Listes.Visible = False
                 ' Over 50 rows, the three lists are disabled and the progress label is shown while
                 ' the loop runs with DoEvents. They are enabled again after the loop in every
                 ' case.
-                If R35 > 50 Then
+                If NbLignes > 50 Then
                     Label_ExportMC.Enabled = True
                     Label_ExportMC.Visible = True
                     ListBox_Pays_Lots.Enabled = False
@@ -879,15 +879,15 @@ Partial Public Class Collector
                     ListBox_Recherches.Enabled = False
                 End If
                 Dim Count As Integer
-                Dim Annee, Numero, Chaine As String
-                For Count = 1 To R35
-                    ' Column 17 is read as the year and column 1 as the number. Both are joined
-                    ' into the path as text.
-                    Annee = DataGrid_Listes.Item(17, Count - 1).Value
+                Dim Pays_Lu, Numero, Chaine As String
+                For Count = 1 To NbLignes
+                    ' Column 17 is read as the country and column 1 as the number. Both are
+                    ' joined into the path as text.
+                    Pays_Lu = DataGrid_Listes.Item(17, Count - 1).Value
                     Numero = DataGrid_Listes.Item(1, Count - 1).Value
-                    ' Picture path is Dossier_Appli\Photos\<year>\N<number>.jpg. Example: year
-                    ' 1960 and number 1230 give ...\Photos\1960\N1230.jpg.
-                    Chaine = Dossier_Appli + "\Photos\" + Annee + "\" + "N" + Numero + ".jpg"
+                    ' Picture path is Dossier_Appli\Photos\<country>\N<number>.jpg. Example:
+                    ' country FRANCE and number 1230 give ...\Photos\FRANCE\N1230.jpg.
+                    Chaine = Dossier_Appli + "\Photos\" + Pays_Lu + "\" + "N" + Numero + ".jpg"
                     If Not File.Exists(Chaine) Then
                         DataGrid_Listes.Rows(Count - 1).Visible = False
                         NbSansImage -= 1
@@ -960,13 +960,13 @@ Partial Public Class Collector
             End If
             Extraire_Recherche()
             '19/05/2020
-            Dim R36 As Object = DataGrid_Listes.Rows.Count
-            ' Same picture filter for a lot. The year and number still come from grid columns 17
+            Dim NbLignes As Object = DataGrid_Listes.Rows.Count
+            ' Same picture filter for a lot. The country and number still come from grid columns 17
             ' and 1.
-            NbSansImage = R36
-            If R36 <> 0 Then
+            NbSansImage = NbLignes
+            If NbLignes <> 0 Then
                 DataGrid_Listes.Visible = False
-                If R36 > 50 Then
+                If NbLignes > 50 Then
                     ListBox_Pays_Lots.Enabled = False
                     ListBox_Années.Enabled = False
                     ListBox_Recherches.Enabled = False
@@ -974,11 +974,11 @@ Partial Public Class Collector
                     Label_ExportMC.Visible = True
                 End If
                 Dim Count As Integer
-                Dim Annee, Numero, Chaine As String
-                For Count = 1 To R36
-                    Annee = DataGrid_Listes.Item(17, Count - 1).Value
+                Dim Pays_Lu, Numero, Chaine As String
+                For Count = 1 To NbLignes
+                    Pays_Lu = DataGrid_Listes.Item(17, Count - 1).Value
                     Numero = DataGrid_Listes.Item(1, Count - 1).Value
-                    Chaine = Dossier_Appli + "\Photos\" + Annee + "\" + "N" + Numero + ".jpg"
+                    Chaine = Dossier_Appli + "\Photos\" + Pays_Lu + "\" + "N" + Numero + ".jpg"
                     If Not File.Exists(Chaine) Then
                         DataGrid_Listes.Rows(Count - 1).Visible = False
                         NbSansImage -= 1
@@ -1043,11 +1043,11 @@ Partial Public Class Collector
             End If
             Extraire_Recherche()
             '22/07/2018
-            Dim R37 As Object = DataGrid_Listes.Rows.Count
-            NbSansImage = R37
-            If R37 <> 0 Then
+            Dim NbLignes As Object = DataGrid_Listes.Rows.Count
+            NbSansImage = NbLignes
+            If NbLignes <> 0 Then
                 DataGrid_Listes.Visible = False
-                If R37 > 50 Then
+                If NbLignes > 50 Then
                     ListBox_Pays_Lots.Enabled = False
                     ListBox_Années.Enabled = False
                     ListBox_Recherches.Enabled = False
@@ -1055,11 +1055,11 @@ Partial Public Class Collector
                     Label_ExportMC.Visible = True
                 End If
                 Dim Count As Integer
-                Dim Annee, Numero, Chaine As String
-                For Count = 1 To R37
-                    Annee = DataGrid_Listes.Item(17, Count - 1).Value
+                Dim Pays_Lu, Numero, Chaine As String
+                For Count = 1 To NbLignes
+                    Pays_Lu = DataGrid_Listes.Item(17, Count - 1).Value
                     Numero = DataGrid_Listes.Item(1, Count - 1).Value
-                    Chaine = Dossier_Appli + "\Photos\" + Annee + "\" + "N" + Numero + ".jpg"
+                    Chaine = Dossier_Appli + "\Photos\" + Pays_Lu + "\" + "N" + Numero + ".jpg"
                     '22/07/2018
                     If File.Exists(Chaine) Then
                         ' The file test is the reverse of index 37: rows whose picture exists are
@@ -1128,11 +1128,11 @@ Partial Public Class Collector
             Extraire_Recherche()
 
             '19/05/2020
-            Dim R38 As Object = DataGrid_Listes.Rows.Count
-            NbSansImage = R38
-            If R38 <> 0 Then
+            Dim NbLignes As Object = DataGrid_Listes.Rows.Count
+            NbSansImage = NbLignes
+            If NbLignes <> 0 Then
                 DataGrid_Listes.Visible = False
-                If R38 > 50 Then
+                If NbLignes > 50 Then
                     ListBox_Pays_Lots.Enabled = False
                     ListBox_Années.Enabled = False
                     ListBox_Recherches.Enabled = False
@@ -1140,11 +1140,11 @@ Partial Public Class Collector
                     Label_ExportMC.Visible = True
                 End If
                 Dim Count As Integer
-                Dim Annee, Numero, Chaine As String
-                For Count = 1 To R38
-                    Annee = DataGrid_Listes.Item(17, Count - 1).Value
+                Dim Pays_Lu, Numero, Chaine As String
+                For Count = 1 To NbLignes
+                    Pays_Lu = DataGrid_Listes.Item(17, Count - 1).Value
                     Numero = DataGrid_Listes.Item(1, Count - 1).Value
-                    Chaine = Dossier_Appli + "\Photos\" + Annee + "\" + "N" + Numero + ".jpg"
+                    Chaine = Dossier_Appli + "\Photos\" + Pays_Lu + "\" + "N" + Numero + ".jpg"
                     '22/07/2018
                     If File.Exists(Chaine) Then
                         ' Same reversed test for a lot: rows with a picture file are hidden.

@@ -101,18 +101,18 @@ Partial Public Class Collector
                 Y2 = m_OldImage.Height
             End If
 
-            Dim truc As New RectangleF(X1, Y1, X2 - X1, Y2 - Y1)
+            Dim Zone_Copie As New RectangleF(X1, Y1, X2 - X1, Y2 - Y1)
             ' Cloning to Format32bppRgb drops alpha, and the black fill gives any pixel the clone
             ' does not cover a defined colour.
-            Dim boutime As Bitmap = m_OldImage.Clone(truc, PixelFormat.Format32bppRgb)
+            Dim Image_Copiee As Bitmap = m_OldImage.Clone(Zone_Copie, PixelFormat.Format32bppRgb)
             Dim x As Integer = X2 - X1
             Dim y As Integer = Y2 - Y1
             Dim n2 As New Bitmap(x, y)
             Dim g1 As Graphics = Graphics.FromImage(n2)
             g1.FillRectangle(Brushes.Black, 0, 0, x, y)
-            g1.DrawImage(boutime, 0, 0)
+            g1.DrawImage(Image_Copiee, 0, 0)
             g1.Dispose()
-            boutime.Dispose()
+            Image_Copiee.Dispose()
             pbNewImage.Image = n2
             MyBitMapZV.Dispose()
             pbNewImage.Refresh()

@@ -215,19 +215,19 @@ Partial Public Class MiseEnPage
         Collector.Champ(21) = Collector.GetStringSQL(OuPage)
         'On initialise un nouveau texte.
         'On cherche la plus grande clef présente dans la BDD.
-        Dim lab1 As System.Data.OleDb.OleDbCommand = Collector.BddTimbres.CreateCommand
-        lab1.CommandText = "SELECT MAX(Clef) FROM Timbres"
-        Dim lreadconnection As System.Data.OleDb.OleDbDataReader = lab1.ExecuteReader()
-        lreadconnection.Read()
-        If IsDBNull(lreadconnection.GetValue(0)) Then
+        Dim Cmd_ClefMax As System.Data.OleDb.OleDbCommand = Collector.BddTimbres.CreateCommand
+        Cmd_ClefMax.CommandText = "SELECT MAX(Clef) FROM Timbres"
+        Dim Lecture_ClefMax As System.Data.OleDb.OleDbDataReader = Cmd_ClefMax.ExecuteReader()
+        Lecture_ClefMax.Read()
+        If IsDBNull(Lecture_ClefMax.GetValue(0)) Then
             'On crée une clef puisqu'elle n'est pas présente.
             Collector.Clef_Max = 1
         Else
             'On augmente la clef dernière.
-            Collector.Clef_Max = lreadconnection.GetValue(0) + 1
+            Collector.Clef_Max = Lecture_ClefMax.GetValue(0) + 1
         End If
         'On a trouvé la première clef libre.
-        lreadconnection.Close()
+        Lecture_ClefMax.Close()
         Try
             Try
                 Collector.ConnectBddTimbres = Collector.BddTimbres.BeginTransaction
@@ -262,19 +262,19 @@ Partial Public Class MiseEnPage
         If Collector.ListBox_PaysAlbum.SelectedItem = "MANCOLISTE" Or Collector.ListBox_PaysAlbum.SelectedItem = "DISPOLISTE" Then
             CmdTexte.CommandText = "SELECT Clef, Numero, Numero2, ValeurCouleur, Observation FROM Timbres WHERE (Lot = " + Collector.GetStringSQL(Collector.SauvePaysLotAlbum) + ") AND (Annee = 1001) AND (Page =" + Collector.GetStringSQL(Trim(Collector.ListBox_PagesAlbum.Text)) + ") ORDER BY Numero"
         End If
-        Dim Tape As OleDb.OleDbDataReader = CmdTexte.ExecuteReader()
+        Dim Lecteur_Textes As OleDb.OleDbDataReader = CmdTexte.ExecuteReader()
         Liste_Textes.Items.Clear()
         Dim i As Integer
-        Do While Tape.Read
+        Do While Lecteur_Textes.Read
             i = i + 1
-            Liste_Textes.Items.Add(Tape.GetString(1))
-            Collector.Textes(i, 0) = Tape.GetValue(0)
-            Collector.Textes(i, 1) = Tape.GetString(1)
-            Collector.Textes(i, 2) = Tape.GetValue(2).ToString()
-            Collector.Textes(i, 3) = Tape.GetValue(3).ToString()
-            Collector.Textes(i, 4) = Tape.GetValue(4).ToString()
+            Liste_Textes.Items.Add(Lecteur_Textes.GetString(1))
+            Collector.Textes(i, 0) = Lecteur_Textes.GetValue(0)
+            Collector.Textes(i, 1) = Lecteur_Textes.GetString(1)
+            Collector.Textes(i, 2) = Lecteur_Textes.GetValue(2).ToString()
+            Collector.Textes(i, 3) = Lecteur_Textes.GetValue(3).ToString()
+            Collector.Textes(i, 4) = Lecteur_Textes.GetValue(4).ToString()
         Loop
-        Tape.Close()
+        Lecteur_Textes.Close()
         Collector.AfficheHTML()
         Liste_Textes.SelectedItem = TextBox_Prochain.Text
         If Liste_Textes.Items.Count <> 0 Then

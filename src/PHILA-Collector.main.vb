@@ -738,21 +738,21 @@ Partial Public Class Collector
                                 If k > 0 Then
                                     'Parcours du tableau des dossiers images
                                     Dim DossierImg() As String = Directory.GetDirectories(Dossier_temp)
-                                    Dim XximgP, XximgF As Integer
-                                    For XximgP = 0 To UBound(DossierImg)
-                                        Dim fichierImg() As String = Directory.GetFiles(DossierImg(XximgP))
-                                        For XximgF = 0 To UBound(fichierImg)
-                                            Dim fFile As FileStream = File.OpenRead(fichierImg(XximgF))
+                                    Dim Index_Dossier, Index_Fichier As Integer
+                                    For Index_Dossier = 0 To UBound(DossierImg)
+                                        Dim fichierImg() As String = Directory.GetFiles(DossierImg(Index_Dossier))
+                                        For Index_Fichier = 0 To UBound(fichierImg)
+                                            Dim fFile As FileStream = File.OpenRead(fichierImg(Index_Fichier))
                                             Tlg = fFile.Length
-                                            Dim ffabO() As Byte = New Byte(CInt(Tlg)) {}
-                                            fFile.Read(ffabO, 0, CInt(Tlg))
+                                            Dim Octets_Image() As Byte = New Byte(CInt(Tlg)) {}
+                                            fFile.Read(Octets_Image, 0, CInt(Tlg))
                                             fFile.Close()
                                             ' Strips the temp root so entry names are relative
                                             ' paths such as "france\france_1960\N123.jpg".
-                                            fichierImg(XximgF) = fichierImg(XximgF).Replace(chemin_temp, "")
-                                            TEntry = New ZipEntry(fichierImg(XximgF))
+                                            fichierImg(Index_Fichier) = fichierImg(Index_Fichier).Replace(chemin_temp, "")
+                                            TEntry = New ZipEntry(fichierImg(Index_Fichier))
                                             ZipFileS.PutNextEntry(TEntry)
-                                            ZipFileS.Write(ffabO, 0, CInt(Tlg))
+                                            ZipFileS.Write(Octets_Image, 0, CInt(Tlg))
                                         Next
                                     Next
                                 End If
