@@ -72,7 +72,7 @@ Partial Public Class Collector
             ' Enregistrement de la page des timbres manquants choisie . 
             Using BddTimbres
                 ' Any error abandons the whole year. Close rolls back the uncommitted transaction,
-                ' the error is not reported, and the loop goes on with the next year.
+                ' the error is shown, and the loop goes on with the next year.
                 Try
                     ' Ouvre la transaction 
                     ConnectBddTimbres = BddTimbres.BeginTransaction

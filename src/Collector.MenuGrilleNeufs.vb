@@ -16,7 +16,7 @@ Imports System.Threading.Thread
 Partial Public Class Collector
     Inherits Form
 
-#Region "COLLECTOR - PARTIE 41 : Evènements non traités"
+#Region "Evènements non traités"
 
 
 

@@ -206,8 +206,8 @@ Partial Public Class Collector
                         If j_catalogue <> -1 Then
                             Catalogue_sauve_windows = ListBox_Catalogues.Items.Item(j_catalogue)
                             ' flagCatalogue is never reset to False in this method. Once one
-                            ' reference matches, every following reference and the ZIP step at 482
-                            ' and 504 take the catalogue branch.
+                            ' reference matches, every following reference and the ZIP steps below
+                            ' take the catalogue branch.
                             flagCatalogue = True
                         Else
                             Catalogue_sauve_windows = Catalogue
@@ -229,8 +229,8 @@ Partial Public Class Collector
                         requete_sql = "Select NbTbrTotal, NbOblitere, Pays, Annee, Numero, Description, ValeurCouleur, CoteNeuf," _
                             & " CoteOblitere, DateEmission, DateRetrait, Tirage, Impression, Graveur, Dentelure, Utilisateur1, Observation," _
                             & " Valeur, Utilisateur3 FROM Timbres "
-                        ' Annee is concatenated without quotes, so the value read at 123 must be
-                        ' numeric. Pays and Numero go through GetStringSQL.
+                        ' Annee is concatenated without quotes, so the year read into
+                        ' Tableau_Catalogue above must be numeric. Pays and Numero go through GetStringSQL.
                         RequeteSQL = requete_sql + "WHERE (Pays = " + GetStringSQL(Tableau_Catalogue(0, i)) _
                             + ") And (Annee = " + Tableau_Catalogue(1, i) _
                             + ") And (Numero = " + GetStringSQL(Tableau_Catalogue(2, i)) _
@@ -245,7 +245,7 @@ Partial Public Class Collector
                         If Data_Reader_TIMBRES.HasRows Then
                             NbTbrLot_Collect = CInt(Data_Reader_TIMBRES.GetValue(0))
                             ' Photos_Propre keeps the Utilisateur3 of the last of the three
-                            ' queries that found a row. For the test at 424, a sale-list row
+                            ' queries that found a row. For the "P" picture test below, a sale-list row
                             ' overrides a want-list row, which overrides the collection row.
                             Photos_Propre = Data_Reader_TIMBRES.GetValue(18).ToString
                             'Création du noeud collection ou pas ====> Utilisation de l'exposition pour les officielles et les mancolistes
@@ -543,7 +543,7 @@ Partial Public Class Collector
                         ProgressBar_Android.Maximum = CInt(Ko)
                         ProgressBar_Android.Value = 0
                         ' The lowercased combo text becomes the folder and entry prefix. With a
-                        ' catalogue match it is replaced at 483 by whatever
+                        ' catalogue match it is replaced below by whatever
                         ' Catalogue_sauve_windows held after the last reference.
                         Dim Catalogue_Web As String = Replace_all_characters(ComboBox_Filtrer_Exporter_MC.Text.ToLower)
 
@@ -865,7 +865,7 @@ Partial Public Class Collector
                                         Label_Compteur_Android.Text = "Terminé"
                                     Else
                                         ' In offline mode the label stays "Téléchargement", so the
-                                        ' cleanup at 742 keeps the XML file on disk.
+                                        ' cleanup below keeps the XML file on disk.
                                         If CheckBox_Hors_Connexion.Checked = True Then
                                             MsgBox("PHILA-Collector est en mode HORS CONNEXION." & vbCrLf _
                                                    & "Désactivez ce mode dans « Configurer / Options de démarrage »" & vbCrLf _
