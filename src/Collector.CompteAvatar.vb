@@ -401,14 +401,13 @@ Partial Public Class Collector
             ReDim L1(TbrMancoliste)
             ReDim L3(TbrMancoliste)
 
-            Dim STdems = Liste_Timbres.Items
             Dim nbTimbresMancos As Object
             nbTimbresMancos = ListBox_Mancoliste.Items.Count - 1
 
             Dim nbTotal = 1
             Dim nbFautés = 0
 
-            STdems.CopyTo(L1, 0) _
+            Liste_Timbres.Items.CopyTo(L1, 0) _
         : For IX = 0 To TbrMancoliste : L3(IX) = IX : Next
             For IX = 0 To TbrMancoliste
                 ' L3 holds 0 to n in order, so each stamp text L1(IX) is paired with the key at

@@ -516,7 +516,7 @@ Suite:
                 Dim DAO As DAO.DBEngine = New DAO.DBEngineClass
                 Dim db As DAO.Database = DAO.Workspaces(0).OpenDatabase(Application.StartupPath & "\Timbres.mdb")
                 Try
-                    DAO.SetOption(62, 100000)
+                    DAO.SetOption(SetOptionEnum.dbMaxLocksPerFile, 100000)
                     '*** FORCER LES TAILLES ADEQUATES DES CHAMPS DE LA TABLE TIMBRE
                     Dim Table_Timbres As TableDef = db.TableDefs("Timbres")
                     Dim Taille_Numero As Integer = Table_Timbres.Fields("Numero").Size()

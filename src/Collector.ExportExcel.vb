@@ -110,10 +110,10 @@ Partial Public Class Collector
             With Feuille.Cells(3, num)
                 .Font.Bold = True
                 .Interior.ColorIndex = 37
-                .Borders(9).Weight = 2
-                .Borders(8).Weight = 2
-                .Borders(7).Weight = 2
-                .Borders(10).Weight = 2
+                .Borders(Excel.XlBordersIndex.xlEdgeBottom).Weight = 2
+                .Borders(Excel.XlBordersIndex.xlEdgeTop).Weight = 2
+                .Borders(Excel.XlBordersIndex.xlEdgeLeft).Weight = 2
+                .Borders(Excel.XlBordersIndex.xlEdgeRight).Weight = 2
             End With
             num += 1
         Loop Until num > 16

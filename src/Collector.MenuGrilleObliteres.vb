@@ -319,8 +319,7 @@ Partial Public Class Collector
         ' Index 15 lists an album, so the whole heading is replaced and country and years are
         ' dropped.
         If ListBox_Recherches.SelectedIndex = 15 Then
-            Dim NomAlbumRechercheContinue As String = ComboBox_Album2.Text
-            TextBox_Résultat.Text = vbCrLf + "Liste des timbres de l'album « " + NomAlbumRechercheContinue + " »"
+            TextBox_Résultat.Text = vbCrLf + "Liste des timbres de l'album « " + ComboBox_Album2.Text + " »"
         End If
         ' For search indices 17 to 30, "..." in the heading becomes the typed text. Otherwise it
         ' is replaced by an empty string.

@@ -28,8 +28,8 @@ Partial Public Class Collector
                 If InStr(RequeteTemp, "Pays = ") Then DataGrid_Listes.Rows(k).Cells(17).Value = Trim(ComboBox_Pays.Text)
                 If InStr(RequeteTemp, "ValeurCouleur = ") Then DataGrid_Listes.Rows(k).Cells(3).Value = TextBox_ValeurCouleur.Text
                 If InStr(RequeteTemp, "Description = ") Then DataGrid_Listes.Rows(k).Cells(4).Value = TextBox_Description.Text
-                If InStr(RequeteTemp, "CoteNeuf = ") Then DataGrid_Listes.Rows(k).Cells(5).Value = CDec(TextBox_CoteNeuf.Text.ToString)
-                If InStr(RequeteTemp, "CoteOblitere = ") Then DataGrid_Listes.Rows(k).Cells(6).Value = CDec(TextBox_CoteOblitere.Text.ToString)
+                If InStr(RequeteTemp, "CoteNeuf = ") Then DataGrid_Listes.Rows(k).Cells(5).Value = CDec(TextBox_CoteNeuf.Text)
+                If InStr(RequeteTemp, "CoteOblitere = ") Then DataGrid_Listes.Rows(k).Cells(6).Value = CDec(TextBox_CoteOblitere.Text)
                 ' The three value boxes belong to the collection, Mancoliste and Dispoliste forms.
                 ' Each is applied when it has focus or when its own validate button sent the call.
                 ' If several match, the last one written wins.
@@ -37,15 +37,15 @@ Partial Public Class Collector
                     ' Non-numeric text is reset to a zero amount. That text must itself parse with
                     ' CDec under the current culture.
                     If Not IsNumeric(TextBox_Valeur.Text) Then TextBox_Valeur.Text = "0,00 €"
-                    DataGrid_Listes.Rows(k).Cells(7).Value = CDec(TextBox_Valeur.Text.ToString)
+                    DataGrid_Listes.Rows(k).Cells(7).Value = CDec(TextBox_Valeur.Text)
                 End If
                 If (TextBox_Valeur1.Focused Or Sender = "Bouton_Valider_Mancoliste") And InStr(RequeteTemp, "Valeur = ") Then
                     If Not IsNumeric(TextBox_Valeur1.Text) Then TextBox_Valeur1.Text = "0,00 €"
-                    DataGrid_Listes.Rows(k).Cells(7).Value = CDec(TextBox_Valeur1.Text.ToString)
+                    DataGrid_Listes.Rows(k).Cells(7).Value = CDec(TextBox_Valeur1.Text)
                 End If
                 If (TextBox_Valeur2.Focused Or Sender = "Bouton_Valider_Dispoliste") And InStr(RequeteTemp, "Valeur = ") Then
                     If Not IsNumeric(TextBox_Valeur2.Text) Then TextBox_Valeur2.Text = "0,00 €"
-                    DataGrid_Listes.Rows(k).Cells(7).Value = CDec(TextBox_Valeur2.Text.ToString)
+                    DataGrid_Listes.Rows(k).Cells(7).Value = CDec(TextBox_Valeur2.Text)
                 End If
                 If InStr(RequeteTemp, "Page = ") Then DataGrid_Listes.Rows(k).Cells(8).Value = ComboBox_Page.Text
                 If InStr(RequeteTemp, "Numero2 = ") Then DataGrid_Listes.Rows(k).Cells(9).Value = TextBox_Numero2.Text

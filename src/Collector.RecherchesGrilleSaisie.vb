@@ -172,7 +172,7 @@ Partial Public Class Collector
                     ' Quantities are whole numbers. The comma stops Val, so "3.7" is saved as 3.
                     ' Zero or negative input gives 0 and is shown in red, otherwise in green.
                     If Val(Saisie) <= 0 Then Champ(2) = "0" : DataGrid_Listes.CurrentCell.Value = 0 Else Champ(2) = Fix(Val(DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",")))
-                    Champ(3) = Fix(Val(CStr(DataGrid_Listes(Col_Autre, Ligne_Cour).Value.ToString.Replace(".", ","))))
+                    Champ(3) = Fix(Val(DataGrid_Listes(Col_Autre, Ligne_Cour).Value.ToString.Replace(".", ",")))
                     DataGrid_Listes.CurrentCell.Value = CDec(Champ(2)) 'NbNeuf
                     DataGrid_Listes(Col_Autre, Ligne_Cour).Value = CDec(Champ(3)) 'NbOblitere
                     If Champ(2) = "0" Then DataGrid_Listes(11, Ligne_Cour).Style.ForeColor = Color.Red Else DataGrid_Listes(11, Ligne_Cour).Style.ForeColor = Color.Green
@@ -189,7 +189,7 @@ Partial Public Class Collector
                     Dim Ligne_Cour = DataGrid_Listes.CurrentCell.RowIndex
                     Dim Saisie = DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",").Replace("&", "")
                     If Val(Saisie) <= 0 Then Champ(2) = "0" : DataGrid_Listes.CurrentCell.Value = 0 Else Champ(2) = Fix(Val(DataGrid_Listes.CurrentCell.Value.ToString.Replace(".", ",")))
-                    Champ(3) = Fix(Val(CStr(DataGrid_Listes(Col_Autre, Ligne_Cour).Value.ToString.Replace(".", ","))))
+                    Champ(3) = Fix(Val(DataGrid_Listes(Col_Autre, Ligne_Cour).Value.ToString.Replace(".", ",")))
                     DataGrid_Listes.CurrentCell.Value = CDec(Champ(2)) 'NbOblitere
                     DataGrid_Listes(Col_Autre, Ligne_Cour).Value = CDec(Champ(3)) 'NbNeuf
                     If Champ(2) = "0" Then DataGrid_Listes(12, Ligne_Cour).Style.ForeColor = Color.Red Else DataGrid_Listes(12, Ligne_Cour).Style.ForeColor = Color.Green

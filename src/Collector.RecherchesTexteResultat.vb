@@ -82,8 +82,7 @@ Partial Public Class Collector
 
             ' Index 15 replaces the whole country/years line with the album heading.
             If ListBox_Recherches.SelectedIndex = 15 Then
-                Dim Texte_Album As String = ComboBox_Album2.Text
-                TextBox_Résultat.Text = vbNewLine & "Liste des timbres de l'album « " & Texte_Album & " »"
+                TextBox_Résultat.Text = vbNewLine & "Liste des timbres de l'album « " & ComboBox_Album2.Text & " »"
             End If
 
             ' For indexes 17 to 30 the typed text in « » replaces "..." in the label. For all

@@ -256,8 +256,7 @@ Partial Public Class Collector
         If IsNothing(pbNewImage.Image) Then Exit Sub
         Try
             ' An unset selection converts to False, so nothing rotates before a zone is chosen.
-            Dim bZoneSelectedB = CBool(bZoneSelected)
-            If bZoneSelectedB Then
+            If CBool(bZoneSelected) Then
                 ' Rotate270FlipNone turns the picture a quarter turn counterclockwise.
                 pbNewImage.Image.RotateFlip(RotateFlipType.Rotate270FlipNone)
                 pbNewImage.Refresh()

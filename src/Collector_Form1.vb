@@ -131,7 +131,7 @@ Partial Public Class Collector
                         File.Delete(Fichier_Photo)
                     End If
                     Label_Photo.Text = Fichier_Photo + " manquante."
-                    Bouton_Image1.BackgroundImage = CType(My.Resources.Frouge, Image)
+                    Bouton_Image1.BackgroundImage = My.Resources.Frouge
                 End If
             Else
                 ' When Fichier_JPG holds no ".jpg", the back picture is left as it is, but the
