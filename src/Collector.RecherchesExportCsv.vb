@@ -275,18 +275,18 @@ Partial Public Class Collector
             Exit Sub
         End If
 
-        ' Sous Mono, le chemin rendu par la boîte de dialogue est séparé par des « / ».
-        SaveFileDialog1.FileName = SaveFileDialog1.FileName.Replace("/", "\")
         If Microsoft.VisualBasic.Right(SaveFileDialog1.FileName, 4).ToUpper <> ".TXT" Then
             ' Every dot in the file name is removed, so "C:\Archives\liste.csv" becomes
             ' "C:\Archives\listecsv.txt".
-            SaveFileDialog1.FileName = Microsoft.VisualBasic.Left(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName, "\")) & Microsoft.VisualBasic.Mid(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName, "\") + 1).Replace(".", "")
+            SaveFileDialog1.FileName = Path.Combine(Path.GetDirectoryName(SaveFileDialog1.FileName), Path.GetFileName(SaveFileDialog1.FileName).Replace(".", ""))
             SaveFileDialog1.FileName += ".txt"
 
         End If
 
         ' Zp keeps the folder with its trailing "\". Zc is the bare file name cleaned below, e.g.
         ' "Tous Pays-2.txt" becomes "Tous_Pays_2".
+        ' Sous Mono, le chemin rendu par la boîte de dialogue est séparé par des « / ».
+        SaveFileDialog1.FileName = SaveFileDialog1.FileName.Replace("/", "\")
         Zp = Microsoft.VisualBasic.Mid(SaveFileDialog1.FileName, 1, InStrRev(SaveFileDialog1.FileName, "\"))
         Zc = Microsoft.VisualBasic.Mid(SaveFileDialog1.FileName, InStrRev(SaveFileDialog1.FileName, "\") + 1, Len(SaveFileDialog1.FileName))
         Zc = Zc.Replace(".txt", "")
