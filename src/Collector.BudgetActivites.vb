@@ -69,7 +69,7 @@ Private Sub Maj_ListeActivités()
 
             ' Two decimals, parentheses for negatives, grouped digits. The totals below add this
             ' formatted text back through implicit conversion.
-            DataGrid_Activités.Item(5, Compte).Value = FormatCurrency(Reader.GetValue(5), 2, , True, True)
+            DataGrid_Activités.Item(5, Compte).Value = FormatCurrency(If(IsDBNull(Reader.GetValue(5)), 0, Reader.GetValue(5)), 2, , True, True)
             DataGrid_Activités.Item(5, Compte).ReadOnly = False
 
             ' The type in column 2 decides the total. InStr gives a position, so any text
@@ -80,7 +80,7 @@ Private Sub Maj_ListeActivités()
             If InStr(DataGrid_Activités.Item(2, Compte).Value, "Dépense") Or InStr(DataGrid_Activités.Item(2, Compte).Value, "Depense") Then _
                    Dépenses_Totales += DataGrid_Activités.Item(5, Compte).Value
 
-            DataGrid_Activités.Item(6, Compte).Value = FormatCurrency(Reader.GetValue(6), 2, , True, True)
+            DataGrid_Activités.Item(6, Compte).Value = FormatCurrency(If(IsDBNull(Reader.GetValue(6)), 0, Reader.GetValue(6)), 2, , True, True)
             DataGrid_Activités.Item(6, Compte).ReadOnly = False
 
             ' Column 6 values go into the purchase and sale totals, using the same type test as
@@ -172,6 +172,8 @@ Private Sub DataGrid_Activités_CellEndEdit(sender As Object, e As System.Window
 
             RequeteBddTimbres.Connection = BddTimbres
             RequeteBddTimbres.Transaction = ConnectBddTimbres
+            ' The totals as they were, put back if the database refuses the change.
+            Dim Totaux_Avant() As Double = {Revenus_Totaux, Dépenses_Totales, Cote_Achats, Cote_Ventes}
 
         Try
 
@@ -191,6 +193,14 @@ Private Sub DataGrid_Activités_CellEndEdit(sender As Object, e As System.Window
             If CptChamp = 2 Then
                 Champ(2) = GetStringSQL(DataGrid_Activités.CurrentCell.Value)
                 RequeteBddTimbres.CommandText = "UPDATE Timbres SET ValeurCouleur = " & Champ(2) & " WHERE Clef = " & Str(Clef_Lue)
+
+                ' The row's price and cote leave the totals of the old type, kept in Champ(1), for
+                ' those of the new type.
+                Dim Prix = GetEuro(DataGrid_Activités.Item(5, rw).Value), Cote = GetEuro(DataGrid_Activités.Item(6, rw).Value)
+                If InStr(Champ(1), "Dépense") Or InStr(Champ(1), "Depense") Then Dépenses_Totales -= Prix : Cote_Achats -= Cote
+                If InStr(Champ(1), "Revenu") Then Revenus_Totaux -= Prix : Cote_Ventes -= Cote
+                If InStr(DataGrid_Activités.CurrentCell.Value, "Dépense") Or InStr(DataGrid_Activités.CurrentCell.Value, "Depense") Then Dépenses_Totales += Prix : Cote_Achats += Cote
+                If InStr(DataGrid_Activités.CurrentCell.Value, "Revenu") Then Revenus_Totaux += Prix : Cote_Ventes += Cote
             End If
 
             If CptChamp = 3 Then
@@ -252,6 +262,9 @@ Private Sub DataGrid_Activités_CellEndEdit(sender As Object, e As System.Window
 
         Catch ex As Exception
             BddTimbres.Close()
+            DataGrid_Activités.Item(cl, rw).Value = Champ(1)
+            Revenus_Totaux = Totaux_Avant(0) : Dépenses_Totales = Totaux_Avant(1) : Cote_Achats = Totaux_Avant(2) : Cote_Ventes = Totaux_Avant(3)
+            MsgBox("La modification de l'activité n'a pas été enregistrée." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Modifier une activité")
         End Try
 
         End Using

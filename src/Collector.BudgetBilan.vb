@@ -40,7 +40,7 @@ Partial Public Class Collector
             If IsDBNull(DataGrid_Activités.Item(4, Ligne).Value) = True Then DataGrid_Activités.Item(4, Ligne).Value = ""
             DataGrid_Activités.Item(4, Ligne).ReadOnly = False
             ' Two decimals, a leading zero, and parentheses around negative amounts.
-            DataGrid_Activités.Item(5, Ligne).Value = FormatCurrency(RéponseSQL.GetValue(5), 2, , TriState.True, TriState.True) ' Prix de l'activité.
+            DataGrid_Activités.Item(5, Ligne).Value = FormatCurrency(If(IsDBNull(RéponseSQL.GetValue(5)), 0, RéponseSQL.GetValue(5)), 2, , TriState.True, TriState.True) ' Prix de l'activité.
             DataGrid_Activités.Item(5, Ligne).ReadOnly = False
             ' Column 5 now holds formatted currency text. Adding it to a Double converts that text
             ' back to a number under the current culture, so the totals depend on that round trip.
@@ -48,7 +48,7 @@ Partial Public Class Collector
             ' A type containing both "Revenu" and "Dépense" is counted in both totals.
             If InStr(DataGrid_Activités.Item(2, Ligne).Value, "Dépense") <> 0 Then Dépenses_Totales += DataGrid_Activités.Item(5, Ligne).Value
 
-            DataGrid_Activités.Item(6, Ligne).Value = FormatCurrency(RéponseSQL.GetValue(6), 2, , TriState.True, TriState.True)
+            DataGrid_Activités.Item(6, Ligne).Value = FormatCurrency(If(IsDBNull(RéponseSQL.GetValue(6)), 0, RéponseSQL.GetValue(6)), 2, , TriState.True, TriState.True)
             DataGrid_Activités.Item(6, Ligne).ReadOnly = False
             ' The cote is credited the opposite way to the price: the cote of expenses goes to
             ' purchases and the cote of revenues goes to sales.
@@ -95,12 +95,12 @@ Partial Public Class Collector
             DataGrid_Activités.Item(4, Ligne).Value = RéponseSQL.GetValue(7)          ' Observations.
             If IsDBNull(DataGrid_Activités.Item(4, Ligne).Value) = True Then DataGrid_Activités.Item(4, Ligne).Value = ""
             DataGrid_Activités.Item(4, Ligne).ReadOnly = False
-            DataGrid_Activités.Item(5, Ligne).Value = FormatCurrency(RéponseSQL.GetValue(5), 2, , TriState.True, TriState.True) ' Prix de l'activité.
+            DataGrid_Activités.Item(5, Ligne).Value = FormatCurrency(If(IsDBNull(RéponseSQL.GetValue(5)), 0, RéponseSQL.GetValue(5)), 2, , TriState.True, TriState.True) ' Prix de l'activité.
             DataGrid_Activités.Item(5, Ligne).ReadOnly = False
             If InStr(DataGrid_Activités.Item(2, Ligne).Value, "Revenu") <> 0 Then Revenus_Totaux += DataGrid_Activités.Item(5, Ligne).Value
             If InStr(DataGrid_Activités.Item(2, Ligne).Value, "Dépense") <> 0 Then Dépenses_Totales += DataGrid_Activités.Item(5, Ligne).Value
 
-            DataGrid_Activités.Item(6, Ligne).Value = FormatCurrency(RéponseSQL.GetValue(6), 2, , TriState.True, TriState.True)
+            DataGrid_Activités.Item(6, Ligne).Value = FormatCurrency(If(IsDBNull(RéponseSQL.GetValue(6)), 0, RéponseSQL.GetValue(6)), 2, , TriState.True, TriState.True)
             DataGrid_Activités.Item(6, Ligne).ReadOnly = False
             If InStr(DataGrid_Activités.Item(2, Ligne).Value, "Dépense") <> 0 Then Cote_Achats += DataGrid_Activités.Item(6, Ligne).Value
             If InStr(DataGrid_Activités.Item(2, Ligne).Value, "Revenu") <> 0 Then Cote_Ventes += DataGrid_Activités.Item(6, Ligne).Value

@@ -364,14 +364,14 @@ Partial Public Class Collector
             DataGrid_Activités.Item(4, ecart).Value = ResultCommandeL.GetValue(7)
             If IsDBNull(DataGrid_Activités.Item(4, ecart).Value) Then DataGrid_Activités.Item(4, ecart).Value = ""
             DataGrid_Activités.Item(4, ecart).ReadOnly = False
-            DataGrid_Activités.Item(5, ecart).Value = FormatCurrency(ResultCommandeL.GetValue(5), 2, , TriState.True, TriState.True)
+            DataGrid_Activités.Item(5, ecart).Value = FormatCurrency(If(IsDBNull(ResultCommandeL.GetValue(5)), 0, ResultCommandeL.GetValue(5)), 2, , TriState.True, TriState.True)
             DataGrid_Activités.Item(5, ecart).ReadOnly = False
             ' Column 2 holds the activity type. Only rows whose type contains "Revenu" or
             ' "Dépense" add their amounts to the totals.
             If InStr(DataGrid_Activités.Item(2, ecart).Value, "Revenu") Then Revenus_Totaux += DataGrid_Activités.Item(5, ecart).Value
             If InStr(DataGrid_Activités.Item(2, ecart).Value, "Dépense") Then Dépenses_Totales += DataGrid_Activités.Item(5, ecart).Value
 
-            DataGrid_Activités.Item(6, ecart).Value = FormatCurrency(ResultCommandeL.GetValue(6), 2, , TriState.True, TriState.True)
+            DataGrid_Activités.Item(6, ecart).Value = FormatCurrency(If(IsDBNull(ResultCommandeL.GetValue(6)), 0, ResultCommandeL.GetValue(6)), 2, , TriState.True, TriState.True)
             DataGrid_Activités.Item(6, ecart).ReadOnly = False
             If InStr(DataGrid_Activités.Item(2, ecart).Value, "Dépense") Then Cote_Achats += DataGrid_Activités.Item(6, ecart).Value
             If InStr(DataGrid_Activités.Item(2, ecart).Value, "Revenu") Then Cote_Ventes += DataGrid_Activités.Item(6, ecart).Value

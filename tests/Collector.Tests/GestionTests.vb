@@ -89,12 +89,28 @@ Public Class GestionTests
               End Sub)
         Assert.Equal("Dépense|Carnet Croix-Rouge|14,75|0|Lyon, stand 4", Lignes(Requête)(0))
         SurUI(Sub()
+                  ' Le type changé dans la grille fait passer le prix des dépenses aux revenus (30 € du Bloc).
+                  Éditer(Fiche, 2, "Revenu")
+                  Assert.Contains("Total des dépenses : 0,00 €", Fiche.TextBox_Aide_Activités.Text)
+                  Assert.Contains("Total des revenus : 44,75 €", Fiche.TextBox_Aide_Activités.Text)
                   ' Supprimer (menu contextuel de la grille) la ligne choisie.
                   Fiche.DataGrid_Activités.CurrentCell = Fiche.DataGrid_Activités.Item(1, 0)
                   Fiche.ConfirmerToolStripMenuItem2.PerformClick()
                   Assert.Equal(1, Fiche.DataGrid_Activités.RowCount)
               End Sub)
         Assert.Equal({"Revenu|Bloc|30|5|vente"}, Lignes(Requête))
+    End Sub
+
+    <Fact>
+    Public Sub Budget_une_activité_sans_prix_ni_cote_se_liste()
+        Dim Fiche = Démarrer_Programme("INSERT INTO Timbres (Numero, Annee, ValeurCouleur, Description, DateEmission) VALUES ('ACTIVITE', 1002, 'Dépense', 'Carnet', '2024-03-02 00:00:00')")
+        SurUI(Sub()
+                  Fiche.Onglets.SelectedTab = Fiche.TabPageBudget
+                  For Each Bouton In {Fiche.Bouton_ToutVoir, Fiche.Bouton_Dépenses, Fiche.Bouton_RechActiv}
+                      Bouton.PerformClick()
+                      Assert.Equal("0,00 €", Fiche.DataGrid_Activités.Item(5, 0).Value)
+                  Next
+              End Sub)
     End Sub
 
     <Fact>
