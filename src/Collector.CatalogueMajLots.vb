@@ -143,6 +143,8 @@ Partial Public Class Collector
 
                             ' Close the connection.
                             BddTimbres.Close()
+                            Erreur = 1
+                            MsgBox("Le timbre n'a pas été enregistré." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Erreur d'accès à la base de données")
                         End Try
                     End Using
                     BddTimbres = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=|DataDirectory|\Timbres.mdb")

@@ -316,7 +316,7 @@ Partial Public Class Collector
             Try
                 ' All inserts share one transaction. A failure jumps to the Catch, where Close
                 ' discards the uncommitted transaction. Either every missing stamp is added or
-                ' none is, and no message is shown.
+                ' none is, and the failure is shown.
                 ConnectBddTimbres = BddTimbres.BeginTransaction()
                 RequeteBddTimbres.Connection = BddTimbres
                 RequeteBddTimbres.Transaction = ConnectBddTimbres
@@ -357,6 +357,8 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch exp As Exception
                 BddTimbres.Close()
+                Erreur = 1
+                MsgBox("Les timbres n'ont pas été enregistrés." & vbCrLf & exp.Message, MsgBoxStyle.Exclamation, "Erreur d'accès à la base de données")
             End Try
         End Using
 
@@ -433,6 +435,8 @@ Partial Public Class Collector
                 BddTimbres.Close()
             Catch exp As Exception
                 BddTimbres.Close()
+                Erreur = 1
+                MsgBox("Les timbres n'ont pas été enregistrés." & vbCrLf & exp.Message, MsgBoxStyle.Exclamation, "Erreur d'accès à la base de données")
             End Try
         End Using
 
