@@ -381,12 +381,12 @@ Partial Public Class Collector
     Private Sub TextBox_Largeur_Leave(sender As Object, e As EventArgs) Handles TextBox_Largeur.Leave, TextBox_Hauteur.Leave
         ' Vérifie le bon calibre de la valeur saisie.
         Appelant = sender
-        ' An empty box is left as is. Without an image the box is cleared. Otherwise the value is
-        ' clamped to 100–4096 px.
+        ' An empty box is left as is. Without an image, or with text that is not a number, the box
+        ' is cleared. Otherwise the value is clamped to 100–4096 px.
         If sender.Text = "" Then Exit Sub
-        If IsNothing(pbNewImage.Image) Then sender.Text = "" : Exit Sub
-        If CInt(sender.Text) < 100 Then sender.Text = "100"
-        If CInt(sender.Text) > 4096 Then sender.Text = "4096"
+        If IsNothing(pbNewImage.Image) Or Not IsNumeric(sender.Text) Then sender.Text = "" : Exit Sub
+        If CDbl(sender.Text) < 100 Then sender.Text = "100"
+        If CDbl(sender.Text) > 4096 Then sender.Text = "4096"
     End Sub
 
     Private Sub bRedimensionner_Click(sender As Object, e As EventArgs) Handles bRedimensionner.Click

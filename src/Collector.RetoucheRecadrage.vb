@@ -289,6 +289,9 @@ Partial Public Class Collector
         End If
         Dim Répertoire, NomFichier As String
         Dim Tai As Long
+        ' False from the dialog's OK until the file is written: only a failure in between is
+        ' reported, not one while the saved image is shown again.
+        Dim Enregistrée As Boolean = True
         If IsNothing(pbNewImage.Image) Then Exit Sub
         Répertoire = PictureBox_Timbre.ImageLocation
         Try
@@ -315,6 +318,7 @@ Partial Public Class Collector
             End If
 
             If SaveFileDialog1.ShowDialog = DialogResult.OK Then
+                Enregistrée = False
                 Dim mapImage As Bitmap = New Bitmap(pbNewImage.Image)
 
                 Résolution = CInt(Trim(ComboBox_DPI.Text.Replace(" DPI", "").Replace("&", "")))
@@ -325,14 +329,15 @@ Partial Public Class Collector
                 NomFichier = SaveFileDialog1.FileName.Replace(".JPG", ".jpg")
                 SaveFileDialog1.InitialDirectory = Path.GetDirectoryName(NomFichier)
                 If InStr(NomFichier.ToString.ToLower, ".jpg") = 0 Then NomFichier = NomFichier + ".jpg"
-                SaveJPGWithCompressionSetting(mapImage, NomFichier, tbCompression.Value)
+                Enregistrée = SaveJPGWithCompressionSetting(mapImage, NomFichier, tbCompression.Value)
+                If Not Enregistrée Then Throw New IOException("Écriture impossible : " & NomFichier)
 
                 ' Saving over the file shown in lbFileName reloads it everywhere it is displayed
                 ' and updates the custom-image state to "P".
                 If lbFileName.Text.ToLower = NomFichier.ToLower Then
                     ' On remplace à l'identique la photo originale par la nouvelle image
                     Dim fs_image As New FileStream(NomFichier, FileMode.Open)
-                    ImageOriginale = Image.FromStream(fs_image)
+                    ImageOriginale = New Bitmap(Image.FromStream(fs_image))
                     ' Tai stays 0 unless the saved file was reloaded, so the size label and
                     ' AlbumsModif below update only in that case.
                     Tai = fs_image.Length
@@ -350,7 +355,7 @@ Partial Public Class Collector
                     If NomFichier.ToLower = PictureBox_Timbre.ImageLocation.ToLower Then
                         ' On remplace l'image originale par la nouvelle image
                         Dim fs_image As New FileStream(NomFichier, FileMode.Open)
-                        PictureBox_Timbre.Image = Drawing.Image.FromStream(fs_image)
+                        PictureBox_Timbre.Image = New Bitmap(Drawing.Image.FromStream(fs_image))
                         Tai = fs_image.Length
                         fs_image.Close()
                         PictureBox_Timbre.ImageLocation = NomFichier
@@ -372,7 +377,8 @@ Partial Public Class Collector
                 mapImage.Dispose()
                 AlbumsModif = True
             End If
-        Catch
+        Catch ex As Exception
+            If Not Enregistrée Then MsgBox("L'image n'a pas été enregistrée." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Enregistrer une image de timbre")
         End Try
     End Sub
 

@@ -50,10 +50,16 @@ Partial Public Class Collector
     End Sub
 
     ''' <summary>
-    ''' Each Scroll event applies the chosen matrix to the image already shown, so successive events
-    ''' compound instead of starting from an unadjusted copy.
+    ''' Each Scroll event applies the chosen matrix to the image as it was before the first Scroll
+    ''' of the move, so the slider value is applied once and not on top of the previous steps.
     ''' </summary>
     Private Sub Réglages_ImageRet_Scroll(sender As Object, e As EventArgs) Handles Réglages_ImageRet.Scroll
+
+        If IsNothing(m_ImageAvantRéglage) And Not IsNothing(pbNewImage.Image) Then m_ImageAvantRéglage = pbNewImage.Image.Clone
+        If Not IsNothing(m_ImageAvantRéglage) Then
+            If pbNewImage.Image IsNot m_ImageSansHorizontales AndAlso pbNewImage.Image IsNot m_OldImage Then pbNewImage.Image.Dispose()
+            pbNewImage.Image = m_ImageAvantRéglage.Clone
+        End If
 
         If ComboBoxRet.Text = "Couleur" Then
             Call SetCouleurRet(Réglages_ImageRet.Value)
@@ -251,15 +257,17 @@ Partial Public Class Collector
 
     Private Sub Réglages_ImageRet_MouseLeave(sender As Object, e As EventArgs) Handles Réglages_ImageRet.MouseLeave
 
-        ' Returning to 0 makes the next drag start from a neutral position, since each adjustment
-        ' is applied to the current image.
+        ' Returning to 0 makes the next drag start from a neutral position, on the image as it is
+        ' now.
         Réglages_ImageRet.Value = 0
+        m_ImageAvantRéglage = Nothing
 
     End Sub
 
     Private Sub Réglages_ImageRet_MouseUp(sender As Object, e As MouseEventArgs) Handles Réglages_ImageRet.MouseUp
 
         Réglages_ImageRet.Value = 0
+        m_ImageAvantRéglage = Nothing
 
     End Sub
 

@@ -502,6 +502,7 @@ Partial Public Class Collector
     Private m_X2
     Private m_Y2
     Private m_OldImage As Bitmap
+    Private m_ImageAvantRéglage As Bitmap
     Private m_ImageSansHorizontales As Bitmap
     Private nZoomEcran As Double
     Public StatusMEP As String

@@ -59,6 +59,13 @@ Public Class RetoucheTests
                   Fiche.TextBox_Largeur.Text = "50"
                   Lever(Fiche.TextBox_Largeur, "OnLeave", EventArgs.Empty)
                   Assert.Equal("100", Fiche.TextBox_Largeur.Text)
+                  ' Un texte collé qui n'est pas un nombre vide la case ; trop de chiffres donnent 4096.
+                  Fiche.TextBox_Largeur.Text = "12 px"
+                  Lever(Fiche.TextBox_Largeur, "OnLeave", EventArgs.Empty)
+                  Assert.Equal("", Fiche.TextBox_Largeur.Text)
+                  Fiche.TextBox_Largeur.Text = "99999999999"
+                  Lever(Fiche.TextBox_Largeur, "OnLeave", EventArgs.Empty)
+                  Assert.Equal("4096", Fiche.TextBox_Largeur.Text)
                   Fiche.TextBox_Largeur.Text = "200" : Fiche.TextBox_Hauteur.Text = "300"
                   Fiche.bRedimensionner.PerformClick()
                   Assert.Equal(New Size(200, 300), Image().Size)
@@ -67,12 +74,15 @@ Public Class RetoucheTests
                   Fiche.ComboBoxRet.Text = "Couleur"
                   Fiche.Réglages_ImageRet.Value = -33
                   Lever(Fiche.Réglages_ImageRet, "OnScroll", EventArgs.Empty)
+                  Lever(Fiche.Réglages_ImageRet, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
                   Dim Après = Image().GetPixel(100, 150)
                   Assert.InRange(CInt(Après.B), (CInt(Avant.R) + Avant.G) \ 2 - 3, (CInt(Avant.R) + Avant.G) \ 2 + 3)
-                  ' Luminosité à 50 : un quart de l'échelle (64) ajouté à chaque canal.
+                  ' Luminosité glissée par 25 jusqu'à 50 : un quart de l'échelle (64) ajouté à chaque canal, une fois.
                   Fiche.ComboBoxRet.Text = "Luminosité"
-                  Fiche.Réglages_ImageRet.Value = 50
-                  Lever(Fiche.Réglages_ImageRet, "OnScroll", EventArgs.Empty)
+                  For Each Valeur In {25, 50}
+                      Fiche.Réglages_ImageRet.Value = Valeur
+                      Lever(Fiche.Réglages_ImageRet, "OnScroll", EventArgs.Empty)
+                  Next
                   Assert.InRange(CInt(Image().GetPixel(100, 150).R) - Après.R, 60, 67)
               End Sub)
     End Sub
