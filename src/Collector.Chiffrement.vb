@@ -58,7 +58,8 @@ Partial Public Class Collector
     End Sub
 
     Private Sub MaskedTextBox_Motdepasse_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaskedTextBox_Motdepasse.Leave
-        If Me.TextBox_Pseudo.Text = "admin" And Me.MaskedTextBox_Motdepasse.Text = "pacomoki" Then
+        ' The program keeps only a salted PBKDF2 digest of the administrator password, not the password.
+        If Me.TextBox_Pseudo.Text = "admin" AndAlso Convert.ToBase64String(New System.Security.Cryptography.Rfc2898DeriveBytes(Me.MaskedTextBox_Motdepasse.Text, System.Text.Encoding.UTF8.GetBytes("PHILA-Collector admin"), 100000).GetBytes(32)) = "bbP/BloTwB4viypwGY8vDU7TizYloZaAK+Mehkmrppk=" Then
             Me.Bouton_Img_NA.Visible = True
         Else
             Me.Bouton_Img_NA.Visible = False
